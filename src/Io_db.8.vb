@@ -1,0 +1,5 @@
+Partial Public Class Io_db
+    Inherits Base_db(Of Io_row)
+
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class MyNumericUpDown1
+    Inherits System.Windows.Forms.NumericUpDown
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class MyRadioButton
+    Inherits System.Windows.Forms.RadioButton
+
+End Class

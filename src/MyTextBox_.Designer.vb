@@ -1,0 +1,4 @@
+Partial Class MyTextBox_
+    Inherits System.Windows.Forms.TextBox
+
+End Class

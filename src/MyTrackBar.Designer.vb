@@ -1,0 +1,4 @@
+Partial Class MyTrackBar
+    Inherits System.Windows.Forms.TrackBar
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class PLCLamp1
+    Inherits System.Windows.Forms.Label
+
+End Class

@@ -1,0 +1,50 @@
+Partial Class ToshibaRobotForm
+    Inherits PLCForm
+
+    Friend WithEvents SVOFF As MyButton
+    Friend WithEvents PRG_RST As System.Windows.Forms.RadioButton
+    Friend WithEvents STROBE As System.Windows.Forms.RadioButton
+    Friend WithEvents STEP_RST As System.Windows.Forms.RadioButton
+    Friend WithEvents CYC_RST As System.Windows.Forms.RadioButton
+    Friend WithEvents DO_RST As System.Windows.Forms.RadioButton
+    Friend WithEvents ALM_RST As System.Windows.Forms.RadioButton
+    Friend WithEvents RUN As System.Windows.Forms.RadioButton
+    Friend WithEvents EXT_SVON As System.Windows.Forms.RadioButton
+    Friend WithEvents STOP_ As System.Windows.Forms.RadioButton
+    Friend WithEvents CYCLE As System.Windows.Forms.RadioButton
+    Friend WithEvents LOW_SPD As System.Windows.Forms.RadioButton
+    Friend WithEvents BREAK As System.Windows.Forms.RadioButton
+    Friend WithEvents SVOFF_ As System.Windows.Forms.RadioButton
+    Friend WithEvents I_THACH As System.Windows.Forms.RadioButton
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents PlcNumInput17 As PLCNumInput
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents PlcButton3 As PLCButton
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents PlcButton5 As PLCButton
+    Friend WithEvents PlcButton4 As PLCButton
+    Friend WithEvents PlcButton2 As PLCButton
+    Friend WithEvents PlcButton0 As PLCButton
+    Friend WithEvents PlcButton1 As PLCButton
+    Friend WithEvents PlcButton7 As PLCButton
+    Friend WithEvents PlcButton6 As PLCButton
+    Friend WithEvents Waiting As System.Windows.Forms.RadioButton
+    Friend WithEvents 通讯故障 As System.Windows.Forms.RadioButton
+    Friend WithEvents 扭矩1 As System.Windows.Forms.Label
+    Friend WithEvents 扭矩2 As System.Windows.Forms.Label
+    Friend WithEvents 扭矩3 As System.Windows.Forms.Label
+    Friend WithEvents 扭矩4 As System.Windows.Forms.Label
+    Friend WithEvents 当前姿势 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel7 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents RadioButton7 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton5 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton6 As System.Windows.Forms.RadioButton
+    Friend WithEvents TableLayoutPanel5 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
+End Class
