@@ -1021,21 +1021,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadBoolean(0 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(0 + Num * 2, No)
                     Case Data_Type.WY
-                        Return SaveBase.ReadBoolean(500 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(500 + Num * 2, No)
                     Case Data_Type.WR
-                        Return SaveBase.ReadBoolean(1000 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(1000 + Num * 2, No)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadBoolean(3000 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(3000 + Num * 2, No)
                     Case Data_Type.WS
-                        Return SaveBase.ReadBoolean(3500 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(3500 + Num * 2, No)
                     Case Data_Type.WL
-                        Return SaveBase.ReadBoolean(4000 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(4000 + Num * 2, No)
                     Case Data_Type.DT
-                        Return SaveBase.ReadBoolean(5024 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(5024 + Num * 2, No)
                     Case Data_Type.LW
-                        Return SaveBase.ReadBoolean(136094 + Num * 2, No)
+                        Return PLC.SaveBase.ReadBoolean(136094 + Num * 2, No)
                     Case Else
                         Return False
                 End Select
@@ -1043,21 +1043,21 @@ Public Module BaseStructure
             Set(value As Boolean)
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2, No, value)
+                        PLC.SaveBase.Write(0 + Num * 2, No, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2, No, value)
+                        PLC.SaveBase.Write(500 + Num * 2, No, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2, No, value)
+                        PLC.SaveBase.Write(1000 + Num * 2, No, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2, No, value)
+                        PLC.SaveBase.Write(3000 + Num * 2, No, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2, No, value)
+                        PLC.SaveBase.Write(3500 + Num * 2, No, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2, No, value)
+                        PLC.SaveBase.Write(4000 + Num * 2, No, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2, No, value)
+                        PLC.SaveBase.Write(5024 + Num * 2, No, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2, No, value)
+                        PLC.SaveBase.Write(136094 + Num * 2, No, value)
                 End Select
             End Set
         End Property
@@ -1069,21 +1069,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadByte(0 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(0 + Num * 2 + No)
                     Case Data_Type.WY
-                        Return SaveBase.ReadByte(500 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(500 + Num * 2 + No)
                     Case Data_Type.WR
-                        Return SaveBase.ReadByte(1000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(1000 + Num * 2 + No)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadByte(3000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(3000 + Num * 2 + No)
                     Case Data_Type.WS
-                        Return SaveBase.ReadByte(3500 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(3500 + Num * 2 + No)
                     Case Data_Type.WL
-                        Return SaveBase.ReadByte(4000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(4000 + Num * 2 + No)
                     Case Data_Type.DT
-                        Return SaveBase.ReadByte(5024 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(5024 + Num * 2 + No)
                     Case Data_Type.LW
-                        Return SaveBase.ReadByte(136094 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadByte(136094 + Num * 2 + No)
                     Case Else
                         Return 0
                 End Select
@@ -1091,21 +1091,21 @@ Public Module BaseStructure
             Set(value As Byte)
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(0 + Num * 2 + No, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(500 + Num * 2 + No, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(1000 + Num * 2 + No, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(3000 + Num * 2 + No, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(3500 + Num * 2 + No, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(4000 + Num * 2 + No, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(5024 + Num * 2 + No, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(136094 + Num * 2 + No, value)
                 End Select
             End Set
         End Property
@@ -1134,21 +1134,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadBytes(0 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(0 + Num * 2, Count)
                     Case Data_Type.WY
-                        Return SaveBase.ReadBytes(500 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(500 + Num * 2, Count)
                     Case Data_Type.WR
-                        Return SaveBase.ReadBytes(1000 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(1000 + Num * 2, Count)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadBytes(3000 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(3000 + Num * 2, Count)
                     Case Data_Type.WS
-                        Return SaveBase.ReadBytes(3500 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(3500 + Num * 2, Count)
                     Case Data_Type.WL
-                        Return SaveBase.ReadBytes(4000 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(4000 + Num * 2, Count)
                     Case Data_Type.DT
-                        Return SaveBase.ReadBytes(5024 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(5024 + Num * 2, Count)
                     Case Data_Type.LW
-                        Return SaveBase.ReadBytes(136094 + Num * 2, Count)
+                        Return PLC.SaveBase.ReadBytes(136094 + Num * 2, Count)
                     Case Else
                         Return Nothing
                 End Select
@@ -1156,21 +1156,21 @@ Public Module BaseStructure
             Set(value As Byte())
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2, value)
+                        PLC.SaveBase.Write(0 + Num * 2, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2, value)
+                        PLC.SaveBase.Write(500 + Num * 2, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2, value)
+                        PLC.SaveBase.Write(1000 + Num * 2, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2, value)
+                        PLC.SaveBase.Write(3000 + Num * 2, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2, value)
+                        PLC.SaveBase.Write(3500 + Num * 2, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2, value)
+                        PLC.SaveBase.Write(4000 + Num * 2, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2, value)
+                        PLC.SaveBase.Write(5024 + Num * 2, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2, value)
+                        PLC.SaveBase.Write(136094 + Num * 2, value)
                 End Select
             End Set
         End Property
@@ -1190,21 +1190,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadChar(0 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(0 + Num * 2 + No)
                     Case Data_Type.WY
-                        Return SaveBase.ReadChar(500 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(500 + Num * 2 + No)
                     Case Data_Type.WR
-                        Return SaveBase.ReadChar(1000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(1000 + Num * 2 + No)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadChar(3000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(3000 + Num * 2 + No)
                     Case Data_Type.WS
-                        Return SaveBase.ReadChar(3500 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(3500 + Num * 2 + No)
                     Case Data_Type.WL
-                        Return SaveBase.ReadChar(4000 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(4000 + Num * 2 + No)
                     Case Data_Type.DT
-                        Return SaveBase.ReadChar(5024 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(5024 + Num * 2 + No)
                     Case Data_Type.LW
-                        Return SaveBase.ReadChar(136094 + Num * 2 + No)
+                        Return PLC.SaveBase.ReadChar(136094 + Num * 2 + No)
                     Case Else
                         Return ""
                 End Select
@@ -1212,21 +1212,21 @@ Public Module BaseStructure
             Set(value As Char)
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(0 + Num * 2 + No, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(500 + Num * 2 + No, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(1000 + Num * 2 + No, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(3000 + Num * 2 + No, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(3500 + Num * 2 + No, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(4000 + Num * 2 + No, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(5024 + Num * 2 + No, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2 + No, value)
+                        PLC.SaveBase.Write(136094 + Num * 2 + No, value)
                 End Select
             End Set
         End Property
@@ -1234,21 +1234,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadUInt16(0 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(0 + Num * 2)
                     Case Data_Type.WY
-                        Return SaveBase.ReadUInt16(500 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(500 + Num * 2)
                     Case Data_Type.WR
-                        Return SaveBase.ReadUInt16(1000 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(1000 + Num * 2)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadUInt16(3000 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(3000 + Num * 2)
                     Case Data_Type.WS
-                        Return SaveBase.ReadUInt16(3500 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(3500 + Num * 2)
                     Case Data_Type.WL
-                        Return SaveBase.ReadUInt16(4000 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(4000 + Num * 2)
                     Case Data_Type.DT
-                        Return SaveBase.ReadUInt16(5024 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(5024 + Num * 2)
                     Case Data_Type.LW
-                        Return SaveBase.ReadUInt16(136094 + Num * 2)
+                        Return PLC.SaveBase.ReadUInt16(136094 + Num * 2)
                     Case Else
                         Return Nothing
                 End Select
@@ -1256,21 +1256,21 @@ Public Module BaseStructure
             Set(value As UShort)
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2, value)
+                        PLC.SaveBase.Write(0 + Num * 2, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2, value)
+                        PLC.SaveBase.Write(500 + Num * 2, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2, value)
+                        PLC.SaveBase.Write(1000 + Num * 2, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2, value)
+                        PLC.SaveBase.Write(3000 + Num * 2, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2, value)
+                        PLC.SaveBase.Write(3500 + Num * 2, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2, value)
+                        PLC.SaveBase.Write(4000 + Num * 2, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2, value)
+                        PLC.SaveBase.Write(5024 + Num * 2, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2, value)
+                        PLC.SaveBase.Write(136094 + Num * 2, value)
                 End Select
             End Set
         End Property
@@ -1278,21 +1278,21 @@ Public Module BaseStructure
             Get
                 Select Case Type
                     Case Data_Type.WX
-                        Return SaveBase.ReadInt16(0 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(0 + Num * 2)
                     Case Data_Type.WY
-                        Return SaveBase.ReadInt16(500 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(500 + Num * 2)
                     Case Data_Type.WR
-                        Return SaveBase.ReadInt16(1000 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(1000 + Num * 2)
                     Case Data_Type.WHR
-                        Return SaveBase.ReadInt16(3000 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(3000 + Num * 2)
                     Case Data_Type.WS
-                        Return SaveBase.ReadInt16(3500 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(3500 + Num * 2)
                     Case Data_Type.WL
-                        Return SaveBase.ReadInt16(4000 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(4000 + Num * 2)
                     Case Data_Type.DT
-                        Return SaveBase.ReadInt16(5024 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(5024 + Num * 2)
                     Case Data_Type.LW
-                        Return SaveBase.ReadInt16(136094 + Num * 2)
+                        Return PLC.SaveBase.ReadInt16(136094 + Num * 2)
                     Case Else
                         Return Nothing
                 End Select
@@ -1300,21 +1300,21 @@ Public Module BaseStructure
             Set(value As Short)
                 Select Case Type
                     Case Data_Type.WX
-                        SaveBase.Write(0 + Num * 2, value)
+                        PLC.SaveBase.Write(0 + Num * 2, value)
                     Case Data_Type.WY
-                        SaveBase.Write(500 + Num * 2, value)
+                        PLC.SaveBase.Write(500 + Num * 2, value)
                     Case Data_Type.WR
-                        SaveBase.Write(1000 + Num * 2, value)
+                        PLC.SaveBase.Write(1000 + Num * 2, value)
                     Case Data_Type.WHR
-                        SaveBase.Write(3000 + Num * 2, value)
+                        PLC.SaveBase.Write(3000 + Num * 2, value)
                     Case Data_Type.WS
-                        SaveBase.Write(3500 + Num * 2, value)
+                        PLC.SaveBase.Write(3500 + Num * 2, value)
                     Case Data_Type.WL
-                        SaveBase.Write(4000 + Num * 2, value)
+                        PLC.SaveBase.Write(4000 + Num * 2, value)
                     Case Data_Type.DT
-                        SaveBase.Write(5024 + Num * 2, value)
+                        PLC.SaveBase.Write(5024 + Num * 2, value)
                     Case Data_Type.LW
-                        SaveBase.Write(136094 + Num * 2, value)
+                        PLC.SaveBase.Write(136094 + Num * 2, value)
                 End Select
             End Set
         End Property
@@ -1743,11 +1743,11 @@ Public Module BaseStructure
         ''' </summary>
         Public Property Start As Boolean
             Get
-                Return SaveBase.ReadByte(267164 + Num * 8)
+                Return PLC.SaveBase.ReadByte(267164 + Num * 8)
             End Get
             Set(value As Boolean)
                 If Start <> value Then
-                    SaveBase.Write(267164 + Num * 8, CByte(value))
+                    PLC.SaveBase.Write(267164 + Num * 8, CByte(value))
                     If value Then RaiseEvent TimeStart(Me)
                 End If
             End Set
@@ -1757,37 +1757,37 @@ Public Module BaseStructure
         ''' </summary>
         Public Property Out As Boolean
             Get
-                Return SaveBase.ReadByte(267165 + Num * 8)
+                Return PLC.SaveBase.ReadByte(267165 + Num * 8)
             End Get
             Set(value As Boolean)
                 If Out <> value Then
-                    SaveBase.Write(267165 + Num * 8, CByte(value))
+                    PLC.SaveBase.Write(267165 + Num * 8, CByte(value))
                     If value Then RaiseEvent TimeComplete(Me)
                 End If
             End Set
         End Property
         Public Property SV As UShort
             Get
-                Return SaveBase.ReadUInt16(267166 + Num * 8)
+                Return PLC.SaveBase.ReadUInt16(267166 + Num * 8)
             End Get
             Set(value As UShort)
-                SaveBase.Write(267166 + Num * 8, value)
+                PLC.SaveBase.Write(267166 + Num * 8, value)
             End Set
         End Property
         Public Property SV1 As UShort
             Get
-                Return SaveBase.ReadUInt16(267168 + Num * 8)
+                Return PLC.SaveBase.ReadUInt16(267168 + Num * 8)
             End Get
             Set(value As UShort)
-                SaveBase.Write(267168 + Num * 8, value)
+                PLC.SaveBase.Write(267168 + Num * 8, value)
             End Set
         End Property
         Public Property EV As UShort
             Get
-                Return SaveBase.ReadUInt16(267170 + Num * 8)
+                Return PLC.SaveBase.ReadUInt16(267170 + Num * 8)
             End Get
             Set(value As UShort)
-                SaveBase.Write(267170 + Num * 8, value)
+                PLC.SaveBase.Write(267170 + Num * 8, value)
             End Set
         End Property
         ''' <summary>
@@ -1795,26 +1795,26 @@ Public Module BaseStructure
         ''' </summary>
         Default Public Property SV_B(No As Byte) As Boolean
             Get
-                Return SaveBase.ReadBoolean(267166 + Num * 8, No)
+                Return PLC.SaveBase.ReadBoolean(267166 + Num * 8, No)
             End Get
             Set(value As Boolean)
-                SaveBase.Write(267166 + Num * 8, No, value)
+                PLC.SaveBase.Write(267166 + Num * 8, No, value)
             End Set
         End Property
         Public Property SV1_B(No As Byte) As Boolean
             Get
-                Return SaveBase.ReadBoolean(267168 + Num * 8, No)
+                Return PLC.SaveBase.ReadBoolean(267168 + Num * 8, No)
             End Get
             Set(value As Boolean)
-                SaveBase.Write(267168 + Num * 8, No, value)
+                PLC.SaveBase.Write(267168 + Num * 8, No, value)
             End Set
         End Property
         Public Property EV_B(No As Byte) As Boolean
             Get
-                Return SaveBase.ReadBoolean(267170 + Num * 8, No)
+                Return PLC.SaveBase.ReadBoolean(267170 + Num * 8, No)
             End Get
             Set(value As Boolean)
-                SaveBase.Write(267170 + Num * 8, No, value)
+                PLC.SaveBase.Write(267170 + Num * 8, No, value)
             End Set
         End Property
         Friend UseCount As UShort
@@ -1982,44 +1982,44 @@ Public Module BaseStructure
         ''' </summary>
         Public Property Out As Boolean
             Get
-                Return SaveBase.ReadByte(299164 + Num * 6)
+                Return PLC.SaveBase.ReadByte(299164 + Num * 6)
             End Get
             Set(value As Boolean)
                 If Out <> value Then
-                    SaveBase.Write(299164 + Num * 6, CByte(value))
+                    PLC.SaveBase.Write(299164 + Num * 6, CByte(value))
                 End If
             End Set
         End Property
         Public Property SV As UShort
             Get
-                Return SaveBase.ReadUInt16(299166 + Num * 6)
+                Return PLC.SaveBase.ReadUInt16(299166 + Num * 6)
             End Get
             Set(value As UShort)
-                SaveBase.Write(299166 + Num * 6, value)
+                PLC.SaveBase.Write(299166 + Num * 6, value)
             End Set
         End Property
         Public Property EV As UShort
             Get
-                Return SaveBase.ReadUInt16(299168 + Num * 6)
+                Return PLC.SaveBase.ReadUInt16(299168 + Num * 6)
             End Get
             Set(value As UShort)
-                SaveBase.Write(299168 + Num * 6, value)
+                PLC.SaveBase.Write(299168 + Num * 6, value)
             End Set
         End Property
         Default Public Property SV_B(No As Byte) As Boolean
             Get
-                Return SaveBase.ReadBoolean(299166 + Num * 6, No)
+                Return PLC.SaveBase.ReadBoolean(299166 + Num * 6, No)
             End Get
             Set(value As Boolean)
-                SaveBase.Write(299166 + Num * 6, No, value)
+                PLC.SaveBase.Write(299166 + Num * 6, No, value)
             End Set
         End Property
         Public Property EV_B(No As Byte) As Boolean
             Get
-                Return SaveBase.ReadBoolean(299168 + Num * 6, No)
+                Return PLC.SaveBase.ReadBoolean(299168 + Num * 6, No)
             End Get
             Set(value As Boolean)
-                SaveBase.Write(299168 + Num * 6, No, value)
+                PLC.SaveBase.Write(299168 + Num * 6, No, value)
             End Set
         End Property
         Friend UseCount As UShort

@@ -474,7 +474,7 @@ Partial Public Class PLC
         If PLCRun Then
             ' Interval comes from the CHData addresses rather than the raw Doubles, so the walk
             ' follows CHData's own address steps.
-            Interval = PLC.BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr)
+            Interval = BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr)
             Select Case Type
                 Case Module1.Bit_Type.X
                     If Start Then
@@ -655,7 +655,7 @@ Partial Public Class PLC
         If PLCRun Then
             ' This is one less than the CHData interval. The loop below copies Interval times and
             ' then makes one last pass that writes State.
-            Interval = PLC.BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr) - 1
+            Interval = BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr) - 1
             Select Case Type
                 Case Module1.Bit_Type.X
                     If Start And Interval >= 0 Then

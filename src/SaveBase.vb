@@ -100,7 +100,7 @@ Public Class SaveBase
         ' file; any other instance needs the block to exist already.
         Dim Result As ReturnType = Open("\Soft\Supervise.pb", SaveNum)
         If PLC.Master Then
-            If Result = ReturnType.NewFile Then
+            If Result = ReturnType.Master Then
                 myFile = New FileStream(Application.StartupPath & "\Soft\Supervise.pb", FileMode.OpenOrCreate, FileAccess.ReadWrite)
                 ' The file is padded or cut to exactly SaveNum bytes so the whole image loads at
                 ' offset 0.
@@ -113,7 +113,7 @@ Public Class SaveBase
                 Throw New ArgumentException("PLC保存文件打开失败")
             End If
         Else
-            If Result = ReturnType.NewFile Then Throw New ArgumentException("PLC保存文件不存在，分配空间失败")
+            If Result = ReturnType.Master Then Throw New ArgumentException("PLC保存文件不存在，分配空间失败")
         End If
     End Sub
 

@@ -202,7 +202,7 @@ End Sub
     Friend Shared Mu(299) As Threading.Mutex
     Public Shared Property UserCount() As Integer
         Get
-            Return SaveBase.ReadInt32(1625084)
+            Return PLC.SaveBase.ReadInt32(1625084)
         End Get
         Set
             ' Negative values leave the stored count unchanged, and anything above 300 is
@@ -211,11 +211,11 @@ End Sub
 
             Select Case Value
                 Case Is < 0
-                    SaveBase.Write(1625084, 0)
+                    PLC.SaveBase.Write(1625084, 0)
                 Case Is > 300
-                    SaveBase.Write(1625084, 300)
+                    PLC.SaveBase.Write(1625084, 300)
                 Case Else
-                    SaveBase.Write(1625084, Value)
+                    PLC.SaveBase.Write(1625084, Value)
             End Select
 
         End Set
@@ -230,10 +230,10 @@ End Sub
             ' Each unit owns a 20000-byte stride starting at 1625088: the update flag sits at
             ' the start, the UInt16 length at +2 and the payload at +4. For Num = 2 the flag
             ' is at 1665088, the length at 1665090 and the data at 1665092.
-            Return SaveBase.ReadBoolean(1625088 + Num * 20000, 0)
+            Return PLC.SaveBase.ReadBoolean(1625088 + Num * 20000, 0)
         End Get
         Set
-            SaveBase.Write(1625088 + Num * 20000, CByte(0), Value)
+            PLC.SaveBase.Write(1625088 + Num * 20000, CByte(0), Value)
         End Set
     End Property
 #End Region
@@ -396,7 +396,7 @@ End Sub
 
         Try
             Mu(Num).WaitOne()
-            xT.U = SaveBase.ReadUInt16(1625090 + Num * 20000)
+            xT.U = PLC.SaveBase.ReadUInt16(1625090 + Num * 20000)
             If xT.U > 0 Then
                 Dim buf() As Byte = PLC.SaveBase.ReadBytes(1625092 + Num * 20000, xT.U)
                 UnitObj(Num) = Deserialize(Of UnitObject)(buf)
@@ -439,7 +439,7 @@ End Sub
                             arr.AddRange(xT.Bytes)
                         End If
 
-                        SaveBase.Write(1625090 + Unit.Num * 20000, arr.ToArray())
+                        PLC.SaveBase.Write(1625090 + Unit.Num * 20000, arr.ToArray())
                         arr.Clear()
                     Catch ex As Exception
 

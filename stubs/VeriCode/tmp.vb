@@ -1,0 +1,3 @@
+' temp
+Namespace HVisionTemp
+End Namespace
