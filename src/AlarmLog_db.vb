@@ -15,6 +15,7 @@ Public Class AlarmLog_db
     Public Sub Del_Overdue()    '刪除超時的資料
         ' Cutoff is now minus PLC.LogSaveDay days; with 30, entries created 30 or more days ago
         ' are deleted.
+        If PLC.LogSaveDay <= 0 Then Return
         Dim cd = Date.Now.AddDays(-PLC.LogSaveDay)
         Me._repository.DeleteAsync(Of AlarmLog_row)((Function(s) s.CreationTime <= cd), Nothing).Wait()
     End Sub

@@ -4,7 +4,7 @@ Partial Public Class BKForm
     ''' <summary>
     ''' Nothing runs in the designer, where the panel and flags are not set.
     ''' </summary>
-    Private Sub BKForm_Load(sender As Object, e As EventArgs)
+    Private Sub BKForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If DesignMode Then Exit Sub
         PlcNumInput1.MaxNum = Max_L
         PlcNumInput2.MaxNum = Max_W

@@ -2420,6 +2420,7 @@ Public Module BaseStructure
             Return {A, B, C}
         End Function
     End Structure
+    <Serializable>
     Public Structure XYCPosition
         Private X1 As LockDouble
         Private Y1 As LockDouble

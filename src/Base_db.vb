@@ -32,7 +32,7 @@ Public MustInherit Class Base_db(Of T As {New, Kintai.Entities.Entity})
 
     Private Sub Init()
         Dim FilePath As String = DirPath & Name & ".db"
-        Dim dir = System.IO.Path.GetDirectoryName(FilePath)
+        Dim dir = System.IO.Path.GetDirectoryName(DataFile.LocalPath(FilePath))
         If Not System.IO.Directory.Exists(dir) Then
             System.IO.Directory.CreateDirectory(dir)
         End If

@@ -3,6 +3,7 @@
 ''' LockBoolean. Properties are read and written one at a time, so nothing makes a group of values
 ''' change together.
 ''' </summary>
+<Serializable>
 Public Class CCDPosition
     Private X1_Temp As LockDouble = New LockDouble
     Private Y1_Temp As LockDouble = New LockDouble

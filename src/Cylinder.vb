@@ -4,8 +4,10 @@ Imports System.Diagnostics
 ''' Each call of Cylinder_S or Cylinder_D evaluates this cylinder once. Every change to a public
 ''' flag or to Remarks raises Update.
 ''' </summary>
+<Serializable>
 Public Class Cylinder
 
+    <NonSerialized>
     Public Event Update(ByVal sender As Object)
 
     Private Sub OnUpdate()
@@ -109,6 +111,7 @@ Public Class Cylinder
     ''' St1 and St2 are Friend fields, so other code may replace them or set them to Nothing. The
     ''' scan methods recreate them if they are Nothing.
     ''' </summary>
+    <NonSerialized>
     Friend St1 As New Stopwatch
     ''' <summary>
     ''' This is the time from Valve switching on until On is reached. It keeps growing during the
@@ -119,6 +122,7 @@ Public Class Cylinder
             Return St1.ElapsedMilliseconds
         End Get
     End Property
+    <NonSerialized>
     Friend St2 As New Stopwatch
     Public ReadOnly Property OffTime As Long
         Get
@@ -140,7 +144,7 @@ Public Class Cylinder
         If PLCRun = False Then Return
         ' Simulation forces mode 无, where On and Off come from the travel delays at +1 and +2
         ' rather than from the limit inputs.
-        If Simulation = True Then
+        If XTControler.Simulation = True Then
             Mode = Cylinder_Type.无
         End If
         Tim_Internal = True
@@ -235,7 +239,7 @@ Public Class Cylinder
     Public Overloads Sub Cylinder_D(man As Boolean, man_sw As Boolean, ON_limit As Boolean, OFF_limit As Boolean, ON_limit_delay As UInt32, OFF_limit_delay As UInt32, ALM_EN As Boolean, ALM_delay As UInt32, Cylinder_delay As UInt32, ByRef ALM_Rst As Boolean, Optional Type As Cylinder_Type = Cylinder_Type.全有效)
         Dim Mode As Cylinder_Type = Type
         If PLCRun = False Then Return
-        If Simulation = True Then
+        If XTControler.Simulation = True Then
             Mode = Cylinder_Type.无
         End If
         Tim_Internal = True

@@ -139,6 +139,8 @@ Partial Public Class Dispensing
         检测  '执行后设置工序Index=检测
         测高  '执行后设置工序Index=测高
         AOI '执行后设置工序Index=AOI
+        MDot_Line_Arc_90 = DJ_Type.圆弧_三点
+        DJ_Arc_Cen = DJ_Type.圆弧_圆心
     End Enum
 
     ''' <summary>
@@ -175,6 +177,7 @@ Partial Public Class Dispensing
         阵列结束
         动作
         偏置基准
+        CP = 直线
     End Enum
 
     Public Enum DJ_ALM As Short

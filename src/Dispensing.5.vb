@@ -103,18 +103,18 @@ Partial Public Class Dispensing
                                 If AxisZ.Count > 1 Then
                                     If AxisZ(ii Mod AxisZ.Count).Bind = 1 Then
                                         ' Value is a percentage of DispensingVel: 50 at Value 80
-                                        ' gives 40. When that exceeds VV.Axis(), VV.Axis() is used
+                                        ' gives 40. When that exceeds VV.Axis(False), VV.Axis(False) is used
                                         ' as the speed; otherwise the DisVelScale-scaled figure is
                                         ' used.
-                                        If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                            XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                                        If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                            XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                         Else
                                             XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                         End If
                                     End If
                                 Else
-                                    If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                        XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                                    If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                        XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                     Else
                                         XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                     End If
@@ -156,15 +156,15 @@ Partial Public Class Dispensing
                                 Dim VV As AxisValve = Valve(ii)
                                 If AxisZ.Count > 1 Then
                                     If AxisZ(ii Mod AxisZ.Count).Bind = 1 Then
-                                        If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                            XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                                        If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                            XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                         Else
                                             XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                         End If
                                     End If
                                 Else
-                                    If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                        XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                                    If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                        XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                     Else
                                         XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                     End If
@@ -203,15 +203,15 @@ Partial Public Class Dispensing
                             Dim VV As AxisValve = Valve(Num)
                             If AxisZ.Count > 1 Then
                                 If AxisZ(Num Mod AxisZ.Count).Bind = 1 Then
-                                    If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                        XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                                    If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                        XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                     Else
                                         XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                     End If
                                 End If
                             Else
-                                If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                    XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                                If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                    XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                 Else
                                     XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                 End If
@@ -243,15 +243,15 @@ Partial Public Class Dispensing
                             Dim VV As AxisValve = Valve(Num)
                             If AxisZ.Count > 1 Then
                                 If AxisZ(Num Mod AxisZ.Count).Bind = 1 Then
-                                    If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                        XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                                    If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                        XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                     Else
                                         XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                     End If
                                 End If
                             Else
-                                If VV.DispensingVel * Value / 100 > VV.Axis() Then
-                                    XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                                If VV.DispensingVel * Value / 100 > VV.Axis(False) Then
+                                    XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                 Else
                                     XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, 1, 0, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                 End If
@@ -286,8 +286,8 @@ Partial Public Class Dispensing
                                                                                          1)
                             Case TypeOf Valve(ii) Is AxisValve
                                 Dim VV As AxisValve = Valve(ii)
-                                If VV.DispensingVel * Actuate.Value / 100 > VV.Axis() Then
-                                    XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                                If VV.DispensingVel * Actuate.Value / 100 > VV.Axis(False) Then
+                                    XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                 Else
                                     XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Actuate.Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                                 End If
@@ -314,8 +314,8 @@ Partial Public Class Dispensing
                                 XT_MotionControlerExtend_Client_Lib.XT_Controler.Curve_Set_Cur_Trig_Output(iDMC, Actuate.Mode, Actuate.Distance, Valve_Time_Offset / 1000, XYu.ID, 1)
                             Case TypeOf Valve(ii) Is AxisValve
                                 Dim VV As AxisValve = Valve(ii)
-                                If VV.DispensingVel * Actuate.Value / 100 > VV.Axis() Then
-                                    XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                                If VV.DispensingVel * Actuate.Value / 100 > VV.Axis(False) Then
+                                    XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                 Else
                                     XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Actuate.Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                                 End If
@@ -343,8 +343,8 @@ Partial Public Class Dispensing
                             XT_MotionControlerExtend_Client_Lib.XT_Controler.DIGITOUT_PRECIOUTTRIG_SET_OUTPUT_IO(iDMC, XYu.ID, Valve_Time_Offset / 1000, 1)
                         Case TypeOf Valve(Actuate.Num) Is AxisValve
                             Dim VV As AxisValve = Valve(Actuate.Num)
-                            If VV.DispensingVel * Actuate.Value / 100 > VV.Axis() Then
-                                XTControler.XT_PMove(VV.Axis, VV.Axis(), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
+                            If VV.DispensingVel * Actuate.Value / 100 > VV.Axis(False) Then
+                                XTControler.XT_PMove(VV.Axis, VV.Axis(False), VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                             Else
                                 XTControler.XT_PMove(VV.Axis, VV.DispensingVel * VV.DisVelScale * Actuate.Value / 100, VV.Height, VV.Axis.Acc(), Module1.Posi_Mode.绝对, -1)
                             End If
@@ -367,8 +367,8 @@ Partial Public Class Dispensing
                             XT_MotionControlerExtend_Client_Lib.XT_Controler.Curve_Set_Cur_Trig_Output(iDMC, Actuate.Mode, Actuate.Distance, Valve_Time_Offset / 1000, XYu.ID, 1)
                         Case TypeOf Valve(Actuate.Num) Is AxisValve
                             Dim VV As AxisValve = Valve(Actuate.Num)
-                            If VV.DispensingVel * Actuate.Value / 100 > VV.Axis() Then
-                                XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
+                            If VV.DispensingVel * Actuate.Value / 100 > VV.Axis(False) Then
+                                XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.Axis(False), VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                             Else
                                 XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Run(iDMC, Actuate.Mode, Actuate.Distance, Axis_Time_Offset / 1000, VV.Axis.ID, VV.DispensingVel * VV.DisVelScale * Actuate.Value / 100, VV.Axis.Acc(), VV.Axis.Acc() * 20, VV.Height, 0)
                             End If

@@ -86,27 +86,27 @@ Public Class FP_Server
                             Case BaseStructure.Type_X
                                 Dim TData As New BaseStructure.CHData
                                 TData.Addr = CType(Ack_Str.Substring(8, 3), Integer) + CType($"&H" + Ack_Str.Substring(11, 1), Integer) / 100
-                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(PLC.X(TData.Addr))}"
+                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(CInt(PLC.X(TData.Addr)))}"
                                 Write_Data(TStr)
                             Case BaseStructure.Type_Y
                                 Dim TData As New BaseStructure.CHData
                                 TData.Addr = CType(Ack_Str.Substring(8, 3), Integer) + CType($"&H" + Ack_Str.Substring(11, 1), Integer) / 100
-                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(PLC.Y(TData.Addr))}"
+                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(CInt(PLC.Y(TData.Addr)))}"
                                 Write_Data(TStr)
                             Case BaseStructure.Type_R
                                 Dim TData As New BaseStructure.CHData
                                 TData.Addr = CType(Ack_Str.Substring(8, 3), Integer) + CType($"&H" + Ack_Str.Substring(11, 1), Integer) / 100
-                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(PLC.R(TData.Addr))}"
+                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(CInt(PLC.R(TData.Addr)))}"
                                 Write_Data(TStr)
                             Case BaseStructure.Type_T
                                 Dim TData As New BaseStructure.CHData
                                 TData.Addr = CType(Ack_Str.Substring(8, 4), Integer)
-                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(PLC.T(TData.Addr).Out)}"
+                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(CInt(PLC.T(TData.Addr).Out))}"
                                 Write_Data(TStr)
                             Case BaseStructure.Type_C
                                 Dim TData As New BaseStructure.CHData
                                 TData.Addr = CType(Ack_Str.Substring(8, 4), Integer)
-                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(PLC.C(TData.Addr).Out)}"
+                                TStr = Head & $"{Station \ 10}{Station Mod 10}RCS{Math.Abs(CInt(PLC.C(TData.Addr).Out))}"
                                 Write_Data(TStr)
                         End Select
                         '>>>2X
@@ -159,27 +159,27 @@ Public Class FP_Server
                                 Case BaseStructure.Type_X
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 3), Integer) + CType($"&H" + Ack_Str.Substring(12 + I * 5, 1), Integer) / 100
-                                    TOut = Math.Abs(PLC.X(TData.Addr))
+                                    TOut = Math.Abs(CInt(PLC.X(TData.Addr)))
                                     TStr += TOut
                                 Case BaseStructure.Type_Y
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 3), Integer) + CType($"&H" + Ack_Str.Substring(12 + I * 5, 1), Integer) / 100
-                                    TOut = Math.Abs(PLC.Y(TData.Addr))
+                                    TOut = Math.Abs(CInt(PLC.Y(TData.Addr)))
                                     TStr += TOut
                                 Case BaseStructure.Type_R
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 3), Integer) + CType($"&H" + Ack_Str.Substring(12 + I * 5, 1), Integer) / 100
-                                    TOut = Math.Abs(PLC.R(TData.Addr))
+                                    TOut = Math.Abs(CInt(PLC.R(TData.Addr)))
                                     TStr += TOut
                                 Case BaseStructure.Type_T
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 4), Integer)
-                                    TOut = Math.Abs(PLC.T(TData.Addr).Out)
+                                    TOut = Math.Abs(CInt(PLC.T(TData.Addr).Out))
                                     TStr += TOut
                                 Case BaseStructure.Type_C
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 4), Integer)
-                                    TOut = Math.Abs(PLC.C(TData.Addr).Out)
+                                    TOut = Math.Abs(CInt(PLC.C(TData.Addr).Out))
                                     TStr += TOut
                             End Select
                         Next
@@ -203,12 +203,12 @@ Public Class FP_Server
                                 Case BaseStructure.Type_T
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 4), Integer)
-                                    TStr = Math.Abs(PLC.T(TData.CH).Out)
+                                    TStr = Math.Abs(CInt(PLC.T(TData.CH).Out))
                                     PLC.T(TData.Addr).Out = CBool(CInt(Ack_Str.Substring(13 + I * 5, 1)))
                                 Case BaseStructure.Type_C
                                     Dim TData As New BaseStructure.CHData
                                     TData.Addr = CType(Ack_Str.Substring(8 + 1 + I * 5, 4), Integer)
-                                    TStr = Math.Abs(PLC.C(TData.CH).Out)
+                                    TStr = Math.Abs(CInt(PLC.C(TData.CH).Out))
                                     PLC.C(TData.Addr).Out = CBool(CInt(Ack_Str.Substring(13 + I * 5, 1)))
                             End Select
                         Next

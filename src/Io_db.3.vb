@@ -18,11 +18,10 @@ Partial Public Class Io_db
             Select Case Type
 
                 Case PLCAP.Module1.Data_Type.WX
-                    ' The row is found by address plus a literal type string. Each Case has its
-                    ' own string, which is not always the enum name (WR uses "M", WHR uses "HM",
-                    ' DT uses "D", LW uses "LD"). The .Result call blocks until the query returns,
+                    ' The row is found by address plus the Bit_Type name that a new row gets
+                    ' (WX as "X", WR as "R" …). The .Result call blocks until the query returns,
                     ' and a failed query ends up in the Catch below.
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "WX", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "X", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     ' Only the English setting writes the _EN fields. Every other language value
                     ' falls through to Case Else and writes the _CN fields.
                     Select Case Language.SysLanguage
@@ -37,24 +36,23 @@ Partial Public Class Io_db
                                 ' not reach the Catch.
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                ' A new row is created only when no row matched. Its type comes
-                                ' from the Bit_Type name rather than the literal string used in
-                                ' the lookup above.
-                                Add(Addr, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                ' A new row is created only when no row matched, under the type
+                                ' name used in the lookup above.
+                                Add(Addr, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
-                        ' In this branch the remark and explanation go in the leading text
-                        ' arguments of Add, while the English branch passes an empty string first.
+                        ' In this branch the remark and explanation go in the _CN arguments of
+                        ' Add, in the English branch in the _EN ones.
                         Case Else
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.WY
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "WY", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "Y", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -62,7 +60,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -70,13 +68,11 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.WR
-                    ' The lookup here uses "M", while a newly added row gets Bit_Type.R as its
-                    ' type.
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "M", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "R", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -84,7 +80,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -92,14 +88,12 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
                 Case PLCAP.Module1.Data_Type.WHR
-                    ' The lookup here uses "HM", while a newly added row gets Bit_Type.HR as its
-                    ' type.
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "HM", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "HR", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -107,7 +101,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -115,7 +109,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.WS
@@ -127,7 +121,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -135,7 +129,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.WL
@@ -147,7 +141,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -155,11 +149,11 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.DT
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "D", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "DT", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -167,7 +161,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -175,11 +169,11 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case PLCAP.Module1.Data_Type.LW
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "LD", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "LW", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -187,7 +181,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -195,7 +189,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 ' All three timer data types share one row per address, so a remark saved through
@@ -209,7 +203,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -217,13 +211,12 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
-                ' Both counter data types share one row per address. The lookup uses "C" and a new
-                ' row gets Bit_Type.CT.
+                ' Both counter data types share one row per address, stored as Bit_Type.CT.
                 Case PLCAP.Module1.Data_Type.C_SV, PLCAP.Module1.Data_Type.C_EV
-                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "C", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
+                    Dim Tmp = _repository.GetListAsync(Of Io_row)(Function(x) x.Addr = Addr AndAlso x.Type = "CT", 0, 50, False).Result.Item1.OrderBy(Function(x) x.Addr).ToList
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If Tmp.Count > 0 Then
@@ -231,7 +224,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_EN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                Add(Addr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Tmp.Count > 0 Then
@@ -239,7 +232,7 @@ Partial Public Class Io_db
                                 Tmp(0).E_CN = Explain
                                 _repository.UpdateAsync(Tmp(0))
                             Else
-                                Add(Addr, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                Add(Addr, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 

@@ -107,9 +107,9 @@ Partial Public Class Io_db
                     End If
                     Return ""
 
-                ' All three counter variants share the rows stored under type "C".
+                ' All three counter variants share the rows stored under type "CT".
                 Case Bit_Type.CT, Bit_Type.CS, Bit_Type.CE
-                    list1 = _repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = "C", 0, 50, False).Result.Item1.OrderBy(Function(q) q.Id).ToList()
+                    list1 = _repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = "CT", 0, 50, False).Result.Item1.OrderBy(Function(q) q.Id).ToList()
                     If list1.Count > 0 Then
                         If Language.SysLanguage = Language.LanguageEnum.英文 Then
                             Return list1(0).R_EN

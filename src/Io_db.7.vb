@@ -17,7 +17,7 @@ Partial Public Class Io_db
                     ' as an AggregateException that the Catch below reports. The sort by Pos
                     ' happens after the fetch, so the row chosen is the lowest Pos among the rows
                     ' this call returns.
-                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "I", 0, 50, False, Nothing).Result.Item1
+                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "X", 0, 50, False, Nothing).Result.Item1
                     ' When several rows share an address and type, the lowest Pos decides which
                     ' description is shown.
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
@@ -33,7 +33,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WY
-                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "O", 0, 50, False, Nothing).Result.Item1
+                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "Y", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
                     If Result.Count > 0 Then
                         Select Case Language.SysLanguage
@@ -45,7 +45,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WR
-                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "M", 0, 50, False, Nothing).Result.Item1
+                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "R", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
                     If Result.Count > 0 Then
                         Select Case Language.SysLanguage
@@ -57,7 +57,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WHR
-                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "D", 0, 50, False, Nothing).Result.Item1
+                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "HR", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
                     If Result.Count > 0 Then
                         Select Case Language.SysLanguage
@@ -119,7 +119,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 ' A timer's set value and elapsed value share the one description stored under
-                ' type "T". Counters do the same with "C" below.
+                ' type "T". Counters do the same with "CT" below.
                 Case Data_Type.T_SV, Data_Type.T_EV
                     Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "T", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
@@ -133,7 +133,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.C_SV, Data_Type.C_EV
-                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "C", 0, 50, False, Nothing).Result.Item1
+                    Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "CT", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
                     If Result.Count > 0 Then
                         Select Case Language.SysLanguage

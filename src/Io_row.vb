@@ -17,5 +17,9 @@ Public Class Io_row
 
     Public Property E_EN As String
 
+    Public Property SlaveNum As Integer
+
+    Public Property Pos As Integer
+
 
 End Class

@@ -1,4 +1,5 @@
 ''' <summary>Values shared between the scan and the screens, read and written under a lock.</summary>
+<Serializable>
 Public Class LockBoolean
     Private ReadOnly sl As New Object
     Private v As Boolean
@@ -19,6 +20,7 @@ Public Class LockBoolean
     End Property
 End Class
 
+<Serializable>
 Public Class LockDouble
     Private ReadOnly sl As New Object
     Private v As Double

@@ -12,6 +12,7 @@ Public Class Log_db
         Program7
         Program8
         Program9
+        PLC
     End Enum
 
 #Region "结构及枚举"

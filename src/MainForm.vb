@@ -25,12 +25,15 @@ Public Class MainForm
     ''' </summary>
     Public Shared Sub Start()
         PLC.Init()
-        If Dog.DogCheck.Init(True) Then
-            PLC.Run()
-        End If
+        PLC.InitData()
+        Dim Licensed = Dog.DogCheck.Init(True)
+        PLC.InitMotion()
+        If Licensed Then PLC.Run()
     End Sub
 
     Private Sub MainForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        PLC.Run_Stop()
+        PLC.CloseMotion()
         PLC.Close()
     End Sub
 End Class

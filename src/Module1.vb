@@ -272,6 +272,29 @@ Public Module Module1
 
     Declare Function GetTickCount Lib "kernel32" Alias "GetTickCount" () As Integer
 
+    ''' <summary>The angles of NiCamera, for the files that use them unqualified.</summary>
+    Public Function Angle(P As BaseStructure.XYPosition) As Double
+        Return NiCamera.Angle(P)
+    End Function
+    Public Function Angle(P As BaseStructure.XYPosition, L As Double) As Double
+        Return NiCamera.Angle(P, L)
+    End Function
+    Public Function Angle(P1 As BaseStructure.XYPosition, P2 As BaseStructure.XYPosition) As Double
+        Return NiCamera.Angle(P1, P2)
+    End Function
+    Public Function Angle(P1 As PointF, P2 As BaseStructure.XYPosition) As Double
+        Return NiCamera.Angle(P1, P2)
+    End Function
+    Public Function Angle(P As PointF) As Double
+        Return NiCamera.Angle(P)
+    End Function
+    Public Function Angle(P As PointF, L As Double) As Double
+        Return NiCamera.Angle(P, L)
+    End Function
+    Public Function Angle(P1 As PointF, P2 As PointF) As Double
+        Return NiCamera.Angle(P1, P2)
+    End Function
+
     ''' <summary>Equal within the display precision of a value (0.001).</summary>
     Public Function DecQE(a As Double, b As Double) As Boolean
         Return Math.Abs(a - b) < 0.001

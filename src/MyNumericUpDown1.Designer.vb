@@ -1,4 +1,4 @@
-Partial Class MyNumericUpDown1
+Partial Class MyNumericUpDown
     Inherits System.Windows.Forms.NumericUpDown
 
 End Class

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Public Class MyNumericUpDown1
+Public Class MyNumericUpDown
 
     Private MyUser As Module1._User = Module1._User.操作员
     Private man As Boolean = False

@@ -125,7 +125,7 @@ Public Class NT60_Modbus
         ''' No selects a bit of the 16-bit alarm word.
         ''' </summary>
         Public Function GetBit(No As AlarmCodeBit) As Boolean
-            Return Code.Bit1(No)
+            Return Code.B(No)
         End Function
     End Structure
 
@@ -145,7 +145,7 @@ Public Class NT60_Modbus
     Public Structure StatusType
         Public Code As BaseStructure.Bit16_Base
         Public Function GetBit(No As StatusCodeBit) As Boolean
-            Return Code.Bit1(No)
+            Return Code.B(No)
         End Function
     End Structure
     Public Function GetStatusCode(StationID As Byte, ByRef result As StatusType) As Boolean
@@ -164,7 +164,7 @@ Public Class NT60_Modbus
     Public Structure IoType
         Public Code As BaseStructure.Bit16_Base
         Public Function GetBit(No As IoBit) As Boolean
-            Return Code.Bit1(No)
+            Return Code.B(No)
         End Function
     End Structure
 
@@ -1336,6 +1336,14 @@ Public Class NT60_Modbus
         Bit3 = 3
         Bit4 = 4
         Bit5 = 5
+    End Enum
+    Friend Enum JOG_DF
+        ButtonP_Temp
+        ButtonN_Temp
+        JOG_Point_P
+        JOG_Point_N
+        JOG_MoveP
+        JOG_MoveN
     End Enum
     Public Enum StatusCodeBit As Int16
         ENA = 0

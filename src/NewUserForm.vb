@@ -1,4 +1,7 @@
 Public Class NewUserForm
+    Private Const Cause As String = "Notice"
+    Private Const 注意 As String = "注意"
+
     Private Sub NewUserForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If DesignMode Then Exit Sub
         If PLCRun = False Then Me.Close()

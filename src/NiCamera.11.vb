@@ -281,7 +281,7 @@ Partial Public Class NiCamera
                     Dim CurveOptions0 As New CurveOptions
                     NI_Geometric0 = TempleteObj
                     With CurveOptions0
-                        .ExtractionMode = Vision.Analysis.ExtractionMode.NormalImage
+                        .ExtractionMode = ExtractionMode.NormalImage
                         .FilterSize = EdgeFilterSize.Normal
                         .MaximumEndPointGap = 10
                         .Threshold = NI_Geometric0.Threshold
@@ -298,7 +298,7 @@ Partial Public Class NiCamera
                     Dim CurveOptions0 As New CurveOptions
                     NI_Feature0 = TempleteObj
                     With CurveOptions0
-                        .ExtractionMode = Vision.Analysis.ExtractionMode.NormalImage
+                        .ExtractionMode = ExtractionMode.NormalImage
                         .FilterSize = EdgeFilterSize.Normal
                         .MaximumEndPointGap = 10
                         .Threshold = NI_Feature0.Threshold

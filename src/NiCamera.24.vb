@@ -20,6 +20,7 @@ Partial Public Class NiCamera
         Daheng_Imavision = 2
         MindVision = 3
         Hikvision = 4
+        HK_VM = 5
         ''' <summary>
         ''' Auto and Simulation sit at the top of the Byte range, apart from the brand values 0 to
         ''' 4, so new brands can take the next numbers without colliding with them.
@@ -75,6 +76,19 @@ Partial Public Class NiCamera
         读取VeriCode = 17
         多个 = 18
         手动 = 100
+        Pattern = 手动
+        Model = 图形匹配
+        直线 = 寻找直线
+        查找直线 = 寻找直线
+        圆 = 寻找圆
+        LineCrossover = 直线交点
+        LineCrossover1 = 直线交点1
+        OCR = 识别字符
+        Barcode = 读取条形码
+        NI_Matrix = 读取DM
+        NI_QR = 读取QR
+        NI_PDF417 = 读取PDF417
+        VeriCode = 读取VeriCode
     End Enum
 
     Public Enum Geometric_Contrast As Integer
@@ -196,6 +210,27 @@ Partial Public Class NiCamera
         Clear_QE = 19
         Clear_GE = 20
         Clear_GT = 21
+        A1 = Add
+        A2 = Subtract
+        A3 = Multiply
+        A4 = Divide
+        A5 = Modulo
+        A6 = Absolute_Difference
+        LG1 = And_
+        LG2 = Not_And
+        LG3 = Or_
+        LG4 = Not_Or
+        LG5 = Exdusive_Or
+        LG6 = Not_Exdusive_Or
+        LG7 = Logical_Difference
+        M1 = Average
+        M2 = Min
+        M3 = Max
+        C1 = Clear_LT
+        C2 = Clear_LE
+        C3 = Clear_QE
+        C4 = Clear_GE
+        C5 = Clear_GT
     End Enum
 
     Public Enum MultiCameraType As Short

@@ -67,7 +67,7 @@ Partial Public Class NiCamera : Inherits UserControl
 
         End Try
     End Sub
-    Public Function SetTrigger(ByVal Num As Integer, ByVal TemplateData) As Boolean
+    Public Function SetTrigger(ByVal Num As Integer, ByVal TemplateData As Object) As Boolean
         ' A trigger that arrives while one is pending is refused, not queued. The caller must
         ' check the return value.
         If Busy Then Return False

@@ -11,6 +11,7 @@ Public Class NtAxis
     Friend Output As IoType
 
     Friend df As Boolean() = New Boolean(99) {}
+    Friend Const PLC_INI_Path As String = "NtAxis.ini"
 
     Friend time As Integer
     Public MinPosDeviation As Double = 0.001
@@ -793,7 +794,7 @@ Public Class NtAxis
             ' An index outside 0 to 15 returns False instead of throwing. Every dot test also
             ' requires Home_OK, so all of them stay False until the axis is homed.
             Case 0 To DotCount() - 1
-                Return PositionQE(Me, DotPosition(Num), False) And Home_OK
+                Return NT60_Modbus.PositionQE(Me, DotPosition(Num), False) And Home_OK
             Case Else
                 Return False
         End Select
@@ -804,7 +805,7 @@ Public Class NtAxis
             Case 0 To DotCount() - 1
                 ' Equality is decided by PositionQE. Only the strictly greater case uses a raw
                 ' comparison.
-                Return (PositionQE(Me, DotPosition(Num) + Offset, False) Or Position > DotPosition(Num) + Offset) And Home_OK
+                Return (NT60_Modbus.PositionQE(Me, DotPosition(Num) + Offset, False) Or Position > DotPosition(Num) + Offset) And Home_OK
             Case Else
                 Return False
         End Select
@@ -815,7 +816,7 @@ Public Class NtAxis
             Case 0 To DotCount() - 1
                 ' Equality is decided by PositionQE. Only the strictly smaller case uses a raw
                 ' comparison.
-                Return (PositionQE(Me, DotPosition(Num) + Offset, False) Or Position < DotPosition(Num) + Offset) And Home_OK
+                Return (NT60_Modbus.PositionQE(Me, DotPosition(Num) + Offset, False) Or Position < DotPosition(Num) + Offset) And Home_OK
             Case Else
                 Return False
         End Select
@@ -844,7 +845,7 @@ Public Class NtAxis
     Public Function Dot_EQ(Num As Integer) As Boolean
         Select Case Num
             Case 0 To DotCount() - 1
-                Return PositionQE(Me, DotPosition(Num), False) And Home_OK
+                Return NT60_Modbus.PositionQE(Me, DotPosition(Num), False) And Home_OK
             Case Else
                 Return False
         End Select

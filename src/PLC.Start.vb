@@ -125,6 +125,7 @@ Partial Public Class PLC
             For i = 0 To T.Length - 1
                 T(i).Ex(Interval)
             Next
+            MotionScan()
         End SyncLock
     End Sub
 

@@ -346,8 +346,8 @@ Public Class PLCLamp
                 Select Case MyType
                     Case Bit_Type.X
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         ' RemarksUpdate catches its own exceptions, so the event below is
                         ' raised after OK whether or not the save succeeded.
@@ -361,8 +361,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.Y
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -372,8 +372,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.R
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -383,8 +383,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.HR
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -394,8 +394,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.S
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -405,8 +405,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.L
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -416,8 +416,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.DT
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -427,8 +427,8 @@ Public Class PLCLamp
                         ree.Dispose()
                     Case Bit_Type.LW
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = MyType.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -441,8 +441,8 @@ Public Class PLCLamp
                     Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE
                         '触点
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = Bit_Type.T.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -455,8 +455,8 @@ Public Class PLCLamp
                     Case Bit_Type.CT, Bit_Type.CS, Bit_Type.CE
                         '触点
                         Dim ree = New RemarksEditForm()
-                        ree.Remarks = IO_db.Remarks(Type, Addr)
-                        ree.Explain = IO_db.Explain(Type, Addr)
+                        ree.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        ree.Explain = PLC.IO_db.Explain(Type, Addr)
                         ree.Text = Bit_Type.CT.ToString & Module1.Format(Addr, 2) & ":  备注说明编辑"
                         If ree.ShowDialog = DialogResult.OK Then
                             RemarksUpdate(ree.Remarks, ree.Explain)
@@ -487,7 +487,7 @@ Public Class PLCLamp
                     ' surfaces as an AggregateException caught below. The Type column is
                     ' matched on the enum member name, so renaming a member breaks the link to
                     ' existing rows.
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.X.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.X.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     ' English writes only the _EN fields. Every other language writes the _CN
                     ' fields, and the other language's text in an existing row is kept.
                     Select Case SysLanguage
@@ -497,123 +497,123 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
                                 ' A row is inserted only when no row matches the key.
-                                IO_db.Add(keyAddr, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.Y
                     Dim keyAddr = Math.Round(Addr, 2)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.Y.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.Y.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.R
                     Dim keyAddr = Math.Round(Addr, 2)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.R.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.R.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.HR
                     Dim keyAddr = Math.Round(Addr, 2)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.HR.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.HR.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.S
                     Dim keyAddr = Math.Round(Addr, 2)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.S.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.S.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.L
                     Dim keyAddr = Math.Round(Addr, 2)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.L.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.L.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
@@ -621,44 +621,44 @@ Public Class PLCLamp
                     ' Word types are keyed by the whole-number part of the address. For
                     ' example, bits 100.03 and 100.15 both map to 100 and share one remark.
                     Dim keyAddr = Int(Addr)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.DT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.DT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Bit_Type.LW
                     Dim keyAddr = Int(Addr)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.LW.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.LW.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
@@ -666,23 +666,23 @@ Public Class PLCLamp
                 Case Bit_Type.T, Bit_Type.TS, Bit_Type.TE
                     '触点
                     Dim keyAddr = Int(Addr)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.T.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.T.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
@@ -690,23 +690,23 @@ Public Class PLCLamp
                 Case Bit_Type.CT, Bit_Type.CS, Bit_Type.CE
                     '触点
                     Dim keyAddr = Int(Addr)
-                    Dim q As List(Of Io_row) = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.CT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.CT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0))
                             Else
-                                IO_db.Add(keyAddr, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
             End Select

@@ -397,8 +397,8 @@ Partial Class PLCLamp1
                 Select Case Type
                     Case Bit_Type.X
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = " X" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         ' Any result other than OK, including closing the window, leaves the
                         ' database untouched and raises no event.
@@ -414,8 +414,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.Y
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = " Y" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -425,8 +425,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.R
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "R" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -436,8 +436,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.HR
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "HR" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -447,8 +447,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.S
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "S" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -458,8 +458,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.L
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "L" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -469,8 +469,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.DT
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "DT" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -480,8 +480,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.LW
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "LW" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -493,8 +493,8 @@ Partial Class PLCLamp1
                     ' The counter case below does the same with "C".
                     Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "T" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -504,8 +504,8 @@ Partial Class PLCLamp1
                         fr.Dispose()
                     Case Bit_Type.CT, Bit_Type.CS, Bit_Type.CE
                         Dim fr As New RemarksEditForm
-                        fr.Remarks = IO_db.Remarks(Type, Addr)
-                        fr.Explain = IO_db.Explain(Type, Addr)
+                        fr.Remarks = PLC.IO_db.Remarks(Type, Addr)
+                        fr.Explain = PLC.IO_db.Explain(Type, Addr)
                         fr.Text = "C" & Format(Addr, 2) & vbTab & vbTab & vbTab & "注释编辑"
                         If fr.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Else
@@ -535,7 +535,7 @@ Partial Class PLCLamp1
                     ' Only rows with SlaveNum 0 match. Result blocks the calling thread, here the
                     ' UI thread, until the query returns. When several rows match, only the first
                     ' is changed and the rest stay as they were.
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.X.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.X.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     ' The English setting writes the _EN columns. Every other language value falls
                     ' through to the _CN columns.
@@ -544,133 +544,133 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
                                 ' When no row exists, a new one is added. The English branch and
                                 ' the default branch call Add with different argument lists: the
                                 ' English one passes an empty string ahead of the texts.
-                                IO_db.Add(rowAddr, Bit_Type.X.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.X.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, Remarks, Explain)
                             End If
                     End Select
 
                 Case Bit_Type.Y
                     Dim rowAddr As Double = Math.Round(Addr, 2)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.Y.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.Y.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.Y.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.Y.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, Remarks, Explain)
                             End If
                     End Select
 
 
                 Case Bit_Type.R
                     Dim rowAddr As Double = Math.Round(Addr, 2)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.R.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.R.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.R.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.R.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, Remarks, Explain)
                             End If
                     End Select
                 Case Bit_Type.HR
                     Dim rowAddr As Double = Math.Round(Addr, 2)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.HR.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.HR.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.HR.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.HR.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, Remarks, Explain)
                             End If
                     End Select
                 Case Bit_Type.S
                     Dim rowAddr As Double = Math.Round(Addr, 2)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.S.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.S.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.S.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.S.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, Remarks, Explain)
                             End If
                     End Select
                 Case Bit_Type.L
                     Dim rowAddr As Double = Math.Round(Addr, 2)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.L.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.L.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.L.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.L.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, Remarks, Explain)
                             End If
                     End Select
                 Case Bit_Type.DT
@@ -678,94 +678,94 @@ Partial Class PLCLamp1
                     ' word shares a single comment row. For example, Addr 10.05 and Addr 10.12
                     ' both read and write the row at 10.
                     Dim rowAddr As Double = Int(Addr)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.DT.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.DT.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.DT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.DT.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, Remarks, Explain)
                             End If
                     End Select
                 Case Bit_Type.LW
                     Dim rowAddr As Double = Int(Addr)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.LW.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.LW.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.LW.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.LW.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, Remarks, Explain)
                             End If
                     End Select
                 ' All four timer kinds edit the one row stored under Bit_Type.T. A comment saved
                 ' from a TS lamp therefore also shows for T, TS1 and TE at the same number.
                 Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE
                     Dim rowAddr As Double = Int(Addr)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.T.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.T.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.T.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.T.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, Remarks, Explain)
                             End If
                     End Select
                 ' All three counter kinds edit the one row stored under Bit_Type.CT, so they share
                 ' one comment per number.
                 Case Bit_Type.CT, Bit_Type.CS, Bit_Type.CE
                     Dim rowAddr As Double = Int(Addr)
-                    Dim rows = IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.CT.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim rows = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(x) x.Addr = rowAddr AndAlso x.Type = Bit_Type.CT.ToString AndAlso x.SlaveNum = 0).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case Language.SysLanguage
                         Case Language.LanguageEnum.英文
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.CT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, "", Remarks, Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                IO_db.Add(rowAddr, Bit_Type.CT.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, Remarks, Explain)
                             End If
                     End Select
             End Select

@@ -730,7 +730,7 @@ Public Class PLCMultimodeButton
                     Dim va As UShort = Addr
                     ' The query is waited on synchronously through .Result. Up to 50 matches are
                     ' fetched, and only the first after sorting is edited.
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.X.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.X.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         ' English edits the _EN columns and every other language edits the _CN
                         ' columns, so each language keeps its own text.
@@ -738,170 +738,170 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
                                 ' With no row yet, a new one is added that holds only this
                                 ' language's text; the other language's fields are left empty.
-                                IO_db.Add(va, Module1.Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Module1.Data_Type.WY
                     Dim va As UShort = Addr
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.Y.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.Y.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
                 Case Module1.Data_Type.WR
                     Dim va As UShort = Addr
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.R.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.R.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
                 Case Module1.Data_Type.WHR
                     Dim va As UShort = Addr
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.HR.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.HR.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
                 Case Module1.Data_Type.WS
                     Dim va As UShort = Addr
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.S.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.S.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Module1.Data_Type.WL
                     Dim va As UShort = Addr
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.L.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.L.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
                 Case Module1.Data_Type.DT
                     Dim va As Integer = Int(Addr)
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.DT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.DT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
                 Case Module1.Data_Type.LW
                     Dim va As Integer = Int(Addr)
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.LW.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.LW.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
@@ -909,47 +909,47 @@ Public Class PLCMultimodeButton
                 ' them changes the others.
                 Case Module1.Data_Type.T_SV, Module1.Data_Type.T_SV1, Module1.Data_Type.T_EV
                     Dim va As Integer = Int(Addr)
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.T.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.T.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
 
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 
                 ' C_SV and C_EV share one note per address under type CT.
                 Case Module1.Data_Type.C_SV, Module1.Data_Type.C_EV
                     Dim va As Integer = Int(Addr)
-                    Dim TL = IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.CT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim TL = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = va AndAlso s.Type = Module1.Bit_Type.CT.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     Select Case SysLanguage
                         Case Language.LanguageEnum.英文
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, "", Remarks, Explain, "")
                             End If
                         Case Else
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                IO_db.Add(va, Module1.Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, Remarks, Explain, "", "")
                             End If
                     End Select
 

@@ -7,7 +7,7 @@ Partial Public Class PLCNumInput
     ''' Mouse-down handler. The left button edits the value through the keypad, the middle button
     ''' edits the address's remarks, and other buttons do nothing.
     ''' </summary>
-    Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Try
             Select Case e.Button
                 Case Windows.Forms.MouseButtons.Left
@@ -623,7 +623,7 @@ Partial Public Class PLCNumInput
                             ' Entries lie 8 bytes apart from a fixed base, one Double per address.
                             ' For example, Addr 5 reads at 323164 + 40 = 323204. This value is
                             ' read once, before the dialog opens.
-                            Dim IniData As Double = SaveBase.ReadDouble(323164 + Addr * 8)
+                            Dim IniData As Double = PLC.SaveBase.ReadDouble(323164 + Addr * 8)
                             NumKeyPad.SourceValue = FormatDbl(IniData, MyDecimalPlaces)
                             ' On OK the keypad value is logged and OnDataUpdate is raised with it
                             ' in display units.
@@ -632,19 +632,19 @@ Partial Public Class PLCNumInput
                                 ' and is formatted with MyDecimalPlaces. The new value uses
                                 ' DecimalPlaces.
                                 AddLog(LoginName & "修改" & LogName & ":" & NumKeyPad.CauseString & ":" & ShowText & "[最大值" & CStr(Addr) & "]" & ":" & Format(IniData, MyDecimalPlaces) & "→" & Format(NumKeyPad.NumOutput, DecimalPlaces), ProgramNum)
-                                SaveBase.Write(Addr, 13, Not (NumKeyPad.NumOutput = 0))
+                                PLC.SaveBase.Write(323164 + Addr * 8, CDbl(NumKeyPad.NumOutput))
                                 OnDataUpdate(NumKeyPad.NumOutput)
                             End If
                         Case Data_Type.Min
                             ' Same 8-byte spacing from a different base. For example, Addr 5 reads
                             ' at 847444 + 40 = 847484.
-                            Dim IniData As Double = SaveBase.ReadDouble(847444 + Addr * 8)
+                            Dim IniData As Double = PLC.SaveBase.ReadDouble(847444 + Addr * 8)
                             NumKeyPad.SourceValue = FormatDbl(IniData, MyDecimalPlaces)
                             If NumKeyPad.ShowDialog(FindForm()) = DialogResult.OK Then
                                 ' Same layout as the maximum entry, tagged with 最小值 and the
                                 ' address.
                                 AddLog(LoginName & "修改" & LogName & ":" & NumKeyPad.CauseString & ":" & ShowText & "[最小值" & CStr(Addr) & "]" & ":" & Format(IniData, MyDecimalPlaces) & "→" & Format(NumKeyPad.NumOutput, DecimalPlaces), ProgramNum)
-                                SaveBase.Write(Addr, 14, Not (NumKeyPad.NumOutput = 0))
+                                PLC.SaveBase.Write(847444 + Addr * 8, CDbl(NumKeyPad.NumOutput))
                                 OnDataUpdate(NumKeyPad.NumOutput)
                             End If
                     End Select

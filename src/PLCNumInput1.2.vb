@@ -7,7 +7,7 @@ Partial Public Class PLCNumInput1
     ''' from the current register is refused, and the box reverts. Every accepted entry that changes
     ''' the value is logged with PLC.LoginName.
     ''' </summary>
-    Private Sub PLCNumericUpDown_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub PLCNumericUpDown_ValueChanged(sender As Object, e As EventArgs) Handles Me.ValueChanged
         ' When MyChange is True, the whole method is skipped: no step check, no register write, no
         ' log. Code that sets Value with MyChange True only updates the display. With MyChange
         ' False, every Value assignment is treated as an operator entry, including the restore
@@ -1350,7 +1350,7 @@ Partial Public Class PLCNumInput1
                             PLC.AddLog(PLC.LoginName & "修改变量及名称为" & LogName & "的变量, " & ShowText & "（max" & Addr & "）" & " 原值为:" & Format(Value, Me.DecimalPlaces) & " 现值为:" & Format(Convert.ToDouble(Me.Value), Me.DecimalPlaces), PLC.ProgramNum)
                         End If
                         ' Runs after the log, whether or not the number changed.
-                        PLC.SaveBase.Write(Addr, CByte(13), Convert.ToDouble(Me.Value) <> 0)
+                        PLC.SaveBase.Write(323164 + Addr * 8, Convert.ToDouble(Me.Value))
                     Else
                         ' Example: stored 100, MyMaxDifferent 5. An entry of 104 passes, and 106
                         ' is refused and restored to 100. No scaling is applied.
@@ -1360,7 +1360,7 @@ Partial Public Class PLCNumInput1
                             End If
                             ' Runs only when the entry is within MyMaxDifferent of the stored Max
                             ' value.
-                            PLC.SaveBase.Write(Addr, CByte(13), Convert.ToDouble(Me.Value) <> 0)
+                            PLC.SaveBase.Write(323164 + Addr * 8, Convert.ToDouble(Me.Value))
                         Else
                             ' The restore uses the stored Double read at the top of this Case. A
                             ' stored number outside the control's Minimum..Maximum makes this
@@ -1378,7 +1378,7 @@ Partial Public Class PLCNumInput1
                             PLC.AddLog(PLC.LoginName & "修改变量及名称为" & LogName & "的变量, " & ShowText & "（min" & Addr & "）" & " 原值为:" & Format(Value, Me.DecimalPlaces) & " 现值为:" & Format(Convert.ToDouble(Me.Value), Me.DecimalPlaces), PLC.ProgramNum)
                         End If
                         ' Runs after the Min log check, whether or not the number changed.
-                        PLC.SaveBase.Write(Addr, CByte(14), Convert.ToDouble(Me.Value) <> 0)
+                        PLC.SaveBase.Write(847444 + Addr * 8, Convert.ToDouble(Me.Value))
                     Else
                         ' Step test for Min in raw units, against the entry read at the top of
                         ' this Case.
@@ -1387,7 +1387,7 @@ Partial Public Class PLCNumInput1
                                 PLC.AddLog(PLC.LoginName & "修改变量及名称为" & LogName & "的变量, " & ShowText & "（min" & Addr & "）" & " 原值为:" & Format(Value, Me.DecimalPlaces) & " 现值为:" & Format(Convert.ToDouble(Me.Value), Me.DecimalPlaces), PLC.ProgramNum)
                             End If
                             ' Runs only when the entry passes the Min step test.
-                            PLC.SaveBase.Write(Addr, CByte(14), Convert.ToDouble(Me.Value) <> 0)
+                            PLC.SaveBase.Write(847444 + Addr * 8, Convert.ToDouble(Me.Value))
                         Else
                             ' The restore takes the Min entry read at the top of this Case. As
                             ' with Max, it goes through Me.Value because the local Value hides the

@@ -7,7 +7,7 @@ Partial Public Class PLCNumInput1
     ''' Opens the remark editor only for a right click from a user at or above Programmer, so the
     ''' check relies on PermissionEnum values rising with rights.
     ''' </summary>
-    Private Sub PLCNumInput1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub PLCNumInput1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
         If PLC.User >= PLC.PermissionEnum.Programmer Then
             If e.Button = MouseButtons.Right Then
                 Dim myedit As New RemarksEditForm

@@ -20,6 +20,8 @@ Partial Public Class PLCNumInput1
     ''' <summary>
     ''' Declared but never raised from this class.
     ''' </summary>
+    Public Delegate Sub UpdateRemarksEventHandler(sender As Object)
+    Public Delegate Sub DataUpdateEventHandler(NewValue As Double)
     Public Event UpdateRemarks As UpdateRemarksEventHandler   '声明事件
     Private Sub OnUpdateRemarks(ByVal sender As Object)     '触发事件
         RaiseEvent UpdateRemarks(sender)

@@ -7,6 +7,8 @@ Imports Kintai.Repositories
 ''' </summary>
 Public Class PLCNumShow
     Inherits TextBox
+    Private Const g_wFormat As String = "000"
+    Private Const g_wMFormat As String = "0000"
     Private Myaddr As Integer = 0
     Private MyDecimalPlaces As UShort = 2
     Private MyType As Data_Type = Data_Type.DT
@@ -164,8 +166,8 @@ Public Class PLCNumShow
             Dim r As New RemarksEditForm
             ' Existing remark and explanation are loaded first so the dialog opens with them for
             ' editing.
-            r.Remarks = IO_db.Remarks(Type, Addr)
-            r.Explain = IO_db.Explain(Type, Addr)
+            r.Remarks = PLC.IO_db.Remarks(Type, Addr)
+            r.Explain = PLC.IO_db.Explain(Type, Addr)
             ' Types with no case here, such as Max, Min, axis or T_SV1, open no dialog, but r is
             ' still disposed below.
             Select Case Type

@@ -756,7 +756,7 @@ Public Class PLCProgressBar
     Private Sub PLCProgressBar_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         ' The comparison relies on UserEnum's order, so every level at or above 工程师 may edit.
         ' Other clicks and lower levels do nothing.
-        If User >= PLC.UserEnum.工程师 Then
+        If User >= UserEnum.工程师 Then
             If e.Button = MouseButtons.Middle Then
                 Dim fp As New RemarksEditForm
                 ' The dialog is filled with the stored text for this Type and Addr, so editing
@@ -769,7 +769,7 @@ Public Class PLCProgressBar
 
                         ' The title is the register kind, the address and a fixed suffix. For Addr
                         ' 12 it reads "WX12备注修改".
-                        fp.Text = "WX" & Format(Addr) & "备注修改"
+                        fp.Text = "WX" & Strings.Format(Addr) & "备注修改"
 
                         ' Only OK saves. Cancel or closing the dialog leaves the stored text as it
                         ' was and raises no event.
@@ -780,28 +780,28 @@ Public Class PLCProgressBar
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.WY
-                        fp.Text = "WY" & Format(Addr) & "备注修改"
+                        fp.Text = "WY" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.WR
-                        fp.Text = "WR" & Format(Addr) & "备注修改"
+                        fp.Text = "WR" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.WHR
-                        fp.Text = "WHR" & Format(Addr) & "备注修改"
+                        fp.Text = "WHR" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.WS
-                        fp.Text = "WS" & Format(Addr) & "备注修改"
+                        fp.Text = "WS" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
@@ -810,47 +810,47 @@ Public Class PLCProgressBar
                     Case Data_Type.T_SV
                         ' For timers and counters the SV/EV part goes after the address, as in
                         ' "T5SV备注修改". The row being edited is still the shared T or CT row.
-                        fp.Text = "T" & Format(Addr) & "SV备注修改"
+                        fp.Text = "T" & Strings.Format(Addr) & "SV备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.T_EV
-                        fp.Text = "T" & Format(Addr) & "EV备注修改"
+                        fp.Text = "T" & Strings.Format(Addr) & "EV备注修改"
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.C_SV
-                        fp.Text = "C" & Format(Addr) & "SV备注修改"
+                        fp.Text = "C" & Strings.Format(Addr) & "SV备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.C_EV
-                        fp.Text = "C" & Format(Addr) & "EV备注修改"
+                        fp.Text = "C" & Strings.Format(Addr) & "EV备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.DT
-                        fp.Text = "DT" & Format(Addr) & "备注修改"
+                        fp.Text = "DT" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.WL
-                        fp.Text = "WL" & Format(Addr) & "备注修改"
+                        fp.Text = "WL" & Strings.Format(Addr) & "备注修改"
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)
                             RaiseEvent UpdateRemarks(Me)
                         End If
                     Case Data_Type.LW
-                        fp.Text = "LW" & Format(Addr) & "备注修改"
+                        fp.Text = "LW" & Strings.Format(Addr) & "备注修改"
 
                         If fp.ShowDialog() = DialogResult.OK Then
                             RemarksUpdate(fp.Remarks, fp.Explain)

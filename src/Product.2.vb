@@ -152,7 +152,7 @@ Partial Public Class Product
         For I = 0 To 999
             ' An empty name is replaced with the blank marker, so every recipe shows a name.
             If GetName(I) = "" Then
-                Me.ProductDataSet.prescription.Rows(I)(1) = ST.TypeBlank
+                Me.ProductDataSet.prescription.Rows(I)(2) = ST.TypeBlank
                 b = True
             End If
         Next
@@ -188,7 +188,7 @@ Partial Public Class Product
                 fsm.Close()
                 fsm.Dispose()
                 If DJ_db Then
-                    FileCopy(PLC.AppDataPath & "53_DJ.db", FolderBrowserDialog1.SelectedPath & "53_DJ.db")
+                    FileCopy(PLC.AppDataPath & "53_DJ.db", FolderBrowserDialog1.SelectedPath & "\53_DJ.db")
                 End If
 
                 Select Case Language.SysLanguage

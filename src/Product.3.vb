@@ -3,37 +3,37 @@ Partial Public Class Product
     Function GetName() As String
         ' A null field comes back as empty text, so a screen field shows blank instead of failing
         ' on a DBNull to String conversion.
-        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("product_name") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Name") Is DBNull.Value Then
             Return ""
         End If
         ' The row is picked by the value now held in controller register DT(Addr), so the same
         ' call reads a different recipe once that register changes. Every parameterless getter
         ' below uses this same lookup.
-        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("product_name")
+        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Name")
     End Function
     Function GetLoadTime() As String
-        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Load_time") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("LoadTime") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Load_time")
+        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("LoadTime")
     End Function
     Function GetSaveTime() As String
-        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Save_time") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("SaveDate") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("Save_time")
+        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("SaveDate")
     End Function
     Function GetDT() As String
-        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("DT") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("DT_Data") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("DT")
+        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("DT_Data")
     End Function
     Function GetHR() As String
-        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("HR") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("HR_Data") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("HR")
+        Return ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("HR_Data")
     End Function
     Function GetDJ1() As String
         If ProductDataSet.prescription.Rows(PLC.DT(Addr).S)("DJ1") Is DBNull.Value Then
@@ -92,55 +92,55 @@ Partial Public Class Product
             ' IDs of 1000 and above return Config.OutRang without touching the table.
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("product_id") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("ProductID") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("product_id")
+        Return ProductDataSet.prescription.Rows(ID)("ProductID")
     End Function
     Function GetName(ID As UInt16) As String
         If ID >= 1000 Then
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("product_name") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("Name") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("product_name")
+        Return ProductDataSet.prescription.Rows(ID)("Name")
     End Function
     Function GetLoadTime(ID As UInt16) As String
         If ID >= 1000 Then
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("Load_time") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("LoadTime") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("Load_time")
+        Return ProductDataSet.prescription.Rows(ID)("LoadTime")
     End Function
     Function GetSaveTime(ID As UInt16) As String
         If ID >= 1000 Then
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("Save_time") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("SaveDate") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("Save_time")
+        Return ProductDataSet.prescription.Rows(ID)("SaveDate")
     End Function
     Function GetDT(ID As UInt16) As String
         If ID >= 1000 Then
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("DT") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("DT_Data") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("DT")
+        Return ProductDataSet.prescription.Rows(ID)("DT_Data")
     End Function
     Function GetHR(ID As UInt16) As String
         If ID >= 1000 Then
             Return Config.OutRang
         End If
-        If ProductDataSet.prescription.Rows(ID)("HR") Is DBNull.Value Then
+        If ProductDataSet.prescription.Rows(ID)("HR_Data") Is DBNull.Value Then
             Return ""
         End If
-        Return ProductDataSet.prescription.Rows(ID)("HR")
+        Return ProductDataSet.prescription.Rows(ID)("HR_Data")
     End Function
     Function GetDJ1(ID As UInt16) As String
         If ID >= 1000 Then

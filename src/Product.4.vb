@@ -77,8 +77,8 @@ Partial Public Class Product
                 ' including row Num itself. Rows with a DBNull ID are skipped.
                 If ID_EN Then
                     For i = 0 To ProductDataSet.prescription.Rows.Count - 1
-                        If ProductDataSet.prescription.Rows(i).Item("Product_ID") IsNot DBNull.Value Then
-                            If ProductDataSet.prescription.Rows(i).Item("Product_ID") = Product_ID Then
+                        If ProductDataSet.prescription.Rows(i).Item("ProductID") IsNot DBNull.Value Then
+                            If ProductDataSet.prescription.Rows(i).Item("ProductID") = Product_ID Then
                                 Exit Sub
                             End If
                         End If
@@ -86,8 +86,8 @@ Partial Public Class Product
                 End If
                 ' The name and ID are written before the rest of the import. If a later step
                 ' throws, they stay in the row.
-                ProductDataSet.prescription.Rows(Num).Item("Product_Name") = Product_Name
-                ProductDataSet.prescription.Rows(Num).Item("Product_ID") = Product_ID
+                ProductDataSet.prescription.Rows(Num).Item("Name") = Product_Name
+                ProductDataSet.prescription.Rows(Num).Item("ProductID") = Product_ID
             Else
                 Exit Sub
             End If
@@ -117,11 +117,10 @@ Partial Public Class Product
             End If
             Timer2.Start()
             Checked(PrescriptionBindingSource.Position)
-            ' Directory.Delete throws if TEMP\Num does not exist. In that case the copy, the logs
-            ' and OnSaveAsComplete are skipped by the Catch.
-            IO.Directory.Delete(Application.StartupPath + "\TEMP\" & Num, True)
+            ' An absent TEMP folder is skipped, so the logs and OnSaveAsComplete still follow.
+            DeleteDir(Application.StartupPath + "\TEMP\" & Num)
             ' The working files of the active slot become the files of the imported slot.
-            CopyDir(Application.StartupPath + "\TEMP\" & PLC.DT(Addr).S, Application.StartupPath + "\TEMP\" & Num)
+            If IO.Directory.Exists(Application.StartupPath + "\TEMP\" & PLC.DT(Addr).S) Then CopyDir(Application.StartupPath + "\TEMP\" & PLC.DT(Addr).S, Application.StartupPath + "\TEMP\" & Num)
             AddProductLog("处方" + (Num + 1).ToString + "参数导入完成", Num)
             AddLog(LoginName + "处方" + (Num + 1).ToString + "参数保存完成", Log_db.LogType.Program0)
             OnSaveAsComplete(PLC.DT(Addr).S, Num, GetProductID(PLC.DT(Addr).S), GetProductID(Num), GetName(Num), GetLoadTime(Num), GetSaveTime(Num))
@@ -130,10 +129,10 @@ Partial Public Class Product
         Finally
             ' This also runs after the early Exit Sub paths. Load is enabled only when the
             ' selected row has a non-null, non-empty name.
-            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Product_Name") Is DBNull.Value Then
+            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") Is DBNull.Value Then
                 加载.EEnabled = False
             Else
-                加载.EEnabled = (ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Product_Name") <> "")
+                加载.EEnabled = (ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") <> "")
             End If
             当前.EEnabled = True
             新建.EEnabled = True
@@ -162,8 +161,8 @@ Partial Public Class Product
             当前.EEnabled = False
             新建.EEnabled = False
             删除.EEnabled = False
-            ProductDataSet.prescription.Rows(Num).Item("Product_Name") = EmptyName
-            ProductDataSet.prescription.Rows(Num).Item("Product_ID") = ""
+            ProductDataSet.prescription.Rows(Num).Item("Name") = EmptyName
+            ProductDataSet.prescription.Rows(Num).Item("ProductID") = ""
             ProductDataSet.prescription.Rows(Num).Item("DT_Data") = ""
             ProductDataSet.prescription.Rows(Num).Item("HR_Data") = ""
             ProductDataSet.prescription.Rows(Num).Item("Saveer") = ""
@@ -186,7 +185,7 @@ Partial Public Class Product
             End If
             Timer2.Start()
             AddProductLog("处方" + (Num + 1).ToString + "参数已删除", Num)
-            AddLog(LoginName + "处方" + (Num + 1).ToString + " " & ProductDataSet.prescription.Rows(Num).Item("Product_Name") & "已删除", Log_db.LogType.Program0)
+            AddLog(LoginName + "处方" + (Num + 1).ToString + " " & ProductDataSet.prescription.Rows(Num).Item("Name") & "已删除", Log_db.LogType.Program0)
             Checked(PrescriptionBindingSource.Position)
             OnDelComplete(Num)
             加载.EEnabled = False

@@ -38,16 +38,16 @@ Partial Public Class Product
                             ' is Position + 1, so Position 0 appears as recipe 1.
                             If MsgBox("确定要加载第" & (PrescriptionBindingSource.Position + 1) & "个配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item(2) & "吗?" & vbCrLf & "加载后当前参数将被覆盖", 1, "提示") <> 1 Then Exit Sub
                             If ID_EN Then
-                                If IDChecked(CStr(ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("产品ID"))) = False Then
+                                If IDChecked(CStr(ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("ProductID"))) = False Then
                                     MsgBox("当前产品ID不合法!")
                                     Exit Sub
                                 Else
-                                    ' A duplicate is another row with the same non-null 产品ID. The
+                                    ' A duplicate is another row with the same non-null ProductID. The
                                     ' selected row itself is skipped, and the first match aborts
                                     ' before any control or recipe state changes.
                                     For i = 0 To ProductDataSet.prescription.Rows.Count - 1
-                                        If ProductDataSet.prescription.Rows(i).Item("产品ID") IsNot DBNull.Value Then
-                                            If (PrescriptionBindingSource.Position <> i) AndAlso (ProductDataSet.prescription.Rows(i).Item("产品ID") = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("产品ID")) Then
+                                        If ProductDataSet.prescription.Rows(i).Item("ProductID") IsNot DBNull.Value Then
+                                            If (PrescriptionBindingSource.Position <> i) AndAlso (ProductDataSet.prescription.Rows(i).Item("ProductID") = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("ProductID")) Then
                                                 MsgBox("产品ID不能重复,加载失败!", 0, "提示")
                                                 Exit Sub
                                             End If
@@ -72,7 +72,7 @@ Partial Public Class Product
                             ' Refresh paints the message at once, since the UI thread does not
                             ' return to its message loop before Finally closes it.
                             MessgForm.Refresh()
-                            AddLog(LoginName & "加载了第" & PrescriptionBindingSource.Position + 1 & "配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") & "。", Log_db.LogType.Program0)
+                            AddLog(LoginName & "加载了第" & PrescriptionBindingSource.Position + 1 & "配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") & "。", Log_db.LogType.Program0)
                             OnLoadComplete(PrescriptionBindingSource.Position, GetProductID(PrescriptionBindingSource.Position), GetName(PrescriptionBindingSource.Position), GetLoadTime(PrescriptionBindingSource.Position), GetSaveTime(PrescriptionBindingSource.Position))
                         Catch ex As Exception
                             ' Any exception from the checks or the load is shown in full, and
@@ -82,10 +82,10 @@ Partial Public Class Product
                             ' Finally also runs after every early Exit Sub inside the Try, so a
                             ' refused load still re-enables the controls. Load stays enabled only
                             ' when the selected row has a non-null, non-empty name.
-                            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") Is System.DBNull.Value Then
+                            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") Is System.DBNull.Value Then
                                 加载.EEnabled = False
                             Else
-                                加载.EEnabled = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") <> ""
+                                加载.EEnabled = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") <> ""
                             End If
                             当前.EEnabled = True
                             新建.EEnabled = True
@@ -117,13 +117,13 @@ Partial Public Class Product
                             End If
                             If MsgBox("确定要加载第" & (PrescriptionBindingSource.Position + 1) & "配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item(2) & "吗?" & vbCrLf & "加载后当前参数将被覆盖", 1, "提示") <> 1 Then Exit Sub
                             If ID_EN Then
-                                If IDChecked(CStr(ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("产品ID"))) = False Then
+                                If IDChecked(CStr(ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("ProductID"))) = False Then
                                     MsgBox("当前产品ID不合法!")
                                     Exit Sub
                                 Else
                                     For i = 0 To ProductDataSet.prescription.Rows.Count - 1
-                                        If ProductDataSet.prescription.Rows(i).Item("产品ID") IsNot DBNull.Value Then
-                                            If (PrescriptionBindingSource.Position <> i) AndAlso (ProductDataSet.prescription.Rows(i).Item("产品ID") = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("产品ID")) Then
+                                        If ProductDataSet.prescription.Rows(i).Item("ProductID") IsNot DBNull.Value Then
+                                            If (PrescriptionBindingSource.Position <> i) AndAlso (ProductDataSet.prescription.Rows(i).Item("ProductID") = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("ProductID")) Then
                                                 MsgBox("产品ID不能重复,加载失败!", 0, "全局提示")
                                                 Exit Sub
                                             End If
@@ -141,15 +141,15 @@ Partial Public Class Product
                             MessgForm = New MessgForm With {.str = "正在写入缓冲区..."}
                             MessgForm.Show()
                             MessgForm.Refresh()
-                            AddLog(LoginName & "加载了第" & PrescriptionBindingSource.Position + 1 & "配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") & "。", Log_db.LogType.Program0)
+                            AddLog(LoginName & "加载了第" & PrescriptionBindingSource.Position + 1 & "配方:" & ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") & "。", Log_db.LogType.Program0)
                             OnLoadComplete(PrescriptionBindingSource.Position, GetProductID(PrescriptionBindingSource.Position), GetName(PrescriptionBindingSource.Position), GetLoadTime(PrescriptionBindingSource.Position), GetSaveTime(PrescriptionBindingSource.Position))
                         Catch ex As Exception
                             MessageBox.Show(ex.ToString)
                         Finally
-                            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") Is System.DBNull.Value Then
+                            If ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") Is System.DBNull.Value Then
                                 加载.EEnabled = False
                             Else
-                                加载.EEnabled = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("配方名称") <> ""
+                                加载.EEnabled = ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position).Item("Name") <> ""
                             End If
                             当前.EEnabled = True
                             新建.EEnabled = True
@@ -196,7 +196,7 @@ Partial Public Class Product
                                 For i = 0 To ProductDataSet.prescription.Rows.Count - 1
                                     ' Duplicates are checked against the IDs stored in the table,
                                     ' skipping the row being edited and rows with a null ID.
-                                    If (ProductDataSet.prescription.Rows(i).Item("产品ID") IsNot DBNull.Value) AndAlso ((ProductDataSet.prescription.Rows(i).Item("产品ID") = Product_Input.Product_ID) And (PrescriptionBindingSource.Position <> i)) Then
+                                    If (ProductDataSet.prescription.Rows(i).Item("ProductID") IsNot DBNull.Value) AndAlso ((ProductDataSet.prescription.Rows(i).Item("ProductID") = Product_Input.Product_ID) And (PrescriptionBindingSource.Position <> i)) Then
                                         MsgBox("产品ID不能重复,修改失败!", 0, "提示")
                                         Exit Sub
                                     End If
@@ -252,7 +252,7 @@ Partial Public Class Product
                         If Product_Input.ShowDialog = DialogResult.OK AndAlso IDChecked(Product_Input.Product_ID) And (Product_Input.Product_Name.Length > 0) And (Product_Input.Product_Name <> ",") Then
                             If ID_EN Then
                                 For i = 0 To ProductDataSet.prescription.Rows.Count - 1
-                                    If (ProductDataSet.prescription.Rows(i).Item("产品ID") IsNot DBNull.Value) AndAlso ((ProductDataSet.prescription.Rows(i).Item("产品ID") = Product_Input.Product_ID) And (PrescriptionBindingSource.Position <> i)) Then
+                                    If (ProductDataSet.prescription.Rows(i).Item("ProductID") IsNot DBNull.Value) AndAlso ((ProductDataSet.prescription.Rows(i).Item("ProductID") = Product_Input.Product_ID) And (PrescriptionBindingSource.Position <> i)) Then
                                         MsgBox("产品ID不能重复,修改失败!", 0, "全局提示")
                                         Exit Sub
                                     End If
@@ -300,7 +300,7 @@ Partial Public Class Product
     ''' cleared. Otherwise, the first tab page is hidden only while pictures are disabled and a page
     ''' exists.
     ''' </summary>
-    Private Sub Product_Resize(sender As Object, e As EventArgs)
+    Private Sub Product_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         If ShowRight_EN = False Then
             TabControl1.Visible = False
             TableLayoutPanel1.SetColumnSpan(TableLayoutPanel2, 2)

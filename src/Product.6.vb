@@ -133,7 +133,7 @@ Partial Public Class Product
         ' binding source lists rows in table order.
         If PrescriptionBindingSource.Position >= 0 Then
             Checked(PrescriptionBindingSource.Position)
-            If (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SelectState") Is DBNull.Value) Or (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SelectState") = "False") Then
+            If (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") Is DBNull.Value) Or (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") = "False") Then
                 加载.EEnabled = False
                 删除.EEnabled = False
             Else
@@ -143,7 +143,7 @@ Partial Public Class Product
         End If
     End Sub
 
-    Private Sub Product1_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub Product1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         If PrescriptionBindingSource.Position >= 0 Then
             Checked(PrescriptionBindingSource.Position)
         End If
@@ -220,10 +220,10 @@ Partial Public Class Product
 
     Private Sub PrescriptionBindingSource1_CurrentChanged(sender As Object, e As EventArgs) Handles PrescriptionBindingSource1.CurrentChanged
         If PrescriptionBindingSource1.Position >= 0 And PrescriptionBindingSource1.Count > 0 Then
-            ' Maps the search result to the main list by its ProductNO offset from row 0. This
-            ' needs ProductNO to be contiguous and in ascending order. If row 0 has 1 and the
+            ' Maps the search result to the main list by its ID offset from row 0. This
+            ' needs ID to be contiguous and in ascending order. If row 0 has 1 and the
             ' match has 5, the position becomes 4.
-            PrescriptionBindingSource.Position = ProductDataSet1.prescription.Rows(PrescriptionBindingSource1.Position)("ProductNO") - Me.ProductDataSet.prescription.Rows(0)("ProductNO")
+            PrescriptionBindingSource.Position = ProductDataSet1.prescription.Rows(PrescriptionBindingSource1.Position)("ID") - Me.ProductDataSet.prescription.Rows(0)("ID")
         End If
     End Sub
 
@@ -235,7 +235,7 @@ Partial Public Class Product
         ' With exactly one match, clicking it does not change Current, so the click applies the
         ' selection again.
         If PrescriptionBindingSource1.Position >= 0 And PrescriptionBindingSource1.Count = 1 Then
-            PrescriptionBindingSource.Position = ProductDataSet1.prescription.Rows(PrescriptionBindingSource1.Position)("ProductNO") - Me.ProductDataSet.prescription.Rows(0)("ProductNO")
+            PrescriptionBindingSource.Position = ProductDataSet1.prescription.Rows(PrescriptionBindingSource1.Position)("ID") - Me.ProductDataSet.prescription.Rows(0)("ID")
         End If
     End Sub
 

@@ -61,11 +61,11 @@ Partial Class Product
     ''' handlers to them.
     ''' </summary>
     Private Event SaveAsStart As SaveAsStartEventHandler
-    Private Event SaveAsComplete As SaveAsCompleteEventHandler
+    Public Event SaveAsComplete As SaveAsCompleteEventHandler
     Private Event SaveStart As SaveStartEventHandler
     Private Event SaveComplete As SaveCompleteEventHandler
     Private Event LoadStart As LoadStartEventHandler
-    Private Event LoadComplete As LoadCompleteEventHandler
+    Public Event LoadComplete As LoadCompleteEventHandler
     Private Event DelStart As DelStartEventHandler
     Private Event DelComplete As DelCompleteEventHandler
     Private Event NameChange As NameChangeEventHandler

@@ -54,21 +54,21 @@ Partial Public Class Product
                             ' The row is cleared in place rather than removed, so row indices stay
                             ' fixed; the position doubles as the product number (position + 1 in
                             ' the log texts) and as the key for its log rows.
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("行") = "False"
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") = "False"
 
                             Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ProductID") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("1") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("2") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("3") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("4") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("5") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("6") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("7") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("8") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("9") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("10") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("DT_Data") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("HR_Data") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Saveer") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Loader") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData1") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData2") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData3") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData4") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData5") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("PW1") = ""
                             Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("LoadTime") = System.DBNull.Value
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SaveTime") = System.DBNull.Value
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SaveDate") = System.DBNull.Value
                             ' Log rows loaded by FillBy are Unchanged, so Delete() only marks them
                             ' Deleted and leaves them in Rows; the count stays fixed while the
                             ' loop runs. Update then sends the deletes to the database.
@@ -87,7 +87,7 @@ Partial Public Class Product
                             ' "行" was set to "False" above, so that text is what this message
                             ' appends, e.g. for position 4: "...删除第5个产品，False成功".
                             AddLog(LoginName + "删除第" + CStr(PrescriptionBindingSource.Position + 1) + "个产品，" &
-                                                    Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("行") & "成功", Log_db.LogType.Program0)
+                                                    Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") & "成功", Log_db.LogType.Program0)
 
                             Checked(PrescriptionBindingSource.Position)
                             OnDelComplete(PrescriptionBindingSource.Position)
@@ -149,21 +149,21 @@ Partial Public Class Product
 
                             ' Cleared in place so positions stay stable as product numbers and log
                             ' keys.
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("行") = "False"
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") = "False"
 
                             Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ProductID") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("1") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("2") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("3") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("4") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("5") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("6") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("7") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("8") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("9") = ""
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("10") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("DT_Data") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("HR_Data") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Saveer") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Loader") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData1") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData2") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData3") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData4") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ExtData5") = ""
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("PW1") = ""
                             Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("LoadTime") = System.DBNull.Value
-                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SaveTime") = System.DBNull.Value
+                            Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("SaveDate") = System.DBNull.Value
                             ' Fill leaves rows Unchanged, so Delete() marks them rather than
                             ' removing them, and the loop count holds.
                             Me.ProductLogTableAdapter.FillBy(Me.ProductLogDataSet.ProductLog, PrescriptionBindingSource.Position)
@@ -179,7 +179,7 @@ Partial Public Class Product
                             ' entry.
                             AddProductLog("删除产品：" + CStr(PrescriptionBindingSource.Position + 1) + "成功", (PrescriptionBindingSource.Position))
                             AddLog(LoginName + "删除第" + CStr(PrescriptionBindingSource.Position + 1) + "个产品，" &
-                                                    Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("行") & "成功", Log_db.LogType.Program0)
+                                                    Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") & "成功", Log_db.LogType.Program0)
 
                             Checked(PrescriptionBindingSource.Position)
                             OnDelComplete(PrescriptionBindingSource.Position)

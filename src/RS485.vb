@@ -445,7 +445,7 @@ Public Class RS485
 
             Command_Str(0) = Hex(Addr)
             If Command_Str(0).Length < 2 Then Command_Str(0) = "0" & Command_Str(0)
-            Command_Str(1) = "S"
+            Command_Str(1) = "03"
             ' The register address is split into high and low bytes, each as two hex digits:
             ' &H1001 gives "10" and "01".
             Command_Str(2) = Hex(Command \ &H100S)
@@ -515,7 +515,7 @@ Public Class RS485
 
             Command_Str(0) = Hex(Addr)
             If Command_Str(0).Length < 2 Then Command_Str(0) = "0" & Command_Str(0)
-            Command_Str(1) = "S"
+            Command_Str(1) = "03"
             Command_Str(2) = Hex(Command \ &H100S)
             If Command_Str(2).Length < 2 Then Command_Str(2) = "0" & Command_Str(2)
             Command_Str(3) = Hex(Command Mod &H100S)
@@ -576,7 +576,7 @@ Public Class RS485
 
             Command_Str(0) = Hex(Addr)
             If Command_Str(0).Length < 2 Then Command_Str(0) = "0" & Command_Str(0)
-            Command_Str(1) = "W"
+            Command_Str(1) = "06"
             hex_Str = Hex(Command)
             While hex_Str.Length < 4
                 hex_Str = "0" & hex_Str
@@ -642,7 +642,7 @@ Public Class RS485
 
             Command_Str(0) = Hex(Addr)
             If Command_Str(0).Length < 2 Then Command_Str(0) = "0" & Command_Str(0)
-            Command_Str(1) = "X"
+            Command_Str(1) = "05"
             hex_Str = Hex(Command)
             While hex_Str.Length < 4
                 hex_Str = "0" & hex_Str

@@ -1,7 +1,7 @@
 Partial Public Class ToshibaRobotForm
     Inherits PLCForm
 
-    Private Sub Form_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub Form_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         ' Closing clears PanleEN on every robot, so no robot keeps its panel enabled after the
         ' form is gone.
         MyLoad = False
@@ -9,7 +9,7 @@ Partial Public Class ToshibaRobotForm
             ToshibaRobot(I).PanleEN = False
         Next
     End Sub
-    Private Sub Form_Load(sender As Object, e As EventArgs)
+    Private Sub Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Me.DesignMode = True Then Exit Sub
         For I = 0 To 63
             X1(I) = New RadioButton

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class UserForm
-    Inherits KT_Viewer.PLCForm
+    Inherits PLCForm
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -36,7 +36,7 @@ Partial Class UserForm
         Me.LonginBindingSource = New System.Windows.Forms.BindingSource(Me.components)
         Me.LonginTableAdapter = New PLCAP.JT_dbDataSetTableAdapters.longinTableAdapter()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.password = New KT_Viewer.MyTextBox_()
+        Me.password = New MyTextBox_()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.新增 = New System.Windows.Forms.Button()
         Me.删除 = New System.Windows.Forms.Button()
@@ -100,7 +100,7 @@ Partial Class UserForm
         '
         'DataGridViewTextBoxColumn2
         '
-        Me.DataGridViewTextBoxColumn2.DataPropertyName = "name"
+        Me.DataGridViewTextBoxColumn2.DataPropertyName = "loginName"
         resources.ApplyResources(Me.DataGridViewTextBoxColumn2, "DataGridViewTextBoxColumn2")
         Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
         Me.DataGridViewTextBoxColumn2.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
@@ -108,9 +108,9 @@ Partial Class UserForm
         'DataGridViewTextBoxColumn4
         '
         Me.DataGridViewTextBoxColumn4.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
-        Me.DataGridViewTextBoxColumn4.DataPropertyName = "LongName"
+        Me.DataGridViewTextBoxColumn4.DataPropertyName = "loginLeve"
         Me.DataGridViewTextBoxColumn4.DataSource = Me.LonginBindingSource
-        Me.DataGridViewTextBoxColumn4.DisplayMember = "name"
+        Me.DataGridViewTextBoxColumn4.DisplayMember = "Type"
         resources.ApplyResources(Me.DataGridViewTextBoxColumn4, "DataGridViewTextBoxColumn4")
         Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
         Me.DataGridViewTextBoxColumn4.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
@@ -139,7 +139,7 @@ Partial Class UserForm
         'password
         '
         resources.ApplyResources(Me.password, "password")
-        Me.password.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.UserBindingSource, "password", True))
+        Me.password.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.UserBindingSource, "loginPassword", True))
         Me.password.EEnabled = True
         Me.password.Manual = False
         Me.password.Name = "password"
@@ -193,7 +193,7 @@ Partial Class UserForm
     Friend WithEvents UserDataGridView As System.Windows.Forms.DataGridView
     Friend WithEvents LonginTableAdapter As PLCAP.JT_dbDataSetTableAdapters.longinTableAdapter
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents password As KT_Viewer.MyTextBox_
+    Friend WithEvents password As MyTextBox_
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents 新增 As System.Windows.Forms.Button
     Friend WithEvents 删除 As System.Windows.Forms.Button

@@ -40,7 +40,7 @@ Public Class UserForm
                 If MsgBox("Whether delete the current user? ", vbOKCancel, "Tip") = vbOK Then
                     ' The log line reads the row before RemoveAt on the next line drops it.
                     AddLog(LoginName & "ÓÃ»§Éè¶¨_É¾³ý£º" & JT_dbDataSet.User.Rows(Me.UserBindingSource.Position).Item(1), Log_db.LogType.Program0)
-                    JT_dbDataSet.User.Rows.RemoveAt(Me.UserBindingSource.Position)
+                    JT_dbDataSet.User.Rows(Me.UserBindingSource.Position).Delete()
                 End If
             Case Else
                 If Me.UserBindingSource.Position < 0 Then
@@ -50,7 +50,7 @@ Public Class UserForm
                 End If
                 If MsgBox("Êé¹æÄ£¿éÊÇ·ñÒªÉ¾³ýµ±Ç°ÓÃ»§£¿", vbOKCancel, "ÌáÊ¾") = vbOK Then
                     AddLog(LoginName & "ÓÃ»§Éè¶¨_É¾³ý£º" & JT_dbDataSet.User.Rows(Me.UserBindingSource.Position).Item(1), Log_db.LogType.Program0)
-                    JT_dbDataSet.User.Rows.RemoveAt(Me.UserBindingSource.Position)
+                    JT_dbDataSet.User.Rows(Me.UserBindingSource.Position).Delete()
                 End If
         End Select
         删除.Enabled = True

@@ -1,5 +1,7 @@
 ''' <summary>A vacuum of a unit: its valve, reported through Update like a Cylinder.</summary>
+<Serializable>
 Public Class Vacuum
+    <NonSerialized>
     Public Event Update(ByVal sender As Object)
 
     Protected MyValve As Boolean

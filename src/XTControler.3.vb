@@ -487,12 +487,12 @@ Partial Public Class XTControler
     ''' Stops the IDMC thread together with the listed axes, for a coordinated move of two or three
     ''' axes.
     ''' </summary>
-    Public Shared Sub XT_Conti_Stop_List(ByVal IDMC As Short, ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis)
+    Public Overloads Shared Sub XT_Conti_Stop_List(ByVal IDMC As Short, ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis)
         Dim Slist1 As Integer() = {IDMC}
         Dim Slist2 As Integer() = {Axis1.ID, Axis2.ID}
         XT_Controler.General_Stop(Slist1.Length, Slist1, Slist2.Length, Slist2, 0, Nothing, Nothing)
     End Sub
-    Public Shared Sub XT_Conti_Stop_List(ByVal IDMC As Short, ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis)
+    Public Overloads Shared Sub XT_Conti_Stop_List(ByVal IDMC As Short, ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis)
         Dim Slist1 As Integer() = {IDMC}
         Dim Slist2 As Integer() = {Axis1.ID, Axis2.ID, Axis3.ID}
         XT_Controler.General_Stop(Slist1.Length, Slist1, Slist2.Length, Slist2, 0, Nothing, Nothing)

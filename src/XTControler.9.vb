@@ -47,6 +47,7 @@ Partial Public Class XTControler
         AIAO
         HandWheel
         TorqueMotor
+        EncoderX32Y32
     End Enum
     Enum HandWheel_CH_Num
         无 = -1

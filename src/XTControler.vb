@@ -8,8 +8,8 @@ Partial Public Class XTControler
     Public Shared Card As XT_Card
 
     Public Shared Simulation As Boolean
-    Private Shared ReadOnly pgnIoInID As List(Of Integer)
-    Private Shared ReadOnly pgnIoIOutID As List(Of Integer)
+    Private Shared ReadOnly pgnIoInID As New List(Of Integer)
+    Private Shared ReadOnly pgnIoIOutID As New List(Of Integer)
     Private Shared inValue As Integer()
     Private Shared outValue As Integer()
     Private Shared pgnAxisID As Integer()

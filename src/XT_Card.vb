@@ -9,7 +9,7 @@ Public Class XT_Card
     ''' <summary>
     ''' Holds mixed node types. The typed accessors below check the type on every access.
     ''' </summary>
-    Private ReadOnly Node As New List(Of Object)
+    Friend ReadOnly Node As New List(Of Object)
     Public ServerVersion As ULong
     Public SlaverVersion As ULong
     Public MaxLogicControler As Integer

@@ -155,7 +155,7 @@ Public Class XT_X_Unit
 
         End Get
     End Property
-    Friend Function GetInput() As Boolean
+    Public Function GetInput() As Boolean
         ' A negative ID skips the hardware read and returns whatever PLC.X last held for this
         ' address.
         If ID >= 0 Then
@@ -194,6 +194,83 @@ Public Class XT_X_Unit
     ''' <summary>
     ''' Leaves NodeNum, Num and Addr at 0.
     ''' </summary>
+    Public Sub New()
+    End Sub
+End Class
+Public Class XT_Y_Unit
+    Private MyNodeNum As Integer
+    Private MyNum As Integer
+    Private MyAddr As Double
+    Private MyType As XTControler.Unit_Type = XTControler.Unit_Type.NO
+    ''' <summary>The level last sent to the card, -1 before the first.</summary>
+    Private MySent As Integer = -1
+    ''' <summary>The card drives this output (e.g. a trigger); PLC.Y follows it.</summary>
+    Public Y_EX As Boolean
+    ''' <summary>The output keeps its state when the program closes.</summary>
+    Public Y_KeepEN As Boolean
+    Public ReadOnly Property NodeNum() As Integer
+        Get
+            Return MyNodeNum
+        End Get
+    End Property
+    Public ReadOnly Property Num() As Integer
+        Get
+            Return MyNum
+        End Get
+    End Property
+    Public Property Type() As XTControler.Unit_Type
+        Get
+            Return MyType
+        End Get
+        Set(ByVal Value As XTControler.Unit_Type)
+            MyType = Value
+        End Set
+    End Property
+    Public ReadOnly Property Addr() As Double
+        Get
+            Return MyAddr
+        End Get
+    End Property
+    Public ReadOnly Property ID() As Integer
+        Get
+            Return CHData.Addr_To_No(MyAddr)
+        End Get
+    End Property
+    ''' <summary>
+    ''' The output's bit in PLC.Y; the scan (Output_Write) or SetOut carries it to the card.
+    ''' </summary>
+    Public Property Out() As Boolean
+        Get
+            Return PLC.Y(Addr)
+        End Get
+        Set(ByVal Value As Boolean)
+            PLC.Y(Addr) = Value
+        End Set
+    End Property
+    ''' <summary>Sends PLC.Y to the card when it changed (Y_EX: reads the card into PLC.Y).</summary>
+    Public Sub SetOut()
+        If Y_EX Then
+            Dim v(0) As Integer
+            XT_MotionControlerExtend_Client_Lib.XT_Controler.IoOut_BatchGet_Value(1, {ID}, v)
+            PLC.Y(Addr) = If(Type = XTControler.Unit_Type.NC, v(0) = 0, v(0) <> 0)
+        ElseIf Level() <> MySent Then
+            SetOut1()
+        End If
+    End Sub
+    ''' <summary>Sends PLC.Y to the card (NC outputs inverted).</summary>
+    Public Sub SetOut1()
+        If ID < 0 OrElse Type > XTControler.Unit_Type.NO Then Exit Sub
+        MySent = Level()
+        XT_MotionControlerExtend_Client_Lib.XT_Controler.IoOut_BatchSet_CurValue(1, {ID}, {MySent})
+    End Sub
+    Private Function Level() As Integer
+        Return If(PLC.Y(Addr) Xor Type = XTControler.Unit_Type.NC, 1, 0)
+    End Function
+    Public Sub New(ByVal NodeNum As Integer, ByVal Num As Integer, ByVal Addr As Double)
+        MyNodeNum = NodeNum
+        MyNum = Num
+        MyAddr = Addr
+    End Sub
     Public Sub New()
     End Sub
 End Class

@@ -129,7 +129,7 @@ Public Class WordClass
                 Case Data_Type.Axis_Position
                     Return XTControler.Card.Axis(addr).Position
                 Case Data_Type.EncoderPos
-                    Return XTControler.Card.Encoder(addr)(1, 1 / 1)
+                    Return XTControler.Card.Encoder(addr).EncoderPos(1, 1 / 1)
                 Case Else
                     Return 0
             End Select
@@ -241,7 +241,7 @@ Public Class WordClass
 
                 ' The encoder slot arguments must stay identical to the getter's, or the write and
                 ' the read will address different values.
-                Case Data_Type.EncoderPos : XTControler.Card.Encoder(addr)(1, 1 / 1) = value
+                Case Data_Type.EncoderPos : XTControler.Card.Encoder(addr).EncoderPos(1, 1 / 1) = value
             End Select
         End Set
     End Property

@@ -77,6 +77,7 @@ End Class
 Public NotInheritable Class UnitObject
 
 #Region "Change Event"
+    <NonSerialized>
     Public Event Change(sender As Object, Type As UnitObject.EventType, Num As Integer, No As Integer, ExData As String())
 ''' <summary>
 ''' 值更改处理。
@@ -91,6 +92,7 @@ End Sub
 
 #Region "Update Event"
 
+    <NonSerialized>
     Public Event Update(sender As Object, Num As Integer, No As Integer)
 
     ''' <summary>

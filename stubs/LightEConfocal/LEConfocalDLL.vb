@@ -168,7 +168,7 @@ Namespace LightEConfocal
         ' Fills the first count entries of values from SimulatedValues (repeated as needed).
         Public Shared Function LE_StartGetValues(values As Double(), count As Integer, hDevice As Integer, channel As Integer) As Integer
             SyncLock Sync
-                Dim rst = CheckChannel(hDevice, channel)
+                Dim rst = CheckChannel(hDevice, channel, True)
                 If rst <> 1 Then Return rst
                 If values Is Nothing OrElse count < 1 OrElse count > values.Length Then Return ERR_PARAM
                 Dim source = If(SimulatedValues Is Nothing OrElse SimulatedValues.Length = 0, {0.0}, SimulatedValues)
@@ -180,9 +180,10 @@ Namespace LightEConfocal
             End SyncLock
         End Function
 
+        ' The count is kept per controller; the channel is only range-checked.
         Public Shared Function LE_GetCapturedPoints(ByRef count As Integer, hDevice As Integer, channel As Integer) As Integer
             SyncLock Sync
-                Dim rst = CheckChannel(hDevice, channel)
+                Dim rst = CheckChannel(hDevice, channel, False)
                 If rst = 1 Then count = Captured
                 Return rst
             End SyncLock
@@ -190,7 +191,7 @@ Namespace LightEConfocal
 
         Public Shared Function LE_StopGetPoints(hDevice As Integer, channel As Integer) As Integer
             SyncLock Sync
-                Return CheckChannel(hDevice, channel)
+                Return CheckChannel(hDevice, channel, False)
             End SyncLock
         End Function
 
@@ -201,10 +202,10 @@ Namespace LightEConfocal
             Return 1
         End Function
 
-        Private Shared Function CheckChannel(hDevice As Integer, channel As Integer) As Integer
+        Private Shared Function CheckChannel(hDevice As Integer, channel As Integer, mustBeEnabled As Boolean) As Integer
             Dim rst = Check(hDevice)
             If rst <> 1 Then Return rst
-            If channel < 1 OrElse channel > ChannelCount OrElse Not Enabled(channel) Then Return ERR_CHANNEL
+            If channel < 1 OrElse channel > ChannelCount OrElse (mustBeEnabled AndAlso Not Enabled(channel)) Then Return ERR_CHANNEL
             Return 1
         End Function
 

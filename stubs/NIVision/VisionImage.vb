@@ -120,6 +120,12 @@ Namespace NationalInstruments.Vision
         Friend Gray As Single() = New Single() {}
         Friend Argb As Integer()
         Friend Template As PatternTemplate
+        ' Counts changes, so a viewer knows when to repaint.
+        Friend Version As Integer
+
+        Friend Sub Touch()
+            Threading.Interlocked.Increment(Version)
+        End Sub
 
         Public ReadOnly Property Overlays As New OverlayCollection
         Public Property BorderWidth As Integer
@@ -169,6 +175,7 @@ Namespace NationalInstruments.Vision
                     End If
                 End If
                 _type = value
+                Touch()
             End Set
         End Property
 
@@ -187,9 +194,10 @@ Namespace NationalInstruments.Vision
             _height = Math.Max(0, height)
             Gray = New Single(_width * _height - 1) {}
             If Argb IsNot Nothing Then Argb = New Integer(_width * _height - 1) {}
+            Touch()
         End Sub
 
-        ''' <summary>Copies pixels, type and template from another image (overlays stay).</summary>
+        ''' <summary>Copies pixels, type, template and overlay from another image.</summary>
         Friend Sub CopyFrom(source As VisionImage)
             If source Is Me Then Return
             _type = source._type
@@ -198,6 +206,8 @@ Namespace NationalInstruments.Vision
             Gray = DirectCast(source.Gray.Clone(), Single())
             Argb = If(source.Argb Is Nothing, Nothing, DirectCast(source.Argb.Clone(), Integer()))
             Template = If(source.Template Is Nothing, Nothing, source.Template.Clone())
+            Overlays.Default.CopyFrom(source.Overlays.Default)
+            Touch()
         End Sub
 
         ''' <summary>Sets the size and grey pixels, turning a colour image grey.</summary>
@@ -207,6 +217,7 @@ Namespace NationalInstruments.Vision
             Gray = pixels
             If IsColor(_type) Then _type = ImageType.U8
             Argb = Nothing
+            Touch()
         End Sub
 
         Friend Function GrayAt(x As Integer, y As Integer) As Single
@@ -385,6 +396,7 @@ Namespace NationalInstruments.Vision
                 _type = ImageType.Rgb32
                 Argb = px
             End If
+            Touch()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -392,6 +404,7 @@ Namespace NationalInstruments.Vision
             Argb = If(Argb Is Nothing, Nothing, New Integer() {})
             _width = 0
             _height = 0
+            Touch()
         End Sub
     End Class
 

@@ -118,6 +118,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 A Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property A_Home() As String
+            Get
+                Return ResourceManager.GetString("A_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property Actuator() As System.Drawing.Icon
@@ -168,12 +177,30 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 All Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property All_Home() As String
+            Get
+                Return ResourceManager.GetString("All_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property AT_V500() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("AT_V500", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 A回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property A回原() As String
+            Get
+                Return ResourceManager.GetString("A回原", resourceCulture)
             End Get
         End Property
         
@@ -308,6 +335,69 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 C1 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C1_Home() As String
+            Get
+                Return ResourceManager.GetString("C1_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C1回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C1回原() As String
+            Get
+                Return ResourceManager.GetString("C1回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C2 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C2_Home() As String
+            Get
+                Return ResourceManager.GetString("C2_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C2回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C2回原() As String
+            Get
+                Return ResourceManager.GetString("C2回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C3 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C3_Home() As String
+            Get
+                Return ResourceManager.GetString("C3_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C3回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C3回原() As String
+            Get
+                Return ResourceManager.GetString("C3回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 C Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C_Home() As String
+            Get
+                Return ResourceManager.GetString("C_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Bitmap 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property cad() As System.Drawing.Bitmap
@@ -364,6 +454,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("CenterAcross", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property ChanPFrq() As String
+            Get
+                Return ResourceManager.GetString("ChanPFrq", resourceCulture)
             End Get
         End Property
         
@@ -618,6 +717,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 C回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property C回原() As String
+            Get
+                Return ResourceManager.GetString("C回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Bitmap 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property DataContainer_MoveLastHS() As System.Drawing.Bitmap
@@ -654,6 +762,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("DL_RS1", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property DrJPisJLjQF() As String
+            Get
+                Return ResourceManager.GetString("DrJPisJLjQF", resourceCulture)
             End Get
         End Property
         
@@ -964,6 +1081,24 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("Inverter", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property ISJzjJyfReJP() As String
+            Get
+                Return ResourceManager.GetString("ISJzjJyfReJP", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property ISPxiSDEP() As String
+            Get
+                Return ResourceManager.GetString("ISPxiSDEP", resourceCulture)
             End Get
         End Property
         
@@ -1298,6 +1433,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 提示 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property MsgTitle() As String
+            Get
+                Return ResourceManager.GetString("MsgTitle", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property Mute() As System.Drawing.Icon
@@ -1324,6 +1468,114 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("N_410", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoAvlSJzhx() As String
+            Get
+                Return ResourceManager.GetString("NoAvlSJzhx", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoAvlSJzhx_Curve() As String
+            Get
+                Return ResourceManager.GetString("NoAvlSJzhx_Curve", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoAvlSJzhx_HelixCenter() As String
+            Get
+                Return ResourceManager.GetString("NoAvlSJzhx_HelixCenter", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoAvlSJzhx_HelixPass() As String
+            Get
+                Return ResourceManager.GetString("NoAvlSJzhx_HelixPass", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoHomeZJz() As String
+            Get
+                Return ResourceManager.GetString("NoHomeZJz", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoHomeZJz_Curve() As String
+            Get
+                Return ResourceManager.GetString("NoHomeZJz_Curve", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoHomeZJz_HelixCenter() As String
+            Get
+                Return ResourceManager.GetString("NoHomeZJz_HelixCenter", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoHomeZJz_HelixPass() As String
+            Get
+                Return ResourceManager.GetString("NoHomeZJz_HelixPass", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 PLC未运行或轴未就绪 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoRdy() As String
+            Get
+                Return ResourceManager.GetString("NoRdy", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 PLC未运行或轴未就绪(曲线) 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoRdy_Curve() As String
+            Get
+                Return ResourceManager.GetString("NoRdy_Curve", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 PLC未运行或轴未就绪(螺旋-圆心) 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoRdy_HelixCenter() As String
+            Get
+                Return ResourceManager.GetString("NoRdy_HelixCenter", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 PLC未运行或轴未就绪(螺旋-经过点) 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property NoRdy_HelixPass() As String
+            Get
+                Return ResourceManager.GetString("NoRdy_HelixPass", resourceCulture)
             End Get
         End Property
         
@@ -1458,6 +1710,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property PMc() As String
+            Get
+                Return ResourceManager.GetString("PMc", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Bitmap 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property Pointer() As System.Drawing.Bitmap
@@ -1484,6 +1745,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("ProgSwitchState", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 R Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property R_Home() As String
+            Get
+                Return ResourceManager.GetString("R_Home", resourceCulture)
             End Get
         End Property
         
@@ -1558,12 +1828,30 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 Run Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Run_Home() As String
+            Get
+                Return ResourceManager.GetString("Run_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property RunSwitchState() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("RunSwitchState", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 R回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property R回原() As String
+            Get
+                Return ResourceManager.GetString("R回原", resourceCulture)
             End Get
         End Property
         
@@ -1658,6 +1946,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property SolbeTorAP() As String
+            Get
+                Return ResourceManager.GetString("SolbeTorAP", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property sonota_n() As System.Drawing.Icon
@@ -1694,6 +1991,105 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("switch", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z偏置 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str108() As String
+            Get
+                Return ResourceManager.GetString("Str108", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 0=Incremental, 1=Absolute 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str13() As String
+            Get
+                Return ResourceManager.GetString("Str13", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 0=增量补偿，1=绝对补偿 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str14() As String
+            Get
+                Return ResourceManager.GetString("Str14", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Mode 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str291() As String
+            Get
+                Return ResourceManager.GetString("Str291", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 X偏置 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str37() As String
+            Get
+                Return ResourceManager.GetString("Str37", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 -偏置基准 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str372() As String
+            Get
+                Return ResourceManager.GetString("Str372", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Y偏置 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str38() As String
+            Get
+                Return ResourceManager.GetString("Str38", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 mm 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str39() As String
+            Get
+                Return ResourceManager.GetString("Str39", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 补偿模式 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Str61() As String
+            Get
+                Return ResourceManager.GetString("Str61", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  (PLC地址) 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property STR_PLCAddr() As String
+            Get
+                Return ResourceManager.GetString("STR_PLCAddr", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 注释编辑 -  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property STR_Remark() As String
+            Get
+                Return ResourceManager.GetString("STR_Remark", resourceCulture)
             End Get
         End Property
         
@@ -1758,12 +2154,39 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property UseS() As String
+            Get
+                Return ResourceManager.GetString("UseS", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property UV_400() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("UV_400", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 UVW Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property UVW_Home() As String
+            Get
+                Return ResourceManager.GetString("UVW_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 UVW回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property UVW回原() As String
+            Get
+                Return ResourceManager.GetString("UVW回原", resourceCulture)
             End Get
         End Property
         
@@ -1828,12 +2251,156 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 X1 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property X1_Home() As String
+            Get
+                Return ResourceManager.GetString("X1_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 X1回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property X1回原() As String
+            Get
+                Return ResourceManager.GetString("X1回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 X Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property X_Home() As String
+            Get
+                Return ResourceManager.GetString("X_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Icon 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property XV_1000() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("XV_1000", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似  的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property XXXmlExtZ() As String
+            Get
+                Return ResourceManager.GetString("XXXmlExtZ", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 X回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property X回原() As String
+            Get
+                Return ResourceManager.GetString("X回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Y1 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Y1_Home() As String
+            Get
+                Return ResourceManager.GetString("Y1_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Y1回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Y1回原() As String
+            Get
+                Return ResourceManager.GetString("Y1回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Y Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Y_Home() As String
+            Get
+                Return ResourceManager.GetString("Y_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Y回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Y回原() As String
+            Get
+                Return ResourceManager.GetString("Y回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z1 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z1_Home() As String
+            Get
+                Return ResourceManager.GetString("Z1_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z1回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z1回原() As String
+            Get
+                Return ResourceManager.GetString("Z1回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z2 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z2_Home() As String
+            Get
+                Return ResourceManager.GetString("Z2_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z2回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z2回原() As String
+            Get
+                Return ResourceManager.GetString("Z2回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z3 Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z3_Home() As String
+            Get
+                Return ResourceManager.GetString("Z3_Home", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z3回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z3回原() As String
+            Get
+                Return ResourceManager.GetString("Z3回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 Z Home 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z_Home() As String
+            Get
+                Return ResourceManager.GetString("Z_Home", resourceCulture)
             End Get
         End Property
         
@@ -1878,6 +2445,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 Z回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property Z回原() As String
+            Get
+                Return ResourceManager.GetString("Z回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Bitmap 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property 原图() As System.Drawing.Bitmap
@@ -1888,11 +2464,39 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  查找类似 所有轴回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property 所有轴回原() As String
+            Get
+                Return ResourceManager.GetString("所有轴回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找类似 运行轴回原 的本地化字符串。
+        '''</summary>
+        Friend ReadOnly Property 运行轴回原() As String
+            Get
+                Return ResourceManager.GetString("运行轴回原", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  查找 System.Drawing.Bitmap 类型的本地化资源。
         '''</summary>
         Friend ReadOnly Property calritix() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("calritix", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  查找 System.Drawing.Bitmap 类型的本地化资源。
+        '''</summary>
+        Friend ReadOnly Property 景泰() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("景泰", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property

@@ -1,0 +1,9 @@
+''' <summary>
+''' Lookup of the hidden strings left by the obfuscator (NiCamera.6.vb). Their texts are not in
+''' this tree, so every lookup gives an empty string.
+''' </summary>
+Friend NotInheritable Class LNG
+    Friend Shared Function KX0HrYNeb(Id As Integer) As String
+        Return String.Empty
+    End Function
+End Class

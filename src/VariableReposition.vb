@@ -1,0 +1,9 @@
+''' <summary>
+''' Lookup of the hidden strings left by the obfuscator (NiCamera.3.vb): it took an encoded text.
+''' Nothing is decoded, so every lookup gives an empty string.
+''' </summary>
+Friend NotInheritable Class VariableReposition
+    Friend Shared Function I0i0II0ii(Encoded As String) As String
+        Return String.Empty
+    End Function
+End Class

@@ -1,3 +1,0 @@
-' temp
-Namespace HVisionTemp
-End Namespace

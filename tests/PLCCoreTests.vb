@@ -1,0 +1,91 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Starts the program once as its start does; the licence is refused there, so the tests then run the scan behind the check.</summary>
+Public Module Program
+    Private Started As Boolean
+    Public StartRanScan As Boolean
+    Public Sub Start()
+        If Started Then Return
+        Started = True
+        MainForm.Start()
+        StartRanScan = PLC.PLCRun
+        Dog.DogCheck.EN_DoWork.Stop()
+        PLC.Run()
+    End Sub
+End Module
+
+Public Class PLCCoreTests
+    Public Sub New()
+        Program.Start()
+    End Sub
+
+    <Fact>
+    Public Sub DTWordReadsBackThroughSaveBaseAndSurvivesARestart()
+        PLC.DT(10).U = 1234
+        Assert.Equal(1234US, PLC.SaveBase.ReadUInt16(SaveBase.DT_No + 20))
+        PLC.SaveBase.Save()
+        PLC.DT(10).U = 999
+        PLC.SaveBase.CloseAll()
+        PLC.SaveBase = New SaveBase()
+        Assert.Equal(1234US, PLC.DT(10).U)
+    End Sub
+
+    <Fact>
+    Public Sub InstructionLibrary()
+        ' A timer's output comes once its set value has run down in scans.
+        PLC.T(1).Tim(True, 5, TIM_Type._10ms, Dir._Sub)
+        For i = 1 To 5
+            Assert.False(PLC.T(1).Out)
+            PLC.T(1).Ex(10)
+        Next
+        PLC.T(1).Ex(10)
+        Assert.True(PLC.T(1).Out)
+        PLC.T(1).Tim(False, 5)
+        Assert.False(PLC.T(1).Out)
+        ' A counter counts rising edges to its set value.
+        PLC.C(2).EV = 0
+        For i = 1 To 3
+            PLC.CT(False, False, 2, 3, Dir._Add)
+            PLC.CT(True, False, 2, 3, Dir._Add)
+        Next
+        Assert.True(PLC.C(2).Out)
+        ' A rising edge is seen once.
+        Dim temp As Boolean
+        Assert.True(PLC.DF(True, temp))
+        Assert.False(PLC.DF(True, temp))
+        ' KEEP holds until reset.
+        Dim out As Boolean
+        PLC.KEEP(True, False, out)
+        PLC.KEEP(False, False, out)
+        Assert.True(out)
+        PLC.KEEP(True, True, out)
+        Assert.False(out)
+        ' ZRST clears a range of bits; SR shifts a bit in.
+        PLC.R(1.02) = True
+        PLC.R(1.03) = True
+        PLC.ZRST(True, 1.0, 1.15)
+        Assert.False(PLC.R(1.02) Or PLC.R(1.03))
+        PLC.SR(True, True, 2.0, 2.03)
+        Assert.True(PLC.R(2.0))
+    End Sub
+
+    <Fact>
+    Public Sub DataShowTextScalesByDecimalPlaces()
+        PLC.DT(20).U = 12345
+        Assert.Equal("123.45", PLC.DataShowText(Data_Type.DT, ShowModeEnum.十进制, DT_Type.U, 2, 20))
+    End Sub
+
+    <Fact>
+    Public Sub ScanAdvancesARunningTimer()
+        Assert.True(PLC.Runing)
+        PLC.T(3).Tim(True, 10, TIM_Type._10ms, Dir._Sub)
+        Threading.Thread.Sleep(400)
+        Assert.True(PLC.T(3).Out)
+    End Sub
+
+    <Fact>
+    Public Sub LicenceRefusedKeepsThePLCStopped()
+        Assert.False(Program.StartRanScan)
+        Assert.False(Dog.DogCheck.Init())
+    End Sub
+End Class
