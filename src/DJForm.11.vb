@@ -5,7 +5,7 @@ Imports NationalInstruments.Vision
 Imports NationalInstruments.Vision.Common
 Imports TeachingCalc
 Imports NationalInstruments.Vision.Acquisition.Imaqdx
-Imports Dispensing
+Imports PLCAP.Dispensing
 Imports System.Runtime.InteropServices.ComTypes
 Imports BaseStructure
 Imports Kintai
@@ -53,7 +53,7 @@ Partial Public Class DJForm
 			For Index = 0 To DJ_dbDataSet.DotTable.Rows.Count - 1 Step 1
 				' Each Num string becomes a typed point object. A DBNull Num makes CStr throw, and
 				' any exception raised here is reported by the Catch just like a rule failure.
-				Temp(Index) = DJ_SetStr(CStr(DJ_dbDataSet.DotTable.Rows(Index).Item("Num")))
+				Temp(Index) = DJ_SetStr(CStr(DJ_dbDataSet.DotTable.Rows(Index).Item("参数")))
 			Next
 			Select Case SysLanguage
 				Case LanguageEnum.英文
@@ -70,7 +70,7 @@ Partial Public Class DJForm
 							Case TypeOf (Temp(i)) Is DJ_Init
 								If i > 0 Then Throw New ArgumentException("第" + CStr(i) + "行是多余的起始点")
 								'==============检查ARRAYEnd=====================================================
-								For C = 1 To Temp.Count - 1
+								For C As Integer = 1 To Temp.Count - 1
 									If 1 = CInt(If(TypeOf (Temp(C)) Is DJ_ArrayEnd, 1, 0)) Then '接受CType结果值
 										Dim ARRAYEnd As DJ_ArrayEnd = CType(Temp(C), DJ_ArrayEnd)
 										For j = 0 To B.Count - 1
@@ -86,7 +86,7 @@ Partial Public Class DJForm
 									End If
 								Next
 								'=========================================================================================================
-								For C = 1 To Temp.Count - 1
+								For C As Integer = 1 To Temp.Count - 1
 									If 1 = CInt(If(TypeOf (Temp(C)) Is DJ_Array, 1, 0)) Then '接受CType结果值
 										Dim array As DJ_Array = CType(Temp(C), DJ_Array)
 										'============================开始检查ARRAY组是否有错误，如果有，跳出，若无到下一步=================
@@ -132,7 +132,7 @@ Partial Public Class DJForm
 								'==================================================================================================================================================
 								If A.Count <> B.Count Then Throw New ArgumentException("ARRAY组报错！") '错误
 								If A.Count > 1 Then '如果只有一个声明，就没必要判断有没有相交了
-									For C = 0 To A.Count - 1
+									For C As Integer = 0 To A.Count - 1
 										If C > 0 Then
 											For D = 0 To C - 1
 												' Every ordered pair is visited, once with D before
@@ -345,7 +345,7 @@ Partial Public Class DJForm
 							Case TypeOf (Temp(i)) Is DJ_Init
 								If i > 0 Then Throw New ArgumentException("第" + CStr(i) + "行是多余的起始点")
 								'==============检查ARRAYEnd=====================================================
-								For C = 1 To Temp.Count - 1
+								For C As Integer = 1 To Temp.Count - 1
 									If 1 = CInt(If(TypeOf (Temp(C)) Is DJ_ArrayEnd, 1, 0)) Then '接受CType结果值
 										Dim ARRAYEnd As DJ_ArrayEnd = CType(Temp(C), DJ_ArrayEnd)
 										For j = 0 To B.Count - 1
@@ -358,7 +358,7 @@ Partial Public Class DJForm
 									End If
 								Next
 								'=========================================================================================================
-								For C = 1 To Temp.Count - 1
+								For C As Integer = 1 To Temp.Count - 1
 									If 1 = CInt(If(TypeOf (Temp(C)) Is DJ_Array, 1, 0)) Then '接受CType结果值
 										Dim array As DJ_Array = CType(Temp(C), DJ_Array)
 										'============================开始检查ARRAY组是否有错误，如果有，跳出，若无到下一步=================
@@ -393,7 +393,7 @@ Partial Public Class DJForm
 								'==================================================================================================================================================
 								If A.Count <> B.Count Then Throw New ArgumentException("ARRAY组报错！") '错误
 								If A.Count > 1 Then '如果只有一个声明，就没必要判断有没有相交了
-									For C = 0 To A.Count - 1
+									For C As Integer = 0 To A.Count - 1
 										If C > 0 Then
 											For D = 0 To C - 1
 												' These are the same crossing and enclosure tests as

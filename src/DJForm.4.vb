@@ -11,7 +11,7 @@ Imports NationalInstruments.Vision.WindowsForms
 Imports CSharp_DotNet.DataGrid
 Imports CSharp_DotNet
 Imports Garretor.Repository.Model
-Imports Dispensing
+Imports PLCAP.Dispensing
 
 Partial Public Class DJForm
     Inherits Form

@@ -47,12 +47,12 @@ Partial Public Class DJForm
                 ' hands out. This only works while the list stays under 10000 rows. Example:
                 ' Position 2 with 5 rows gives 10002..10004, then 2..5 once the row is inserted.
                 For i = DotTableBindingSource.Position To DotTableBindingSource.Count - 1
-                    DJ_dbDataSet.DotTable.Rows(i)("序号") = 10000 + i
+                    DJ_dbDataSet.DotTable.Rows(i)("ID") = 10000 + i
                 Next
                 Save1()
                 DJ_dbDataSet.DotTable.Rows.InsertAt(M, DotTableBindingSource.Position)
                 For i = DotTableBindingSource.Position To DotTableBindingSource.Count - 1
-                    DJ_dbDataSet.DotTable.Rows(i)("序号") = i
+                    DJ_dbDataSet.DotTable.Rows(i)("ID") = i
                 Next
                 Save1()
             End If
@@ -71,12 +71,12 @@ Partial Public Class DJForm
             ' saved, then the clipboard row is inserted and the tail is set to its index and saved
             ' again.
             For i = DotTableBindingSource.Position To DotTableBindingSource.Count - 1
-                DJ_dbDataSet.DotTable.Rows(i)("序号") = 10000 + i
+                DJ_dbDataSet.DotTable.Rows(i)("ID") = 10000 + i
             Next
             Save1()
             DJ_dbDataSet.DotTable.Rows.InsertAt(M, DotTableBindingSource.Position)
             For i = DotTableBindingSource.Position To DotTableBindingSource.Count - 1
-                DJ_dbDataSet.DotTable.Rows(i)("序号") = i
+                DJ_dbDataSet.DotTable.Rows(i)("ID") = i
             Next
             Save1()
         End If
@@ -325,7 +325,7 @@ Partial Public Class DJForm
 
 #Region "点胶全屏显示器"
     Private LoadComp As Boolean
-    Private Sub DJForm_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub DJForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' Stopping Timer1 before the viewer and buffer are disposed means no later tick runs
         ' against disposed images.
         Timer1.Stop()
@@ -337,7 +337,7 @@ Partial Public Class DJForm
         ImageViewer1.Dispose()
         ImageBuffer.Dispose()
     End Sub
-    Private Sub DJForm_Load(sender As Object, e As EventArgs)
+    Private Sub DJForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Not DesignMode Then
             If PLC.PLCRun = False Then
 

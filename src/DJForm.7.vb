@@ -1,3 +1,4 @@
+Imports PLCAP.Dispensing
 Imports System.ComponentModel
 Imports System.Data.OleDb
 Imports NationalInstruments

@@ -1,3 +1,4 @@
+Imports PLCAP.Dispensing
 Imports Vision
 
 Partial Public Class DJForm

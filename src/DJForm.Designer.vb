@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DJForm
     Inherits System.Windows.Forms.Form
 
@@ -154,7 +155,7 @@ Partial Class DJForm
         '
         'Column1
         '
-        Me.Column1.DataPropertyName = "id"
+        Me.Column1.DataPropertyName = "ID"
         resources.ApplyResources(Me.Column1, "Column1")
         Me.Column1.Name = "Column1"
         Me.Column1.ReadOnly = True
@@ -162,7 +163,7 @@ Partial Class DJForm
         '参数DataGridViewTextBoxColumn
         '
         Me.参数DataGridViewTextBoxColumn.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
-        Me.参数DataGridViewTextBoxColumn.DataPropertyName = "name"
+        Me.参数DataGridViewTextBoxColumn.DataPropertyName = "参数"
         resources.ApplyResources(Me.参数DataGridViewTextBoxColumn, "参数DataGridViewTextBoxColumn")
         Me.参数DataGridViewTextBoxColumn.Name = "参数DataGridViewTextBoxColumn"
         Me.参数DataGridViewTextBoxColumn.ReadOnly = True

@@ -126,17 +126,20 @@ Public Class DJ_Edit_Form
         If Obj Is Nothing Then
             ShowStep(NewStep(Math.Max(0, ComboBox1.SelectedIndex)), True)
         Else
-            ShowStep(Obj, False)
+            ShowStep(CType(Obj, ValueType), False)
         End If
     End Sub
 
-    Private Shared Function NewStep(Index As Integer) As Object
+    Private Shared Function NewStep(Index As Integer) As ValueType
         If Index < 0 OrElse Index >= Steps.Length Then Index = 0
-        Return Activator.CreateInstance(Steps(Index))
+        Return CType(Activator.CreateInstance(Steps(Index)), ValueType)
     End Function
 
-    ''' <summary>Hides every row, then lets the step fill the rows it uses (Data_Update, or its field names).</summary>
-    Private Sub ShowStep(S As Object, Init As Boolean)
+    ''' <summary>
+    ''' Hides every row, then lets the step fill the rows it uses (Data_Update, or its field names
+    ''' with the defaults of its ToObj). S is a boxed step, changed in place.
+    ''' </summary>
+    Private Sub ShowStep(S As ValueType, Init As Boolean)
         Loading = True
         Try
             Text = BaseText
@@ -151,6 +154,7 @@ Public Class DJ_Edit_Form
                 M.Invoke(S, {Me, Init})
             Else
                 Text &= " " & S.GetType.Name
+                If Init Then S.GetType.GetMethod("ToObj", {GetType(String)}).Invoke(S, {S.GetType.GetField("Par").GetValue(Nothing)})
                 Dim F = StepFields(Index)
                 For k = 0 To F.Length - 1
                     Dim FI As FieldInfo = S.GetType.GetField(F(k))
@@ -177,18 +181,19 @@ Public Class DJ_Edit_Form
 
     ''' <summary>Writes the shown values back into the fields of Obj.</summary>
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
-        Dim Index As Integer = Array.IndexOf(Steps, Obj.GetType)
-        Dim F = StepFields(Index)
+        Dim S As ValueType = CType(Obj, ValueType)
+        Dim F = StepFields(Array.IndexOf(Steps, S.GetType))
         For k = 0 To F.Length - 1
             If F(k) Is Nothing OrElse Not Nums(k).Visible Then Continue For
-            Dim FI As FieldInfo = Obj.GetType.GetField(F(k))
+            Dim FI As FieldInfo = S.GetType.GetField(F(k))
             Dim V As Decimal = Nums(k).Value
             If FI.FieldType.IsEnum Then
-                FI.SetValue(Obj, [Enum].ToObject(FI.FieldType, CLng(V)))
+                FI.SetValue(S, [Enum].ToObject(FI.FieldType, CLng(V)))
             Else
-                FI.SetValue(Obj, Convert.ChangeType(V, FI.FieldType))
+                FI.SetValue(S, Convert.ChangeType(V, FI.FieldType))
             End If
         Next
+        Obj = S
         DialogResult = DialogResult.OK
     End Sub
 

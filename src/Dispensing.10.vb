@@ -271,14 +271,14 @@ Partial Public Class Dispensing
         Dim Time As UShort
         Dim Up_Delay As UShort
         ''' <summary>
-        ''' This parses text such as "DotObj,X=1.5,Time=100" into the fields. It returns False and
+        ''' This parses text such as "DotObj<Tab>X=1.5<Tab>Time=100" into the fields. It returns False and
         ''' leaves every field untouched when PLCRun is False or when the first item is not exactly
         ''' "DotObj".
         ''' </summary>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLCRun = False Then Return False
             ' The comma separates items, so no value may contain a comma.
-            Dim Strs As String() = [Split](Str, ",")
+            Dim Strs As String() = [Split](Str, vbTab)
             If Strs.Length > 0 Then
                 Select Case Strs(0)
                     Case "DotObj"
@@ -356,7 +356,7 @@ Partial Public Class Dispensing
         ''' the prefixes ToObj matches, or a written dot will read back with defaults.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Return "DotObj," & "X=" & Format(X, 4) & ",Y=" & Format(Y, 4) & ",Z=" & Format(Z, 4) & ",Speed=" & Format(Speed, 2) & ",ActuateNum=" & ActuateNum & ",Value=" & Format(Value, 2) & ",WaitPos=" & Format(WaitPos, 4) & ",Slow=" & Format(Slow, 3) & ",Slow_L=" & Format(Slow_L, 4) & ",ON_Delay=" & ON_Delay & ",Time=" & Time & ",Up_Delay=" & Up_Delay
+            Return Replace("DotObj," & "X=" & Format(X, 4) & ",Y=" & Format(Y, 4) & ",Z=" & Format(Z, 4) & ",Speed=" & Format(Speed, 2) & ",ActuateNum=" & ActuateNum & ",Value=" & Format(Value, 2) & ",WaitPos=" & Format(WaitPos, 4) & ",Slow=" & Format(Slow, 3) & ",Slow_L=" & Format(Slow_L, 4) & ",ON_Delay=" & ON_Delay & ",Time=" & Time & ",Up_Delay=" & Up_Delay, ",", vbTab)
         End Function
     End Structure
 End Class

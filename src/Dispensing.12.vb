@@ -1,13 +1,13 @@
 Partial Public Class Dispensing
     Partial Public Structure DJ_Delay
         ''' <summary>
-        ''' This parses a line such as "DJ_Delay,Delay:500" back into the step. It returns False for
+        ''' This parses a line such as "DJ_Delay<Tab>Delay:500" back into the step. It returns False for
         ''' any other tag, or while PLC.PLCRun is False, and leaves the fields unchanged in those
         ''' cases.
         ''' </summary>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLC.PLCRun = False Then Return False
-            Dim S() = Split(Str, ",")
+            Dim S() = Split(Str, vbTab)
             If S.Length > 0 Then
                 Select Case S(0)
                     Case "DJ_Delay"
@@ -34,11 +34,11 @@ Partial Public Class Dispensing
 
         ''' <summary>
         ''' This writes the form that ToObj reads; for example, Delay 500 gives
-        ''' "DJ_Delay,Delay:500".
+        ''' "DJ_Delay<Tab>Delay:500".
         ''' </summary>
         Public Overrides Function ToString() As String
             Dim str As String
-            str = "DJ_Delay" & ",Delay:" & CStr(Delay)
+            str = "DJ_Delay" & vbTab & "Delay:" & CStr(Delay)
             Return str
         End Function
 
@@ -107,7 +107,7 @@ Partial Public Class Dispensing
         ''' <returns></returns>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLC.PLCRun = False Then Return False
-            Dim S() = Split(Str, ",")
+            Dim S() = Split(Str, vbTab)
             If S.Length > 0 Then
                 Select Case S(0)
                     Case "DJ_Actuate"
@@ -141,7 +141,7 @@ Partial Public Class Dispensing
 
         Public Overrides Function ToString() As String
             Dim str As String
-            str = "DJ_Actuate" & ",Num:" & CStr(Num) & ",Value:" & Format(Value, 2) & ",Mode:" & Mode & ",Distance:" & Format(Distance, 4)
+            str = Replace("DJ_Actuate" & ",Num:" & CStr(Num) & ",Value:" & Format(Value, 2) & ",Mode:" & Mode & ",Distance:" & Format(Distance, 4), ",", vbTab)
             Return str
         End Function
 
@@ -349,7 +349,7 @@ Partial Public Class Dispensing
         ''' </summary>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLC.PLCRun = False Then Return False
-            Dim S() = Split(Str, ",")
+            Dim S() = Split(Str, vbTab)
             If S.Length > 0 Then
                 Select Case S(0)
                     Case "DJ_OutPut"
@@ -381,7 +381,7 @@ Partial Public Class Dispensing
 
         Public Overrides Function ToString() As String
             Dim str As String
-            str = "DJ_OutPut" & ",Num:" & CStr(Num) & ",State:" & CStr(State) & ",Mode:" & Mode & ",Distance:" & Format(Distance, 4)
+            str = Replace("DJ_OutPut" & ",Num:" & CStr(Num) & ",State:" & CStr(State) & ",Mode:" & Mode & ",Distance:" & Format(Distance, 4), ",", vbTab)
             Return str
         End Function
 
@@ -480,12 +480,12 @@ Partial Public Class Dispensing
         Public InNum As UInt16
         Public ON_Off As UInt16
         ''' <summary>
-        ''' This parses "DJ_Input,InNum:n,ON_Off:s". When a key is absent, InNum defaults to 0 and
+        ''' This parses "DJ_Input<Tab>InNum:n<Tab>ON_Off:s". When a key is absent, InNum defaults to 0 and
         ''' ON_Off to 1. A negative value throws, because both fields are UInt16.
         ''' </summary>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLC.PLCRun = False Then Return False
-            Dim S() = Split(Str, ",")
+            Dim S() = Split(Str, vbTab)
             If S.Length > 0 Then
                 Select Case S(0)
                     Case "DJ_Input"
@@ -509,7 +509,7 @@ Partial Public Class Dispensing
 
         Public Overrides Function ToString() As String
             Dim str As String
-            str = "DJ_Input" & ",InNum:" & CStr(InNum) & ",ON_Off:" & CStr(ON_Off)
+            str = "DJ_Input" & vbTab & "InNum:" & CStr(InNum) & vbTab & "ON_Off:" & CStr(ON_Off)
             Return str
         End Function
     End Structure

@@ -121,7 +121,7 @@ Partial Public Class Dispensing
 
             ' Parsing is refused while PLC.PLCRun is False.
             If Not PLC.PLCRun Then Return False
-            Dim s() As String = Split(Str, Chr(12530))
+            Dim s() As String = Split(Str, vbTab)
             If s.Length > 0 Then
                 Select Case s(0)
                     Case "等待轴到位"
@@ -135,9 +135,9 @@ Partial Public Class Dispensing
                                     ' The text after the prefix is converted implicitly to UShort,
                                     ' so non-numeric, negative or too-large text throws instead of
                                     ' returning False.
-                                    Me.Num = s(i).Remove(0, 6)
+                                    Me.Num = s(i).Remove(0, 5)
                                 Case s(i).StartsWith("到位状态：")
-                                    Me.State = s(i).Remove(0, 4)
+                                    Me.State = s(i).Remove(0, 5)
                             End Select
                         Next
                         ' Returns True once the command name matches, even when no fields follow.
@@ -154,7 +154,7 @@ Partial Public Class Dispensing
         ''' </summary>
         ''' <returns></returns>
         Public Overrides Function ToString() As String
-            Return "到位状态：" & Me.State & "，完整轴号：" & Me.Num
+            Return "等待轴到位" & vbTab & "到位状态：" & Me.State & vbTab & "完整轴号：" & Me.Num
         End Function
         ''' <summary>
         ''' 執行排程指令
@@ -258,7 +258,7 @@ Partial Public Class Dispensing
         Public Function ToObj(Str As String) As Boolean
 
             If Not PLC.PLCRun Then Return False
-            Dim s() As String = Split(Str, Chr(12530))
+            Dim s() As String = Split(Str, vbTab)
             If s.Length > 0 Then
                 Select Case s(0)
                     Case "圆弧"
@@ -278,23 +278,23 @@ Partial Public Class Dispensing
                                     ' The text after the prefix is converted implicitly, so
                                     ' non-numeric text throws. For EndDelay, negative or too-large
                                     ' values overflow UShort.
-                                    Me.Pass_X = s(i).Remove(0, 7)
+                                    Me.Pass_X = s(i).Remove(0, 5)
                                 Case s(i).StartsWith("间隙点Y：")
-                                    Me.Pass_Y = s(i).Remove(0, 7)
+                                    Me.Pass_Y = s(i).Remove(0, 5)
                                 Case s(i).StartsWith("间隙点Z：")
-                                    Me.Pass_Z = s(i).Remove(0, 7)
+                                    Me.Pass_Z = s(i).Remove(0, 5)
                                 Case s(i).StartsWith("终点X：")
-                                    Me.End_X = s(i).Remove(0, 6)
+                                    Me.End_X = s(i).Remove(0, 4)
                                 Case s(i).StartsWith("终点Y：")
-                                    Me.End_Y = s(i).Remove(0, 6)
+                                    Me.End_Y = s(i).Remove(0, 4)
                                 Case s(i).StartsWith("终点Z：")
-                                    Me.End_Z = s(i).Remove(0, 6)
+                                    Me.End_Z = s(i).Remove(0, 4)
                                 Case s(i).StartsWith("速度：")
-                                    Me.Speed = s(i).Remove(0, 6)
+                                    Me.Speed = s(i).Remove(0, 3)
                                 Case s(i).StartsWith("终点速度：")
-                                    Me.EndVel = s(i).Remove(0, 7)
+                                    Me.EndVel = s(i).Remove(0, 5)
                                 Case s(i).StartsWith("时间间隔：")
-                                    Me.EndDelay = s(i).Remove(0, 9)
+                                    Me.EndDelay = s(i).Remove(0, 5)
                             End Select
                         Next
                         Return True
@@ -310,11 +310,11 @@ Partial Public Class Dispensing
         ''' </summary>
         ''' <returns></returns>
         Public Overrides Function ToString() As String
-            Return "间隙点X：" & Format(Me.Pass_X, 4) & "，间隙点Y：" & Format(Me.Pass_Y, 4) & "，间隙点Z：" & Format(Me.Pass_Z, 4) &
+            Return Replace("圆弧，间隙点X：" & Format(Me.Pass_X, 4) & "，间隙点Y：" & Format(Me.Pass_Y, 4) & "，间隙点Z：" & Format(Me.Pass_Z, 4) &
                 "，终点X：" & Format(Me.End_X, 4) & "，终点Y：" & Format(Me.End_Y, 4) & "，终点Z：" & Format(Me.End_Z, 4) &
                 "，速度：" & Format(Me.Speed, 3) &
                 "，终点速度：" & Format(Me.EndVel, 3) &
-                "，时间间隔：" & Me.EndDelay
+                "，时间间隔：" & Me.EndDelay, "，", vbTab)
         End Function
         ''' <summary>
         ''' 執行排程指令

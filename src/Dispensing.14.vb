@@ -238,7 +238,7 @@ Partial Public Class Dispensing
             ' Returns False without touching any field while the PLC is not running.
             If PLC.PLCRun = False Then Return False
             Dim A() As String
-            A = Split(Str, "|")
+            A = Split(Str, vbTab)
             Dim i As Integer
 
 
@@ -301,9 +301,9 @@ Partial Public Class Dispensing
         ''' 转化为字符
         ''' </summary>
         Public Overrides Function ToString() As String
-            ' Fields are joined with "|" after their prefixes. ToObj matches by prefix, so the
+            ' Fields are joined with tabs after their prefixes. ToObj matches by prefix, so the
             ' field order here does not affect reading back.
-            Return DJ_Tag.DJ_Arc_Cen & "|" & DJE_Cen_X & Format(Cen_X, 4) & "|" & DJE_Cen_Y & Format(Cen_Y, 4) & "|" & DJE_Dir & Dir & "|" & DJE_End_X & Format(End_X, 4) & "|" & DJE_End_Y & Format(End_Y, 4) & "|" & DJE_End_Z & Format(End_Z, 4) & "|" & DJE_Speed & Format(Speed, 3) & "|" & DJE_EndVel & Format(EndVel, 3) & "|" & DJE_EndDelay & EndDelay & "|" & DJE_Circle & Circle
+            Return Replace(DJ_Tag.DJ_Arc_Cen & "|" & DJE_Cen_X & Format(Cen_X, 4) & "|" & DJE_Cen_Y & Format(Cen_Y, 4) & "|" & DJE_Dir & Dir & "|" & DJE_End_X & Format(End_X, 4) & "|" & DJE_End_Y & Format(End_Y, 4) & "|" & DJE_End_Z & Format(End_Z, 4) & "|" & DJE_Speed & Format(Speed, 3) & "|" & DJE_EndVel & Format(EndVel, 3) & "|" & DJE_EndDelay & EndDelay & "|" & DJE_Circle & Circle, "|", vbTab)
         End Function
 
 

@@ -259,13 +259,13 @@ Partial Public Class Dispensing
         Public Acc As Double '加速度 //前一句命令的加速度
         Public WaitStop As Short '0：不等待 1：等待
         ''' <summary>
-        ''' Parses text in the form written by ToString. Fields are separated by "X", and the first
+        ''' Parses text in the form written by ToString. Fields are separated by tabs, and the first
         ''' field must be "扩展轴命令". Returns False and leaves all fields unchanged when PLC.PLCRun is
         ''' False or the first field does not match.
         ''' </summary>
         Public Function ToObj(ByVal Str As String) As Boolean
             If PLC.PLCRun = True Then
-                Dim aa() As String = Split(Str, "X")
+                Dim aa() As String = Split(Str, vbTab)
                 If aa.Length > 0 Then
                     Select Case aa(0)
                         Case "扩展轴命令"
@@ -286,19 +286,19 @@ Partial Public Class Dispensing
                                         ' fixed count of leading characters. Text that does not
                                         ' convert to a number throws an exception rather than
                                         ' returning False.
-                                        Num = CDbl(aa(i).Remove(0, 4))
+                                        Num = CDbl(aa(i).Remove(0, 1))
                                     Case aa(i).StartsWith("模式")
-                                        Mode = CDbl(aa(i).Remove(0, 5))
+                                        Mode = CDbl(aa(i).Remove(0, 2))
                                     Case aa(i).StartsWith("运动距离")
                                         ' Assigning the string to a Double relies on implicit
                                         ' conversion, so non-numeric text throws here as well.
-                                        Distance = aa(i).Remove(0, 9)
+                                        Distance = aa(i).Remove(0, 4)
                                     Case aa(i).StartsWith("速度")
-                                        Speed = aa(i).Remove(0, 6)
+                                        Speed = aa(i).Remove(0, 2)
                                     Case aa(i).StartsWith("加速度")
-                                        Acc = aa(i).Remove(0, 4)
+                                        Acc = aa(i).Remove(0, 3)
                                     Case aa(i).StartsWith("等待完成")
-                                        WaitStop = CDbl(aa(i).Remove(0, 9))
+                                        WaitStop = CDbl(aa(i).Remove(0, 4))
                                 End Select
                             Next
                             Return True
@@ -313,9 +313,9 @@ Partial Public Class Dispensing
             End If
         End Function
         Public Overrides Function ToString() As String
-            ' Produces the "X"-separated text that ToObj reads back. Mode and WaitStop are written
+            ' Produces the tab-separated text that ToObj reads back. Mode and WaitStop are written
             ' as whole numbers.
-            Return "扩展轴命令X号" & CInt(Num) & "X模式" & CUInt(Mode) & "X运动距离" & Module1.Format(Distance, 2) & "X速度" & Module1.Format(Speed, 2) & "X加速度" & Module1.Format(Acc, 2) & "X等待完成" & CInt(WaitStop)
+            Return "扩展轴命令" & vbTab & "号" & CInt(Num) & vbTab & "模式" & CUInt(Mode) & vbTab & "运动距离" & Module1.Format(Distance, 2) & vbTab & "速度" & Module1.Format(Speed, 2) & vbTab & "加速度" & Module1.Format(Acc, 2) & vbTab & "等待完成" & CInt(WaitStop)
         End Function
         ''' <summary>
         ''' Queues or starts the move for command index i, then sets Dis.H to i + 1.

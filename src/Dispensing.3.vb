@@ -3,45 +3,45 @@ Imports PLCAP.Module1
 Partial Public Class Dispensing
 
     ''' <summary>
-    ''' Maps a recipe step text to its step kind. Only the first line (split on CR LF) is matched,
+    ''' Maps a recipe step text to its step kind. Only the keyword (the field before AxisCMDSplit) is matched,
     ''' exactly as written; unknown text gives 无.
     ''' </summary>
     Public Shared Function DJ_GetType(ByVal Str As String) As DJ_Type
 
         ' While the PLC is not running every step reads as 无, whatever the text.
         If PLC.PLCRun = False Then Return DJ_Type.无
-        Dim DJ_Array As String() = Split(Str, vbCrLf)
+        Dim DJ_Array As String() = Split(Str, AxisCMDSplit)
 
         If DJ_Array.Length > 0 Then
             Select Case DJ_Array(0)
-                Case "初始化" : Return DJ_Type.初始化
-                Case "移动" : Return DJ_Type.移动
-                Case "起始点" : Return DJ_Type.起始点
-                Case "结束点" : Return DJ_Type.结束点
-                Case "直线" : Return DJ_Type.直线
-                Case "组合直线" : Return DJ_Type.组合直线
-                Case "点涂" : Return DJ_Type.点涂
-                Case "延时" : Return DJ_Type.延时
-                Case "驱动" : Return DJ_Type.驱动
-                Case "输出" : Return DJ_Type.输出
-                Case "输入等待" : Return DJ_Type.输入等待
-                Case "轴状态等待" : Return DJ_Type.轴状态等待
-                Case "圆弧_三点" : Return DJ_Type.圆弧_三点
-                Case "圆弧_圆心" : Return DJ_Type.圆弧_圆心
-                Case "曲线点" : Return DJ_Type.曲线点
-                Case "曲线结束点" : Return DJ_Type.曲线结束点
-                Case "环形" : Return DJ_Type.环形
-                Case "轴运行" : Return DJ_Type.轴运行
-                Case "轴停止" : Return DJ_Type.轴停止
-                Case "检测1" : Return DJ_Type.检测1
-                Case "检测2" : Return DJ_Type.检测2
-                Case "视觉检测" : Return DJ_Type.视觉检测
-                Case "旋转" : Return DJ_Type.旋转
-                Case "测高" : Return DJ_Type.测高
-                Case "阵列" : Return DJ_Type.阵列
-                Case "阵列结束" : Return DJ_Type.阵列结束
-                Case "动作" : Return DJ_Type.动作
-                Case "偏置基准" : Return DJ_Type.偏置基准
+                Case DJ_Init.Par : Return DJ_Type.初始化
+                Case DJ_Move.Par : Return DJ_Type.移动
+                Case DJ_Start.Par : Return DJ_Type.起始点
+                Case DJ_End.Par : Return DJ_Type.结束点
+                Case DJ_Line.Par : Return DJ_Type.直线
+                Case DJ_GroupLine.Par : Return DJ_Type.组合直线
+                Case DJ_Dot.Par : Return DJ_Type.点涂
+                Case DJ_Delay.Par : Return DJ_Type.延时
+                Case DJ_Actuate.Par : Return DJ_Type.驱动
+                Case DJ_Out.Par : Return DJ_Type.输出
+                Case DJ_In.Par : Return DJ_Type.输入等待
+                Case DJ_AxisWait.Par : Return DJ_Type.轴状态等待
+                Case DJ_Arc_Pass.Par : Return DJ_Type.圆弧_三点
+                Case DJ_Arc_Cen.Par : Return DJ_Type.圆弧_圆心
+                Case DJ_Curve.Par : Return DJ_Type.曲线点
+                Case DJ_Curve_End.Par : Return DJ_Type.曲线结束点
+                Case DJ_Annular.Par : Return DJ_Type.环形
+                Case DJ_AxisRun.Par : Return DJ_Type.轴运行
+                Case DJ_AxisStop.Par : Return DJ_Type.轴停止
+                Case DJ_Vision1.Par : Return DJ_Type.检测1
+                Case DJ_Vision2.Par : Return DJ_Type.检测2
+                Case DJ_AOI.Par : Return DJ_Type.视觉检测
+                Case DJ_Rotate.Par : Return DJ_Type.旋转
+                Case DJ_Altimetry.Par : Return DJ_Type.测高
+                Case Dispensing.DJ_Array.Par : Return DJ_Type.阵列
+                Case DJ_ArrayEnd.Par : Return DJ_Type.阵列结束
+                Case DJ_Action.Par : Return DJ_Type.动作
+                Case DJ_OriginPosOffset.Par : Return DJ_Type.偏置基准
                 Case Else : Return DJ_Type.无
             End Select
         End If

@@ -293,7 +293,7 @@ Partial Public Class Dispensing
             If Not PLC.PLCRun Or Not AxisX(0).RDY.Input Or Not AxisY(0).RDY.Input Or Not AxisA(0).RDY.Input Then Throw New ArgumentException(My.Resources.NoRdy_Curve)
             If Not AxisX(0).Home_OK Or Not AxisY(0).Home_OK Or Not AxisA(0).Home_OK Then Throw New ArgumentException(My.Resources.NoHomeZJz_Curve)
             ' Every per-point speed must be positive, or nothing is queued.
-            For x = 0 To Vel.Length - 1
+            For x As Integer = 0 To Vel.Length - 1
                 If Vel(x) <= 0 Then Throw New ArgumentException(My.Resources.NoAvlSJzhx_Curve)
             Next
             iAxis_ID(0) = AxisX(0).ID
@@ -312,7 +312,7 @@ Partial Public Class Dispensing
         Dim dbAxis_Dist1(3 * Dot.Count - 1) As Double
         If Not PLC.PLCRun Or Not AxisX(0).RDY.Input Or Not AxisY(0).RDY.Input Or Not AxisZ(0).RDY.Input Then Throw New ArgumentException(My.Resources.NoRdy_Curve)
         If Not AxisX(0).Home_OK Or Not AxisY(0).Home_OK Or Not AxisZ(0).Home_OK Then Throw New ArgumentException(My.Resources.NoHomeZJz_Curve)
-        For x = 0 To Vel.Length - 1
+        For x As Integer = 0 To Vel.Length - 1
             If Vel(x) <= 0 Then Throw New ArgumentException(My.Resources.NoAvlSJzhx_Curve)
         Next
         iAxis_ID1(0) = AxisX(0).ID

@@ -109,9 +109,9 @@ Partial Public Class Dispensing
                 ToObj = False
                 Exit Function
             End If
-            ' Fields are split on Chr(48). The separator and key prefixes must match ToString
+            ' Fields are split on Chr(9). The separator and key prefixes must match ToString
             ' exactly, or the saved settings will not read back.
-            Dim ss() As String = Split(Str, Chr(48))
+            Dim ss() As String = Split(Str, Chr(9))
             If ss.Length > 0 Then
                 Select Case ss(0)
                     Case "Dispensing_ForInit"
@@ -145,9 +145,9 @@ Partial Public Class Dispensing
         Public Overrides Function ToString() As String
             ' Vel and Altimetry_limit are written with 2 decimals, CornerRadial with 4, and
             ' DataInti as an integer.
-            ToString = "Dispensing_ForInit" & Chr(48) & "Vel" & Module1.Format(Vel, 2) & Chr(48) & "Altimetry_limit" & Module1.Format(Altimetry_limit, 2) _
-                     & Chr(48) & "CornerRadial" & Module1.Format(CornerRadial, 4) _
-                     & Chr(48) & "DataInti" & CInt(DataInti)
+            ToString = "Dispensing_ForInit" & Chr(9) & "Vel:" & Module1.Format(Vel, 2) & Chr(9) & "Altimetry_limit:" & Module1.Format(Altimetry_limit, 2) _
+                     & Chr(9) & "CornerRadial:" & Module1.Format(CornerRadial, 4) _
+                     & Chr(9) & "DataInti:" & CInt(DataInti)
         End Function
 
         ''' <summary>

@@ -394,13 +394,13 @@ Partial Public Class Dispensing
                         For mode As Integer = 1 To ss.Length - 1
                             Select Case True
                                 Case ss(mode).StartsWith("起始高度:")
-                                    WaitPos = CDbl(ss(mode).Remove(0, 8))
+                                    WaitPos = CDbl(ss(mode).Remove(0, 5))
                                 Case ss(mode).StartsWith("下降速度:")
                                     Slow = CDbl(ss(mode).Remove(0, 5))
                                 Case ss(mode).StartsWith("停止距离:")
-                                    Slow_L = CDbl(ss(mode).Remove(0, 7))
+                                    Slow_L = CDbl(ss(mode).Remove(0, 5))
                                 Case ss(mode).StartsWith("抬升延时:")
-                                    Up_Delay = CDbl(ss(mode).Remove(0, 9))
+                                    Up_Delay = CDbl(ss(mode).Remove(0, 5))
                             End Select
                         Next
                         Return True

@@ -48,10 +48,10 @@ Partial Public Class Dispensing
                                         Me.Z = B(i).Remove(0, 2)
 
                                     Case B(i).StartsWith("Vel:")
-                                        Me.Speed = B(i).Remove(0, 6)
+                                        Me.Speed = B(i).Remove(0, 4)
 
                                     Case B(i).StartsWith("EndVelRatio:")
-                                        Me.EndVel = B(i).Remove(0, 7)
+                                        Me.EndVel = B(i).Remove(0, 12)
 
                                     Case B(i).StartsWith("EndDelay:")
                                         ' Going through CDbl first lets "12.0" load. CUShort
@@ -372,7 +372,7 @@ Partial Public Class Dispensing
                                         Me.END_Z = B(i).Remove(0, 6)
 
                                     Case B(i).StartsWith("Vel:")
-                                        Me.Speed = B(i).Remove(0, 6)
+                                        Me.Speed = B(i).Remove(0, 4)
 
                                     Case B(i).StartsWith("ActuateNum:")
                                         ' Going through CDbl lets "3.0" load. CInt rounds, and a

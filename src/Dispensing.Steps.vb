@@ -96,7 +96,7 @@ Partial Public Class Dispensing
     ''' <summary>Where the head stands after the previous step, rebuilt from Dot and Tag, at WaitPos_Z.</summary>
     Private Function CurrentPos() As XYZPosition
         Dim P As XYZPosition
-        Dim C As XYPosition = CameraPos(Dot)
+        Dim C As XYPosition = CameraPos(New XYPosition(Dot.X, Dot.Y))
         Select Case Tag
             Case DJ_Tag.初始
                 P.X = AxisX(0).Position(False) - OriginPos1.X
@@ -143,7 +143,7 @@ Partial Public Class Dispensing
 
     ''' <summary>Waits until the controller has run every queued segment of this table.</summary>
     Private Sub WaitFinish()
-        While MyBusy AndAlso XT_Controler.Check_Finish(iDMC) <> 1
+        While MyBusy AndAlso XT_MotionControlerExtend_Client_Lib.XT_Controler.Check_Finish(iDMC) <> 1
             Threading.Thread.Sleep(1)
         End While
     End Sub
@@ -236,49 +236,37 @@ Partial Public Class Dispensing
                          "OffsetAngle:" & Format(OffsetAngle, 4), "Angle:" & Format(Angle, 4), "Delay:" & Delay, "Time:" & Time}, AxisCMDSplit)
         End Function
         ''' <summary>
-        ''' Dispenses Count dots (Type 点) or one closed circle (other types) of Radius about X=0,
-        ''' Y=0 of the program, starting at Angle and dwelling Time ms on each dot.
+        ''' Dispenses Count dots (Type 点) or one full circle (other types) of Radius about the
+        ''' program origin, starting at Angle + OffsetAngle (degrees); each dot dwells Time ms.
         ''' </summary>
         Friend Sub Run(i As Integer, ByRef Dis As Dispensing)
-            Dim Cen As XYPosition = Dis.CorrectPos(0, 0, Nothing)
-            Dim P As XYPosition
-            Dim V As Double = Speed
-            If Type = Annular_Type.点 Then
-                Dim N As Integer = Math.Max(1, CInt(Count))
-                For k = 0 To N - 1
-                    Dim A As Double = (Angle + OffsetAngle + 360.0 * k / N) * PI / 180
-                    P.X = Cen.X + Radius * Cos(A) + Dis.Valve_offset.X
-                    P.Y = Cen.Y + Radius * Sin(A) + Dis.Valve_offset.Y
-                    Dis.MoveTo(P, Dis.DisPos_Z + Dis.ZRevision, V, Delay, i)
-                    If Dis.ValveEN Then Dis.XT_Output_Valve(Value * 100, -1)
-                    Dis.XT_BufDelay(Time, i, -1)
-                    If Dis.ValveEN Then Dis.XT_Output_Valve(0, -1)
-                    Dis.XT_Run()
-                    Dis.WaitFinish()
-                    Dis.Dot.X = P.X - Dis.Valve_offset.X
-                    Dis.Dot.Y = P.Y - Dis.Valve_offset.Y
-                    Dis.Tag = DJ_Tag.检测
-                Next
-            Else
-                Dim A As Double = (Angle + OffsetAngle) * PI / 180
-                P.X = Cen.X + Radius * Cos(A) + Dis.Valve_offset.X
-                P.Y = Cen.Y + Radius * Sin(A) + Dis.Valve_offset.Y
-                Dis.MoveTo(P, Dis.DisPos_Z + Dis.ZRevision, V, Delay, i)
-                If Dis.ValveEN Then Dis.XT_Output_Valve(Value * 100, -1)
-                Dim C As XYPosition
-                C.X = Cen.X + Dis.Valve_offset.X
-                C.Y = Cen.Y + Dis.Valve_offset.Y
-                Dis.XT_Conti_Helix_Center(C, Dis.EndDot, V, Arc_Dir.逆时针, 1, 0, i)
+            Dim Cen As XYPosition
+            Dis.CorrectPos(0, 0, Cen)
+            Dim N As Integer = If(Type = Annular_Type.点, Math.Max(1, CInt(Count)), 1)
+            For k = 0 To N - 1
+                Dim A As Double = (Angle + OffsetAngle + 360.0 * k / N) * PI / 180
+                Dim Q As New XYPosition(Cen.X + Radius * Cos(A), Cen.Y + Radius * Sin(A))
+                Dim P As XYPosition = Dis.CameraPos(Q)
+                P.X += Dis.Valve_offset.X
+                P.Y += Dis.Valve_offset.Y
+                Dis.MoveTo(P, Dis.DisPos_Z + Dis.ZRevision, Speed, Delay, i)
+                If Dis.ValveEN Then Dis.XT_Output_Valve(Value, -1)
+                If Type <> Annular_Type.点 Then
+                    Dim C As XYPosition = Dis.CameraPos(Cen)
+                    C.X += Dis.Valve_offset.X
+                    C.Y += Dis.Valve_offset.Y
+                    Dis.XT_Conti_Helix_Center(C, Dis.EndDot, Speed, Arc_Dir.逆时针, 1, 0, i)
+                End If
                 Dis.XT_BufDelay(Time, i, -1)
                 If Dis.ValveEN Then Dis.XT_Output_Valve(0, -1)
                 Dis.XT_Run()
                 Dis.WaitFinish()
-                Dis.Dot.X = P.X - Dis.Valve_offset.X
-                Dis.Dot.Y = P.Y - Dis.Valve_offset.Y
-                Dis.Tag = DJ_Tag.检测
-            End If
-            Dis.Dot.Z = Dis.EndDot.Z
-            Dis.Vel = V
+                Dis.Dot.X = Q.X
+                Dis.Dot.Y = Q.Y
+                Dis.Dot.Z = Dis.EndDot.Z
+                Dis.Tag = DJ_Tag.点胶
+            Next
+            Dis.Vel = Speed
             Dis.H = i + 1
         End Sub
     End Structure
@@ -556,10 +544,10 @@ Partial Public Class Dispensing
         End Function
         Friend Sub Run(i As Integer, ByRef Dis As Dispensing)
             For Each A In Dis.AxisExt
-                If XT_Controler.Get_Curve_Point_Count(Dis.iDMC) = 0 Then
+                If XT_MotionControlerExtend_Client_Lib.XT_Controler.Get_Curve_Point_Count(Dis.iDMC) = 0 Then
                     XTControler.XT_Thread_Stop(A)
                 Else
-                    XT_Controler.Set_Cur_Trig_Axis_Stop(Dis.iDMC, 1, 0, Dis.Axis_Time_Offset / 1000, A.ID)
+                    XT_MotionControlerExtend_Client_Lib.XT_Controler.Set_Cur_Trig_Axis_Stop(Dis.iDMC, 1, 0, Dis.Axis_Time_Offset / 1000, A.ID)
                 End If
             Next
             Dis.H = i + 1

@@ -20,6 +20,7 @@ Imports FreeSql.Extensions.LinqExpressionVisitor
 Imports NationalInstruments.Vision
 Imports System.Threading.Timer
 Imports System.Linq
+Imports PLCAP.XTControler
 
 Partial Public Class Dispensing
     ''' <summary>
@@ -533,7 +534,7 @@ Partial Public Class Dispensing
                 ' Abs turns a Boolean True (-1 in VB) into 1, so each entry is 1 for open and 0
                 ' for closed, and Resume_Run checks for exactly 1. ValveOutState must already hold
                 ' at least ValveOut.Count entries.
-                ValveOutState(i) = Abs(ValveOut(i).Out)
+                ValveOutState(i) = Abs(CInt(ValveOut(i).Out))
             Next
             ' The second argument is iDMC + 3 × MaxInterpolationGroup, one spacing beyond the last
             ' of the three groups that Stop_Run stops. Each valve is sent PausePos.

@@ -158,7 +158,7 @@ Partial Public Class Dispensing
             ' The output carries no command name. ToObj needs the name as the first field, so a
             ' caller must prepend it before parsing.
             Dim Str As String
-            Str = "X=" & Format(X, 4) & Comma & "Y=" & Format(Y, 4) & Comma & "Z=" & Format(Z, 4)
+            Str = Dispensing.DJ_ComandStr & Comma & "X=" & Format(X, 4) & Comma & "Y=" & Format(Y, 4) & Comma & "Z=" & Format(Z, 4)
             Str = Str & Comma & "Speed=" & Format(Speed, 3)
             Str = Str & Comma & "EndVel=" & Format(EndVel, 3)
             Str = Str & Comma & "EndDelay=" & EndDelay
@@ -470,7 +470,7 @@ Partial Public Class Dispensing
         Overrides Function ToString() As String
             ' The output has no command name. ToObj needs DJ_Start_Str as the first field.
             Dim Str As String
-            Str = "X=" & Format(X, 4) & Comma & "Y=" & Format(Y, 4) & Comma & "Z=" & Format(Z, 4)
+            Str = Dispensing.DJ_Start_Str & Comma & "X=" & Format(X, 4) & Comma & "Y=" & Format(Y, 4) & Comma & "Z=" & Format(Z, 4)
             Str = Str & Comma & "Speed=" & Format(Speed, 3)
             Str = Str & Comma & "Start_Delay=" & Start_Delay
             Return Str

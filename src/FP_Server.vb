@@ -21,7 +21,7 @@ Public Class FP_Server
         MyBase.DataBits = 8
         MyBase.Parity = Parity.None
         MyBase.StopBits = StopBits.One
-        MyBase.ReceivedBytesThreshold = BaseStructure.FP_Head
+        Try : MyBase.ReceivedBytesThreshold = BaseStructure.FP_Head : Catch ex As NotImplementedException : End Try
         MyBase.NewLine = BaseStructure.FP_End
         AddHandler MyBase.DataReceived, AddressOf MyDataReceived
     End Sub
@@ -31,7 +31,7 @@ Public Class FP_Server
         MyBase.DataBits = 8
         MyBase.Parity = Parity.None
         MyBase.StopBits = StopBits.One
-        MyBase.ReceivedBytesThreshold = BaseStructure.FP_Head
+        Try : MyBase.ReceivedBytesThreshold = BaseStructure.FP_Head : Catch ex As NotImplementedException : End Try
         MyBase.NewLine = BaseStructure.FP_End
         AddHandler MyBase.DataReceived, AddressOf MyDataReceived
     End Sub
@@ -63,7 +63,7 @@ Public Class FP_Server
                 If Ack_Str.Length > 0 Then
                     Busy = True
                     Execute()
-                    MyBase.DiscardOutBuffer()
+                    MyBase.DiscardInBuffer()
                     Ack_Str = ""
                     Busy = False
                 End If

@@ -1,79 +1,82 @@
-''' <summary>Values shared between the scan and the screens, read and written under a lock.</summary>
+''' <summary>Values shared between the scan and the screens, read and written under a lock. Value types, so
+''' a structure holding them (BaseStructure's positions) works from its default value.</summary>
 <Serializable>
-Public Class LockBoolean
-    Private ReadOnly sl As New Object
+Public Structure LockBoolean
     Private v As Boolean
-    Public Sub New(Optional Value As Boolean = False)
+    Public Sub New(Value As Boolean)
         v = Value
     End Sub
     Public Property Value As Boolean
         Get
-            SyncLock sl
+            SyncLock LockTypes.sl
                 Return v
             End SyncLock
         End Get
         Set(value As Boolean)
-            SyncLock sl
+            SyncLock LockTypes.sl
                 v = value
             End SyncLock
         End Set
     End Property
-End Class
+End Structure
 
 <Serializable>
-Public Class LockDouble
-    Private ReadOnly sl As New Object
+Public Structure LockDouble
     Private v As Double
-    Public Sub New(Optional Value As Double = 0)
+    Public Sub New(Value As Double)
         v = Value
     End Sub
     Public Property Value As Double
         Get
-            SyncLock sl
+            SyncLock LockTypes.sl
                 Return v
             End SyncLock
         End Get
         Set(value As Double)
-            SyncLock sl
+            SyncLock LockTypes.sl
                 v = value
             End SyncLock
         End Set
     End Property
-End Class
+End Structure
 
-Public Class LockShort
-    Private ReadOnly sl As New Object
+<Serializable>
+Public Structure LockShort
     Private v As UShort
     Public Property Value As UShort
         Get
-            SyncLock sl
+            SyncLock LockTypes.sl
                 Return v
             End SyncLock
         End Get
         Set(value As UShort)
-            SyncLock sl
+            SyncLock LockTypes.sl
                 v = value
             End SyncLock
         End Set
     End Property
-End Class
+End Structure
 
-Public Class LockString
-    Private ReadOnly sl As New Object
+<Serializable>
+Public Structure LockString
     Private v As String
-    Public Sub New(Optional Value As String = "")
+    Public Sub New(Value As String)
         v = Value
     End Sub
     Public Property Value As String
         Get
-            SyncLock sl
-                Return v
+            SyncLock LockTypes.sl
+                Return If(v, "")
             End SyncLock
         End Get
         Set(value As String)
-            SyncLock sl
+            SyncLock LockTypes.sl
                 v = value
             End SyncLock
         End Set
     End Property
-End Class
+End Structure
+
+Friend Module LockTypes
+    Friend ReadOnly sl As New Object
+End Module

@@ -191,7 +191,7 @@ Public Class ModbusRTU
                 ' Polls about 1000 times with 1 ms sleeps. A timeout returns an empty result and
                 ' leaves Alarm and AlarmID untouched.
                 For i As Integer = 0 To 999
-                    If BytesToRead >= numberOfPoints + 3 Then
+                    If BytesToRead >= (numberOfPoints + 7) \ 8 + 3 Then
 
                         Dim outRead(BytesToRead - 1) As Byte
 
@@ -234,7 +234,7 @@ Public Class ModbusRTU
                 Call SendDataMethod(msg)
 
                 For i As Integer = 0 To 999
-                    If BytesToRead >= numberOfPoints + 3 Then
+                    If BytesToRead >= (numberOfPoints + 7) \ 8 + 3 Then
                         Dim outRead(BytesToRead - 1) As Byte
 
                         Read(outRead, 0, outRead.Length)

@@ -66,7 +66,7 @@ Partial Public Class NIForm
                     ' The tool string is written here, before the empty-area check, so answering
                     ' No below exits with this value already in the file. The Save button stays
                     ' enabled in that case.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Pattern.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Pattern.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                     ' Any SysLanguage other than English gets the Chinese texts.
                     Select Case SysLanguage
@@ -79,7 +79,7 @@ Partial Public Class NIForm
                                 ' the entry just written with an empty string, the same value that
                                 ' mode 0 writes.
                                 If MsgBox("The Gray value area does not filter out any effective Area,are you determined try to ues this Shape Gray value", 4, "Hint") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     ' Exit Sub inside Try still runs Finally, so the form is
                                     ' enabled again. The line that disables Save is skipped, so
@@ -103,7 +103,7 @@ Partial Public Class NIForm
                         Case Else
                             If AxCWIMAQViewer2.Image.Width = 0 Or AxCWIMAQViewer2.Image.Height = 0 Then
                                 If MsgBox("灰度值区域未过滤出任何一个有效Area，确定要使用此模板的灰度值吗？", 4, "提示") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     Exit Sub
                                 End If
@@ -138,13 +138,13 @@ Partial Public Class NIForm
                     NI_Geometric.ErEN = ER.Checked
                     NI_Geometric.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Geometric.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Geometric.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If AxCWIMAQViewer2.Image.Width = 0 Or AxCWIMAQViewer2.Image.Height = 0 Then
                                 If MsgBox("The Gray value area does not filter out any effective Area,are you determined try to ues this Shape Gray value", 4, "Hint") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     Exit Sub
                                 End If
@@ -160,7 +160,7 @@ Partial Public Class NIForm
                         Case Else
                             If AxCWIMAQViewer2.Image.Width = 0 Or AxCWIMAQViewer2.Image.Height = 0 Then
                                 If MsgBox("灰度值区域未过滤出任何一个有效Area，确定要使用此模板的灰度值吗？", 4, "提示") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     Exit Sub
                                 End If
@@ -193,13 +193,13 @@ Partial Public Class NIForm
                     NI_Feature.ErEN = ER.Checked
                     NI_Feature.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Feature.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Feature.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                     Select Case SysLanguage
                         Case LanguageEnum.英文
                             If AxCWIMAQViewer2.Image.Width = 0 Or AxCWIMAQViewer2.Image.Height = 0 Then
                                 If MsgBox("The Gray value area does not filter out any effective Area,are you determined try to ues this Shape Gray value", 4, "Hint") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     Exit Sub
                                 End If
@@ -215,7 +215,7 @@ Partial Public Class NIForm
                         Case Else
                             If AxCWIMAQViewer2.Image.Width = 0 Or AxCWIMAQViewer2.Image.Height = 0 Then
                                 If MsgBox("灰度值区域未过滤出任何一个有效Area，确定要使用此模板的灰度值吗？", 4, "提示") = 6 Then
-                                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                                 Else
                                     Exit Sub
                                 End If
@@ -242,7 +242,7 @@ Partial Public Class NIForm
                     NI_EdgeTool.MorphologyEN = Morphology.Checked
                     ' Edge and later modes write just this entry, with no empty-area prompt and no
                     ' SaveFile call.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_EdgeTool.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_EdgeTool.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 5
                     NI_ExtractContour.X = Convert.ToInt32(N1.Value)
@@ -257,7 +257,7 @@ Partial Public Class NIForm
                     NI_ExtractContour.Direction = Strategy.SelectedIndex
                     NI_ExtractContour.ErEN = ER.Checked
                     NI_ExtractContour.MorphologyEN = Morphology.Checked
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_ExtractContour.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_ExtractContour.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 6
                     NI_Clamp.X = Convert.ToInt32(N1.Value)
@@ -271,7 +271,7 @@ Partial Public Class NIForm
                     NI_Clamp.Selection = Contrast.SelectedIndex
                     NI_Clamp.ErEN = ER.Checked
                     NI_Clamp.MorphologyEN = Morphology.Checked
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Clamp.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Clamp.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 7
                     NI_ShapeFind.Max1 = Convert.ToInt32(N1.Value)
@@ -292,7 +292,7 @@ Partial Public Class NIForm
                     NI_ShapeFind.Search_High = Convert.ToInt32(N23.Value)
                     NI_ShapeFind.ErEN = ER.Checked
                     NI_ShapeFind.MorphologyEN = Morphology.Checked
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_ShapeFind.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_ShapeFind.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 8
                     NI_FindStraightEdge.X = Convert.ToInt32(N1.Value)
@@ -310,7 +310,7 @@ Partial Public Class NIForm
                     NI_FindStraightEdge.ErEN = ER.Checked
                     NI_FindStraightEdge.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_FindStraightEdge.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_FindStraightEdge.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 9
                     NI_FindCircularEdge.X = Convert.ToInt32(N1.Value)
@@ -332,7 +332,7 @@ Partial Public Class NIForm
                     NI_FindCircularEdge.ErEN = ER.Checked
                     NI_FindCircularEdge.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_FindCircularEdge.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_FindCircularEdge.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                 Case 10
                     NI_LineCrossover.Max = Convert.ToInt32(N1.Value)
                     NI_LineCrossover.Min = Convert.ToInt32(N2.Value)
@@ -350,7 +350,7 @@ Partial Public Class NIForm
                     NI_LineCrossover.ErEN = ER.Checked
                     NI_LineCrossover.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_LineCrossover.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_LineCrossover.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 11
                     NI_LineCrossover1.Num1 = Convert.ToInt32(N1.Value)
@@ -361,7 +361,7 @@ Partial Public Class NIForm
 
                     ' Mode 11 stores only three counts and the two flags. It has no search
                     ' rectangle.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_LineCrossover1.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_LineCrossover1.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 12
                     NI_OCRSession.LineNum = Convert.ToInt32(N1.Value)
@@ -379,7 +379,7 @@ Partial Public Class NIForm
                     NI_OCRSession.ErEN = ER.Checked
                     NI_OCRSession.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_OCRSession.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_OCRSession.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 13
                     NI_Barcode.Search_Top = Convert.ToInt32(N20.Value)
@@ -391,7 +391,7 @@ Partial Public Class NIForm
 
                     ' Barcode modes 13 and 16 take only the search rectangle and flags. Their
                     ' other fields keep whatever values they already had.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Barcode.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Barcode.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 14
                     NI_MatrixBarcode.Max = Convert.ToInt32(N1.Value)
@@ -406,7 +406,7 @@ Partial Public Class NIForm
                     NI_MatrixBarcode.ErEN = ER.Checked
                     NI_MatrixBarcode.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_MatrixBarcode.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_MatrixBarcode.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 15
                     NI_QRCode.EdgeThreshold = Convert.ToInt32(N10.Value)
@@ -440,7 +440,7 @@ Partial Public Class NIForm
                     NI_QRCode.ErEN = ER.Checked
                     NI_QRCode.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_QRCode.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_QRCode.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 16
                     NI_PDF417Barcode.Search_Top = Convert.ToInt32(N20.Value)
@@ -450,7 +450,7 @@ Partial Public Class NIForm
                     NI_PDF417Barcode.ErEN = ER.Checked
                     NI_PDF417Barcode.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_PDF417Barcode.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_PDF417Barcode.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
 
                 Case 17
                     NI_VeriCode.Width = Convert.ToInt32(N10.Value)
@@ -464,7 +464,7 @@ Partial Public Class NIForm
                     NI_VeriCode.ErEN = ER.Checked
                     NI_VeriCode.MorphologyEN = Morphology.Checked
 
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_VeriCode.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_VeriCode.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                 Case 18
                     ' ToInt16 limits these fields to -32768..32767. A larger value throws and
                     ' reports a failed save.
@@ -475,11 +475,11 @@ Partial Public Class NIForm
                     NI_Multi.T4 = Convert.ToInt16(N5.Value)
                     NI_Multi.T5 = Convert.ToInt16(N6.Value)
                     ' NI_Multi carries no ER or Morphology flags, unlike the other tools.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, NI_Multi.GetString, AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, NI_Multi.GetString, AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
                 Case 0
                     ' Mode 0 clears this camera's entry for the current product by writing an
                     ' empty string.
-                    Call SetINI("INI" & NiCamera.CameraNum, Num, "", AppDataPath & "\PLC\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & ".ini")
+                    Call SetINI("相机" & NiCamera.CameraNum, Num, "", AppDataPath & "\" & (CInt(PLC.DT(PLC.Product1.Addr).S)) & "\NI.ini")
             End Select
 
             保存.Enabled = False

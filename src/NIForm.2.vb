@@ -7,7 +7,7 @@ Partial Public Class NIForm
     ''' <summary>
     ''' With no Handles clause, this runs only if attached with AddHandler.
     ''' </summary>
-    Private Sub NIForm_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub NIForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
 
     End Sub
 End Class

@@ -11,7 +11,7 @@ Partial Public Class NIForm
     ''' camera. In the matching modes it asks before closing without a template picture and saves an
     ''' unsaved picture, then releases the viewers. Any exception is shown and cancels the close.
     ''' </summary>
-    Private Sub NIForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub NIForm_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             ' Cleared first, so it is False even if the close is later cancelled.
             Lod = False

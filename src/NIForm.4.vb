@@ -9,7 +9,7 @@ Imports Kintai.Core
 Partial Public Class NIForm
     Inherits PLCForm
 
-    Private Sub NIForm_Load(sender As Object, e As EventArgs)
+    Private Sub NIForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             If PLC.PLCRun = False Then
                 Me.Close()

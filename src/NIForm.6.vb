@@ -32,7 +32,7 @@ Partial Public Class NIForm
                 ' below are updated; any other result leaves the file unchanged.
                 NI_Type = NiCamera.NI_SetStr(
                         GetINI(Camera1.DB & NiCamera.CameraNum, Num, "",
-                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & ".ini"))
+                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\NI.ini"))
                 Select Case True
                     Case TypeOf NI_Type Is NiCamera.NI_Pattern
                         Lod = False
@@ -44,7 +44,7 @@ Partial Public Class NIForm
                         ' The offset is written to the file before N1 and N2 are set, so a failure
                         ' while setting them still leaves the offset saved.
                         SetINI(Camera1.DB & CStr(NiCamera.CameraNum), CStr(Num), NiCamera.NI_GetStr(NI_Pattern),
-                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & ".ini")
+                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\NI.ini")
                         N1.Value = NI_Pattern.X_Offset
                         N2.Value = NI_Pattern.Y_Offset
                         Lod = True
@@ -55,7 +55,7 @@ Partial Public Class NIForm
                         NI_Geometric.X_Offset = CC.X - CInt(AxCWIMAQViewer2.Image.Width / 2)
                         NI_Geometric.Y_Offset = CC.Y - CInt(AxCWIMAQViewer2.Image.Height / 2)
                         SetINI(Camera1.DB & CStr(NiCamera.CameraNum), CStr(Num), NiCamera.NI_GetStr(NI_Geometric),
-                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & ".ini")
+                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\NI.ini")
                         N1.Value = NI_Geometric.X_Offset
                         N2.Value = NI_Geometric.Y_Offset
                         Lod = True
@@ -66,7 +66,7 @@ Partial Public Class NIForm
                         NI_Feature.X_Offset = CC.X - CInt(AxCWIMAQViewer2.Image.Width / 2)
                         NI_Feature.Y_Offset = CC.Y - CInt(AxCWIMAQViewer2.Image.Height / 2)
                         SetINI(Camera1.DB & CStr(NiCamera.CameraNum), CStr(Num), NiCamera.NI_GetStr(NI_Feature),
-                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & ".ini")
+                               PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\NI.ini")
                         N1.Value = NI_Feature.X_Offset
                         N2.Value = NI_Feature.Y_Offset
                         Lod = True

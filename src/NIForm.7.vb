@@ -29,7 +29,7 @@ Partial Public Class NIForm
                 ' Settings come from AppDataPath\CorqCalibration\<product>.ini, in the section
                 ' named by the camera name plus camera number, under key Num. The type of the
                 ' returned object decides which Case below runs.
-                a = NI_SetStr(GetINI(strCameraName & Me.NiCamera.CameraNum, CStr(Num), "", AppDataPath & "CorqCalibration\" & DT(Product1.Addr).S & ".ini"))
+                a = NI_SetStr(GetINI(strCameraName & Me.NiCamera.CameraNum, CStr(Num), "", AppDataPath & DT(Product1.Addr).S & "\NI.ini"))
                 ' Cases are tested top to bottom and only the first true one runs. A value of none
                 ' of these types goes to Case Else.
                 Select Case True
@@ -42,7 +42,7 @@ Partial Public Class NIForm
                         ' built from the camera name, camera number and Num, so each slot has its
                         ' own file. The geometric and feature cases read the same file name with
                         ' ReadFile.
-                        AxCWIMAQViewer2.Image.ReadVisionFile(AppDataPath & "CorqCalibration\" & DT(Product1.Addr).S & "\" & strCameraName & Me.NiCamera.CameraNum & "_多边形匹配_" & Num & ".vi")
+                        AxCWIMAQViewer2.Image.ReadVisionFile(AppDataPath & DT(Product1.Addr).S & "\" & Me.NiCamera.CameraNum & "\" & Num & If(CType(a, NI_Pattern).Algorithm = 0, ".bmp", ".vis"))
                         ' Each tool type has a fixed Mode index: 1 to 18 in case order, and 0 when
                         ' nothing matched. Changed is called with the index explicitly, so it runs
                         ' even when the index was already correct.
@@ -104,7 +104,7 @@ Partial Public Class NIForm
                         AxCWIMAQViewer2.ActiveTool = NationalInstruments.Vision.WindowsForms.ViewerTools.Selection
                     Case TypeOf a Is NI_Geometric
                         AxCWIMAQViewer2.Image.SetSize(0, 0) : AxCWIMAQViewer2.RefreshImage()
-                        AxCWIMAQViewer2.Image.ReadFile(AppDataPath & "CorqCalibration\" & DT(Product1.Addr).S & "\" & strCameraName & Me.NiCamera.CameraNum & "_多边形匹配_" & Num & ".vi")
+                        AxCWIMAQViewer2.Image.ReadFile(AppDataPath & DT(Product1.Addr).S & "\" & Me.NiCamera.CameraNum & "\" & Num & ".vis")
                         If Mode.SelectedIndex <> 2 Then Mode.SelectedIndex = 2
                         Changed(Mode.SelectedIndex, False)
                         NI_Geometric = CType(a, NI_Geometric)
@@ -144,7 +144,7 @@ Partial Public Class NIForm
                         AxCWIMAQViewer2.ActiveTool = NationalInstruments.Vision.WindowsForms.ViewerTools.Selection
                     Case TypeOf a Is NI_Feature
                         AxCWIMAQViewer2.Image.SetSize(0, 0) : AxCWIMAQViewer2.RefreshImage()
-                        AxCWIMAQViewer2.Image.ReadFile(AppDataPath & "CorqCalibration\" & DT(Product1.Addr).S & "\" & strCameraName & Me.NiCamera.CameraNum & "_多边形匹配_" & Num & ".vi")
+                        AxCWIMAQViewer2.Image.ReadFile(AppDataPath & DT(Product1.Addr).S & "\" & Me.NiCamera.CameraNum & "\" & Num & ".vis")
                         If Mode.SelectedIndex <> 3 Then Mode.SelectedIndex = 3
                         Changed(Mode.SelectedIndex, False)
                         NI_Feature = CType(a, NI_Feature)

@@ -253,7 +253,7 @@ Partial Public Class NIForm
                         ' Settings are stored under section "Pattern" plus the camera number, key
                         ' Num, in 模板.ini of the product folder. Each camera and Num has one entry,
                         ' and a later save overwrites it.
-                        SetINI("Pattern" & NiCamera.CameraNum, Num, NI_GetStr(NI_Geometric), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+                        SetINI("相机" & NiCamera.CameraNum, Num, NI_GetStr(NI_Geometric), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
                         ' Marks the template centre with a point ROI. CInt rounds half to even: a
                         ' width of 100 gives 49, and a width of 103 gives CInt(51.5) = 52, so 51.
                         Point_Src.X = CInt(AxCWIMAQViewer2.Image.Width / 2) - 1
@@ -347,7 +347,7 @@ Partial Public Class NIForm
                         NI_Feature.Gain = NiCamera.Gain
                         ' The feature settings go to the same INI section and key as the other
                         ' modes, so only the last saved type is kept for this camera and Num.
-                        SetINI("Pattern" & NiCamera.CameraNum, Num, NI_GetStr(NI_Feature), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+                        SetINI("相机" & NiCamera.CameraNum, Num, NI_GetStr(NI_Feature), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
                         Point_Src.X = CInt(AxCWIMAQViewer2.Image.Width / 2) - 1
                         Point_Src.Y = CInt(AxCWIMAQViewer2.Image.Height / 2) - 1
                         AxCWIMAQViewer2.Roi.Clear()
@@ -384,7 +384,7 @@ Partial Public Class NIForm
                         NI_EdgeTool.Exposure = NiCamera.Exposure
                         NI_EdgeTool.Gamma = NiCamera.Gamma
                         NI_EdgeTool.Gain = NiCamera.Gain
-                        SetINI("Pattern" & NiCamera.CameraNum, Num, NI_GetStr(NI_EdgeTool), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+                        SetINI("相机" & NiCamera.CameraNum, Num, NI_GetStr(NI_EdgeTool), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
                         AxCWIMAQViewer1.Roi.Clear()
                         Lod = True
                     ' Contour mode accepts only a rotated rectangle. A plain rectangle falls
@@ -411,7 +411,7 @@ Partial Public Class NIForm
                         NI_ExtractContour.Exposure = NiCamera.Exposure
                         NI_ExtractContour.Gamma = NiCamera.Gamma
                         NI_ExtractContour.Gain = NiCamera.Gain
-                        SetINI("Pattern" & NiCamera.CameraNum, Num, NI_GetStr(NI_ExtractContour), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+                        SetINI("相机" & NiCamera.CameraNum, Num, NI_GetStr(NI_ExtractContour), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
                         AxCWIMAQViewer1.Roi.Clear()
                         Lod = True
                     ' Clamp mode also needs a rotated rectangle and stores the same centre, size
@@ -436,7 +436,7 @@ Partial Public Class NIForm
                         NI_Clamp.Gamma = NiCamera.Gamma
                         NI_Clamp.Gain = NiCamera.Gain
 
-                        SetINI("Pattern" & NiCamera.CameraNum, Num, NI_GetStr(NI_Clamp), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+                        SetINI("相机" & NiCamera.CameraNum, Num, NI_GetStr(NI_Clamp), PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
                         AxCWIMAQViewer1.Roi.Clear()
                         Lod = True
 
@@ -462,7 +462,7 @@ Partial Public Class NIForm
         Catch ex As Exception
             ' On any failure the INI entry for this camera and Num is written empty, so no
             ' half-built settings are left for later inspections.
-            SetINI("Pattern" & NiCamera.CameraNum, Num, "", PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\模板.ini")
+            SetINI("相机" & NiCamera.CameraNum, Num, "", PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini")
             MessageBox.Show(ex.ToString)
         Finally
 

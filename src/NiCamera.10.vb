@@ -222,7 +222,7 @@ Partial Public Class NiCamera
             Me.ErCheckBox.Checked = ErEN
             Me.MorphologyCheckBox.Checked = MorphologyEN
             For i = 0 To MB_Count - 1
-                str = NI_SetStr(GetINI("Image_Position" & Me.CameraNum, CStr(i), "", PLC.AppDataPath & "Program\" & CInt(PLC.DT(PLC.Product1.Addr).S) & ".ini"))
+                str = NI_SetStr(GetINI(camera & Me.CameraNum, CStr(i), "", PLC.AppDataPath & CInt(PLC.DT(PLC.Product1.Addr).S) & "\NI.ini"))
                 Select Case True
                     Case TypeOf str Is NI_Pattern
                         FillImageTemplate(i) = True

@@ -419,7 +419,7 @@ Partial Public Class NiCamera
                 ' Only a "SendData" header is accepted. GetString starts with "MatchParameter", so
                 ' passing its own output back here returns False.
                 Select Case NI_Str(0)
-                    Case "SendData"
+                    Case "图形匹配"
                         ' Exactly 20 fields are required: the header plus 19 values, in the same
                         ' order that GetString writes them.
                         If NI_Str.Count = 20 Then
@@ -454,7 +454,7 @@ Partial Public Class NiCamera
                             ' CInt means the flag text must be a number, and any nonzero value
                             ' reads as True.
                             ErEN = CBool(CInt(NI_Str(16).Remove(0, 5)))
-                            MorphologyEN = CBool(CInt(NI_Str(17).Remove(0, 6)))
+                            MorphologyEN = CBool(CInt(NI_Str(17).Remove(0, 13)))
                             DefaultEN = CBool(CInt(NI_Str(18).Remove(0, 10)))
                             ' The text is converted to the enum through its numeric value, which
                             ' matches GetString writing Algorithm as a number rather than a name.
@@ -477,7 +477,7 @@ Partial Public Class NiCamera
         Public Function GetString() As String
             ' CInt(True) is -1 in Visual Basic, so Math.Abs writes each flag as 1 or 0, which
             ' SetObj's CBool reads back correctly. Numbers are formatted with the current culture.
-            Return "MatchParameter" & vbTab & "X_Offset:" & X_Offset & vbTab & "Y_Offset:" & Y_Offset & vbTab & "MinScore:" & MinScore & vbTab & "RotationAngleRange:" & RotationAngleRange & vbTab & "SearchNum:" & SearchNum & vbTab & "Level:" & Level & vbTab & "LevelLimit:" & LevelLimit & vbTab & "SubPixelAccuracy:" & Math.Abs(CInt(SubPixelAccuracy)) & vbTab & "Search_Top:" & Search_Top & vbTab & "Search_Left:" & Search_Left & vbTab & "Search_Width:" & Search_Width & vbTab & "Search_High:" & Search_High & vbTab & "Exposure:" & Exposure & vbTab & "Gamma:" & Gamma & vbTab & "Gain:" & Gain & vbTab & "ErEN:" & Math.Abs(CInt(ErEN)) & vbTab & "MorphologyEN:" & Math.Abs(CInt(MorphologyEN)) & vbTab & "DefaultEN:" & Math.Abs(CInt(DefaultEN)) & vbTab & "Algorithm:" & Algorithm
+            Return "图形匹配" & vbTab & "X_Offset:" & X_Offset & vbTab & "Y_Offset:" & Y_Offset & vbTab & "MinScore:" & MinScore & vbTab & "RotationAngleRange:" & RotationAngleRange & vbTab & "SearchNum:" & SearchNum & vbTab & "Level:" & Level & vbTab & "LevelLimit:" & LevelLimit & vbTab & "SubPixelAccuracy:" & Math.Abs(CInt(SubPixelAccuracy)) & vbTab & "Search_Top:" & Search_Top & vbTab & "Search_Left:" & Search_Left & vbTab & "Search_Width:" & Search_Width & vbTab & "Search_High:" & Search_High & vbTab & "Exposure:" & Exposure & vbTab & "Gamma:" & Gamma & vbTab & "Gain:" & Gain & vbTab & "ErEN:" & Math.Abs(CInt(ErEN)) & vbTab & "MorphologyEN:" & Math.Abs(CInt(MorphologyEN)) & vbTab & "DefaultEN:" & Math.Abs(CInt(DefaultEN)) & vbTab & "Algorithm:" & Algorithm
         End Function
     End Structure
 End Class

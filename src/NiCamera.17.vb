@@ -40,7 +40,7 @@ Partial Class NiCamera
                 Next
                 Camera.ErEN = ErEN1
                 Camera.MorphologyEN = MorphologyEN1
-                Val.TemplateFile = PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & ".lmt"
+                Val.TemplateFile = PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & If(Algorithm = CType(0, MatchingAlgorithm), ".bmp", ".vis")
                 ' The template image is cached on the camera and read from disk only when flagged
                 ' for refill or not yet loaded.
                 If Camera.FillImageTemplate(Num) Or Camera.ImageTemplate(Num) Is Nothing Then
@@ -84,7 +84,7 @@ Partial Class NiCamera
                 End If
                 Select Case Algorithm
                     Case CType(0, MatchingAlgorithm)
-                        ReadModel(PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & ".ncc", ModelID)
+                        ReadModel(PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & ".shm", ModelID)
                         ' HALCON takes a start angle and an extent, so -20 to 20 is passed as -20
                         ' and 40. The scale is always searched from 0.8 to 1.2.
                         re1 = FindShapeModel(Model, Camera.ImageTemplate(Num), ModelID,
@@ -130,7 +130,7 @@ Partial Class NiCamera
                 End If
             Catch ex As Exception
                 ' Exception details are shown only to technician level users and above.
-                If PLC.User >= [Enum].UserType.技术员 Then
+                If PLC.User >= UserType.技术员 Then
                     MsgBox(ex.ToString)
                 End If
                 Camera.CCD_Result.Clear()

@@ -188,7 +188,7 @@ Partial Public Class NiCamera
         ' example, CameraNum 2 and Num 3 read key "3" in section "DX_2". The file is picked by the
         ' product currently held in the PLC data. A missing key yields "" before NI_SetStr is
         ' applied.
-        Return NI_SetStr(GetINI("DX_" & CameraNum, Num, "", AppDataPath & "\模板配置\" & PLC.DT(PLC.Product1.Addr).S & "\config.ini"))
+        Return NI_SetStr(GetINI(camera & CameraNum, Num, "", AppDataPath & "\" & PLC.DT(PLC.Product1.Addr).S & "\NI.ini"))
     End Function
 
     Public Property TriggerMode As Boolean

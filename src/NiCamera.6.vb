@@ -22,7 +22,7 @@ Partial Public Class NiCamera
     Public Function GetImage(Optional ByVal ImageAt As Integer = -1) As VisionImage
         Dim i As Integer
         Dim pValue As UInt32
-        SyncLock ImageSL
+        SyncLock ImageLock
             Try
                 ' ImageComplete stays False until a frame has been fully processed. It is set True
                 ' only where the processed or unchanged viewer image is returned.
@@ -257,8 +257,8 @@ nextSW:
                             Dim iArray As PixelValue2D = ImageBuffer.ImageToArray
                             ' Every pixel is cleared through the U8 view, so this fill relies on
                             ' the buffer being U8.
-                            For Y = 0 To iArray.U8.GetLength(0) - 1
-                                For X = 0 To iArray.U8.GetLength(1) - 1
+                            For Y As Integer = 0 To iArray.U8.GetLength(0) - 1
+                                For X As Integer = 0 To iArray.U8.GetLength(1) - 1
                                     iArray.U8(Y, X) = 0
                                 Next
                             Next
@@ -413,8 +413,8 @@ nextSW:
                     Case Else
                         ImageBuffer.SetSize(CCD_Width, CCD_Height)
                         Dim iArray As PixelValue2D = ImageBuffer.ImageToArray
-                        For Y = 0 To iArray.U8.GetLength(0) - 1
-                            For X = 0 To iArray.U8.GetLength(1) - 1
+                        For Y As Integer = 0 To iArray.U8.GetLength(0) - 1
+                            For X As Integer = 0 To iArray.U8.GetLength(1) - 1
                                 iArray.U8(Y, X) = 0
                             Next
                         Next
@@ -429,8 +429,8 @@ nextSW:
                 ' shows a blank frame instead of a partly processed one.
                 ImageBuffer.SetSize(CCD_Width, CCD_Height)
                 Dim iArray As PixelValue2D = ImageBuffer.ImageToArray
-                For Y = 0 To iArray.U8.GetLength(0) - 1
-                    For X = 0 To iArray.U8.GetLength(1) - 1
+                For Y As Integer = 0 To iArray.U8.GetLength(0) - 1
+                    For X As Integer = 0 To iArray.U8.GetLength(1) - 1
                         iArray.U8(Y, X) = 0
                     Next
                 Next

@@ -9,7 +9,7 @@ Partial Public Class NiCamera : Inherits UserControl
         ' Slot 0 holds this camera's own region and slots 1 to Count hold the cameras in
         ' SplicerCamera. Only slots 0 and 1 are combined below.
         Dim W(SplicerCamera.Count), H(SplicerCamera.Count) As Integer '宽,高
-        Dim TempImage((SplicerCamera.Count)) As Byte(,)
+        Dim TempImage(SplicerCamera.Count)(,) As Byte
         Try
             TempImage(0) = ImageBuffer.ImageToArray(SplicerArea).U8
             W(0) = TempImage(0).GetLength(0)
@@ -233,13 +233,13 @@ Partial Public Class NiCamera : Inherits UserControl
                     ' matches none of the three types, the slot stays as an empty image.
                     ImageTemplate(Item) = New VisionImage(ImageType.U8, 7)
                     Dim OK As Object
-                    OK = NI_SetStr(GetINI("LightControl" & CameraNum, CStr(Item), "", PLC.AppDataPath & "Model\" & PLC.DT(PLC.Product1.Addr).S & ".ini"))
+                    OK = NI_SetStr(GetINI(camera & CameraNum, CStr(Item), "", PLC.AppDataPath & PLC.DT(PLC.Product1.Addr).S & "\NI.ini"))
                     If TypeOf OK Is NI_Pattern Then
-                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & "Model\" & PLC.DT(PLC.Product1.Addr).S & "\Camera" & CameraNum & "_" & Item & ".png")
+                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & PLC.DT(PLC.Product1.Addr).S & "\" & CameraNum & "\" & Item & ".vis")
                     ElseIf TypeOf OK Is NI_Geometric Then
-                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & "Model\" & PLC.DT(PLC.Product1.Addr).S & "\Camera" & CameraNum & "_" & Item & ".png")
+                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & PLC.DT(PLC.Product1.Addr).S & "\" & CameraNum & "\" & Item & ".vis")
                     ElseIf TypeOf OK Is NI_Feature Then
-                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & "Model\" & PLC.DT(PLC.Product1.Addr).S & "\Camera" & CameraNum & "_" & Item & ".png")
+                        ImageTemplate(Item).ReadVisionFile(PLC.AppDataPath & PLC.DT(PLC.Product1.Addr).S & "\" & CameraNum & "\" & Item & ".vis")
                     End If
 
                 Next

@@ -26,8 +26,8 @@ Partial Public Class PLC
             AddAxes(D.AxisA, GetINI(S, "AXIS_A", "", ConfigPath))
             AddAxes(D.AxisR, GetINI(S, "AXIS_R", "", ConfigPath))
             AddAxes(D.AxisExt, GetINI(S, "AXIS_EXT", "", ConfigPath))
-            For Each Y In Outputs(GetINI(S, "VALVE", If(n = 0, "1.0", ""), ConfigPath))
-                D.Valve.Add(Y)
+            For Each V In Outputs(GetINI(S, "VALVE", If(n = 0, "1.0", ""), ConfigPath))
+                D.Valve.Add(V)
             Next
             D.YOut.AddRange(Outputs(GetINI(S, "YOUT", "", ConfigPath)))
             For Each Item In Split(GetINI(S, "XIN", "", ConfigPath), ",")

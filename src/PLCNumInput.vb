@@ -133,7 +133,7 @@ Partial Public Class PLCNumInput
             Select Case MyType
                 Case Data_Type.TD, Data_Type.CD, Data_Type.MD, Data_Type.MT, Data_Type.LD
                     MyDtType = DT_Type.U
-                Case Data_Type.DT, Data_Type.LT, Data_Type.LC, Data_Type.LTS, Data_Type.LCS
+                Case Data_Type.LT, Data_Type.LC, Data_Type.LTS, Data_Type.LCS
                     MyDtType = DT_Type.DF
                 Case Else
                     MyDtType = value
@@ -155,7 +155,7 @@ Partial Public Class PLCNumInput
             Select Case MyType
                 Case Data_Type.TD, Data_Type.CD, Data_Type.MD, Data_Type.MT, Data_Type.LD
                     MyDtType = DT_Type.U
-                Case Data_Type.DT, Data_Type.LT, Data_Type.LC, Data_Type.LTS, Data_Type.LCS
+                Case Data_Type.LT, Data_Type.LC, Data_Type.LTS, Data_Type.LCS
                     MyDtType = DT_Type.DF
             End Select
         End Set

@@ -404,9 +404,9 @@ Public Class RS485
 
     Private Shared Function CRC_OUT(command As String, Str As String) As Boolean
 
-        ' Succeeds only when the reply with CR appended equals the sent frame exactly and the
+        ' Succeeds only when the reply (which keeps its CR) equals the sent frame exactly and the
         ' reply's own checksum passes.
-        If command <> Str & vbCr Then Return False
+        If command <> Str Then Return False
 
         If Not CRC(Str) Then Return False
 

@@ -5,7 +5,8 @@ Imports System.Threading
 ''' <summary>
 ''' Mono's SerialPort never raises DataReceived. Under Mono, WatchDataReceived starts a background
 ''' thread that raises it through SerialPort's own OnDataReceived while bytes are waiting: at once
-''' when the count changes, again every 10 ms while it stays. On .NET Framework it does nothing.
+''' when the count changes, again every 10 ms while it stays (Mono has no ReceivedBytesThreshold:
+''' one byte is enough). On .NET Framework it does nothing.
 ''' </summary>
 Public Module SerialPortEvents
     Private ReadOnly RaiseMethod As MethodInfo = GetType(SerialPort).GetMethod("OnDataReceived", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(SerialDataReceivedEventArgs)}, Nothing)
@@ -21,7 +22,7 @@ Public Module SerialPortEvents
                 Do Until Disposed
                     Try
                         Dim n = If(Port.IsOpen, Port.BytesToRead, 0)
-                        If n >= Port.ReceivedBytesThreshold AndAlso (n <> Last OrElse Sw.ElapsedMilliseconds >= 10) Then
+                        If n > 0 AndAlso (n <> Last OrElse Sw.ElapsedMilliseconds >= 10) Then
                             RaiseMethod.Invoke(Port, {Args})
                             Sw.Restart()
                             n = If(Port.IsOpen, Port.BytesToRead, 0)

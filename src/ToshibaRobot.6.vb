@@ -192,14 +192,14 @@ Partial Public Class ToshibaRobot
             ' X is negated before Angle, so angles grow in the mirrored X direction. Current
             ' position, target and waypoints all use the same convention, so they compare
             ' consistently.
-            Now = NiCamera.Angle(T1) * (180 / Math.PI)
+            Now = Angle(T1) * (180 / Math.PI)
             T1.X = -X_DotPOS(RunNum)
             T1.Y = Y_DotPOS(RunNum)
-            NowREF = NiCamera.Angle(T1) * (180 / Math.PI)
+            NowREF = Angle(T1) * (180 / Math.PI)
             For i As Integer = 0 To Range.Length - 1
                 T1.X = -X_DotPOS(Range(i))
                 T1.Y = Y_DotPOS(Range(i))
-                TempAngle(i) = NiCamera.Angle(T1) * (180 / Math.PI)
+                TempAngle(i) = Angle(T1) * (180 / Math.PI)
             Next
             For i As Integer = 0 To TempAngle.Length - 1
                 ' If the target angle equals the current angle, neither case matches and only

@@ -1,17 +1,18 @@
 Partial Public Class XTDMCForm
     Inherits PLCAP.PLCForm
 
-    Private Sub LTDMCForm_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub LTDMCForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
 
         ' Closing clears the flag, so a reopened form starts from the not-loaded state.
         MyLoad = False
 
     End Sub
-    Private Sub LTDMCForm_Load(sender As Object, e As EventArgs)
+    Private Sub LTDMCForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Not Me.DesignMode Then
             If (XTControler.CardCount <= 0) Then
                 MsgBox("Not detected card,Monitoring prohibited!", 0, "Msg")
                 Me.Close()
+                Exit Sub
             End If
 
             MyLoad = False

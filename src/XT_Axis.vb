@@ -67,9 +67,9 @@ Public Class XT_Axis
 
     Friend MyBusyTemp As Boolean
     Friend MyBusyTickCount As Integer
-    Friend ReadOnly MyPosition1 As New LockDouble
-    Friend ReadOnly MyTarget_Position As New LockDouble
-    Friend ReadOnly MyCurrent_Speed As New LockDouble
+    Friend MyPosition1 As New LockDouble
+    Friend MyTarget_Position As New LockDouble
+    Friend MyCurrent_Speed As New LockDouble
     Friend MyPosition As Double
     Friend MyR_EL_P, MyR_EL_N As Boolean
     Friend MyRunState As XTControler.XT_RunState

@@ -10,6 +10,6 @@ cp "$OUT/libkernel32.so" src/bin/Debug/net48/
 # The runner is copied beside the tests, so that the program's start-up folder is the tests' folder.
 cp -n ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$OUT/" 2>/dev/null || true
 cd "$OUT"
-rm -rf Soft Data Config Back /dev/shm/_Soft_Supervise.pb
+rm -rf Soft Data Back /dev/shm/_Soft_Supervise.pb
 export MONO_IOMAP=all
 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"

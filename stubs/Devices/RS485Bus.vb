@@ -67,7 +67,7 @@ Namespace Devices
 
         Private Sub AnswerDtc(Line As String)
             Dim Body = Line.Substring(1, Line.Length - 3)
-            If Body.Length < 12 OrElse Checksum(Body) <> Line.Substring(Line.Length - 2) Then Exit Sub
+            If Body.Length < 10 OrElse Checksum(Body) <> Line.Substring(Line.Length - 2) Then Exit Sub
             Dim Address = Convert.ToByte(Body.Substring(0, 2), 16)
             Dim Controller As DtcController = Nothing
             If Not Controllers.TryGetValue(Address, Controller) Then Exit Sub
