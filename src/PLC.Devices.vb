@@ -2,8 +2,9 @@ Imports System.IO.Ports
 
 ''' <summary>
 ''' The device instances and their start. InitDevices creates and opens each device whose section
-''' in PLC.ConfigPath names a port or address (an empty value leaves the device out), and starts the
-''' polls that keep RS485, ST03D, ST06D and robot values current while the PLC runs.
+''' in PLC.ConfigPath names a port or address (an empty value leaves the device out; RS485 is always
+''' there, unopened, for its screen), and starts the polls that keep RS485, ST03D, ST06D and robot
+''' values current while the PLC runs.
 ''' </summary>
 Partial Public Class PLC
     Public Shared RS485 As RS485
@@ -31,12 +32,12 @@ Partial Public Class PLC
 
     ''' <summary>Call once after PLC.Init and PLC.Run.</summary>
     Public Shared Sub InitDevices()
+        RS485 = New RS485
         If Ini("Setting", "COM") <> "" Then
             PLCAP.RS485.DTC_Count = Val(Ini("Setting", "DTC_Count", "0"))
             PLCAP.RS485.ST03D_Count = Val(Ini("Setting", "ST03D_Count", "0"))
             PLCAP.RS485.DTC_BaudRate = Val(Ini("Setting", "DTC_BaudRate", "9600"))
             PLCAP.RS485.ST03D_BaudRate = Val(Ini("Setting", "ST03D_BaudRate", "9600"))
-            RS485 = New RS485
             WatchDataReceived(RS485)
             If RS485.Init() Then RS485Poll = StartPoll("RS485", RS485.Interval)
         End If

@@ -33,7 +33,7 @@ Public Class PLCCoreTests
     <Fact>
     Public Sub InstructionLibrary()
         ' A timer's output comes once its set value has run down in scans.
-        PLC.T(1).Tim(True, 5, TIM_Type._10ms, Dir._Sub)
+        PLC.T(1).Tim(True, 5, TIM_Type._10ms, Module1.Dir._Sub)
         For i = 1 To 5
             Assert.False(PLC.T(1).Out)
             PLC.T(1).Ex(10)
@@ -45,8 +45,8 @@ Public Class PLCCoreTests
         ' A counter counts rising edges to its set value.
         PLC.C(2).EV = 0
         For i = 1 To 3
-            PLC.CT(False, False, 2, 3, Dir._Add)
-            PLC.CT(True, False, 2, 3, Dir._Add)
+            PLC.CT(False, False, 2, 3, Module1.Dir._Add)
+            PLC.CT(True, False, 2, 3, Module1.Dir._Add)
         Next
         Assert.True(PLC.C(2).Out)
         ' A rising edge is seen once.
@@ -78,7 +78,7 @@ Public Class PLCCoreTests
     <Fact>
     Public Sub ScanAdvancesARunningTimer()
         Assert.True(PLC.Runing)
-        PLC.T(3).Tim(True, 10, TIM_Type._10ms, Dir._Sub)
+        PLC.T(3).Tim(True, 10, TIM_Type._10ms, Module1.Dir._Sub)
         Threading.Thread.Sleep(400)
         Assert.True(PLC.T(3).Out)
     End Sub

@@ -4,7 +4,7 @@
 set -eo pipefail
 cd "$(dirname "$0")/.."
 OUT=tests/bin/Debug/net48
-dotnet build tests/Tests.vbproj -nologo -v q
+dotnet build tests/Tests.vbproj -nologo -v q -clp:ErrorsOnly
 gcc -shared -fPIC -O2 -o "$OUT/libkernel32.so" stubs/native/kernel32.c -lpthread -lrt
 cp "$OUT/libkernel32.so" src/bin/Debug/net48/
 # The runner is copied beside the tests, so that the program's start-up folder is the tests' folder.

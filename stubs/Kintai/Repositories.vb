@@ -209,7 +209,8 @@ Namespace Kintai.Repositories
             t = If(Nullable.GetUnderlyingType(t), t)
             If t.IsEnum OrElse t Is GetType(Boolean) OrElse t Is GetType(Byte) OrElse t Is GetType(SByte) OrElse t Is GetType(Short) OrElse
                t Is GetType(UShort) OrElse t Is GetType(Integer) OrElse t Is GetType(UInteger) OrElse t Is GetType(Long) Then Return "INTEGER"
-            If t Is GetType(Single) OrElse t Is GetType(Double) OrElse t Is GetType(Decimal) Then Return "REAL"
+            If t Is GetType(Single) Then Return "REAL"
+            If t Is GetType(Double) OrElse t Is GetType(Decimal) Then Return "DOUBLE"
             Return "TEXT"
         End Function
 
