@@ -322,7 +322,7 @@ Partial Public Class NiCamera
 
     End Sub
 
-    Private Sub NiCamera_Resize(sender As Object, e As EventArgs)
+    Private Sub NiCamera_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         ' Keeps the image pane at the CCD_Height/CCD_Width ratio plus the button row and 2 pixels.
         ' Example: a 640-wide control with a 1280 × 960 ratio gives 480 plus the button height
         ' plus 2.

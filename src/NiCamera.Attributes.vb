@@ -50,7 +50,7 @@ Partial Public Class NiCamera
                     boolControl.Checked = CBool(a.GetValue)
                     boolControl.Visible = True
                 Case TypeOf a.GetValue Is String OrElse a.GetValue Is Nothing
-                    stringControl.Text = CStr(a.GetValue)
+                    stringControl.Text = Convert.ToString(a.GetValue)
                     stringControl.Visible = True
                 Case Else
                     Dim Whole = TypeOf a.GetValue Is Integer OrElse TypeOf a.GetValue Is Long OrElse TypeOf a.GetValue Is UInteger OrElse TypeOf a.GetValue Is Short
@@ -61,7 +61,7 @@ Partial Public Class NiCamera
             End Select
             boolControl.Enabled = a.Writable : commandControl.Enabled = a.Writable : stringControl.ReadOnly = Not a.Writable
             numericControl.Enabled = a.Writable : enumItemsBox.Enabled = a.Writable
-            attributeInfo.Text = a.Name & vbCrLf & If(TypeOf a Is ImaqdxCommandAttribute, "", CStr(a.GetValue)) & vbCrLf & If(a.Writable, "Read/Write", "Read only")
+            attributeInfo.Text = a.Name & vbCrLf & If(TypeOf a Is ImaqdxCommandAttribute, "", Convert.ToString(a.GetValue)) & vbCrLf & If(a.Writable, "Read/Write", "Read only")
         Catch ex As Exception
             attributeInfo.Text = ex.Message
         Finally

@@ -25,6 +25,7 @@ Partial Public Class PLC
     Public Shared OmronSensor As OmronDSComm
     Public Shared Confocal As LEConfocal
     Private Shared WithEvents RS485Poll As PLC_Timer, ST03DPoll As PLC_Timer, ST06DPoll As PLC_Timer
+    Private Shared RobotJogAddr As Double() = {}
 
     Private Shared Function Ini(Section As String, Key As String, Optional DefaultValue As String = "") As String
         Return GetINI(Section, Key, DefaultValue, ConfigPath)
@@ -130,8 +131,12 @@ Partial Public Class PLC
         End If
 
         ReDim Robots(Val(Ini("Robot", "Count", "0")) - 1)
+        ReDim RobotJogAddr(Robots.Length - 1)
         For i = 0 To Robots.Length - 1
             Robots(i) = New ToshibaRobot(Ini("Robot", "IP" & (i + 1), "127.0.0.1"), Val(Ini("Robot", "Port" & (i + 1), "0")))
+            Robots(i).PresetAngleAddr = Val(Ini("Robot", "PresetAngleAddr" & (i + 1), "0"))
+            Dim Jog = Ini("Robot", "JogAddr" & (i + 1))
+            RobotJogAddr(i) = If(Jog = "", -1, Val(Jog))
             Robots(i).TcpConnect()
             Robots(i).StartPoll()
         Next
@@ -143,6 +148,21 @@ Partial Public Class PLC
         If Ini("LEConfocal", "ParamFile") <> "" AndAlso LEConfocal.Init(Val(Ini("LEConfocal", "DeviceType", "0"))) AndAlso LEConfocal.DeviceCnt > 0 Then
             Confocal = New LEConfocal(0)
             Confocal.Open(Ini("LEConfocal", "ParamFile"), Ini("LEConfocal", "LWFile"))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The devices' part of one scan: the jog buttons of each robot with a JogAddr (X JogAddr+0.00
+    ''' to +0.07, its panel's buttons) and of each NT60 axis.
+    ''' </summary>
+    Friend Shared Sub DevicesScan()
+        For i = 0 To Robots.Length - 1
+            If RobotJogAddr(i) >= 0 Then Robots(i).JOG(RobotJogAddr(i), False, Robots(i).Coordinate)
+        Next
+        If NT60 IsNot Nothing Then
+            For Each a In NT60.Axis
+                NT60.JOG(True, a)
+            Next
         End If
     End Sub
 

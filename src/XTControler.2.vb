@@ -490,6 +490,7 @@ Partial Public Class XTControler
         If PLC.DFN(Axis.JOG_N OrElse Axis.JOG_Nx, Axis.JogTemp(1)) Then
             If Axis.Jog_Link_AxisNum >= 0 Then
                 If Axis.JOG_N OrElse Axis.JOG_Nx Then
+                    Axis.JOG_Nx = False
                     If XT_Axis.JOG_Fast_Flag Then
                         XT_Line2_1(Axis, Card.Axis(Axis.Jog_Link_AxisNum), Axis.Position - Axis.Jog_fStep, Card.Axis(Axis.Jog_Link_AxisNum).Position - Axis.Jog_fStep, Axis.JOG_Fast, 0)
                         XT_MotionControler_Client_Lib.XT_Controler.TILLTIME(0, 200)

@@ -217,7 +217,7 @@ SCREW=5"
                 IO.File.WriteAllText(PLC.ConfigPath, OwnLayout)
                 Assert.True(PLC.InitMotion())
                 ' The unknown entry adds no node, so slot 6 becomes the fifth; an empty slot is written back as NULL.
-                Assert.Equal({Node_Type.VirtualAxis4, Node_Type.EncoderX8Y8, Node_Type.HandWheel, Node_Type.Axis6, Node_Type.X6Y4, Node_Type.AIAO, Node_Type.Null}, Enumerable.Range(0, 7).Select(Function(i) Card.GetNodeMode(i)))
+                Assert.Equal("VirtualAxis4 EncoderX8Y8 HandWheel Axis6 X6Y4 AIAO Null", String.Join(" ", Enumerable.Range(0, 7).Select(Function(i) Card.GetNodeMode(i))))
                 Assert.Equal(62, Card.NodeCount)
                 Assert.Equal("NULL", GetINI("TOOLS", "NODE#8", "", PLC.ConfigPath))
                 Assert.Equal({4, 6, 4, 6}, {Card.Axis.Where(Function(a) a.Type = XT_Axis.AxisType.Virtual).Count, Card.Axis.Where(Function(a) a.NodeNum = 4).Count, Card.EncoderCount, Card.IoNode(4).X.Length})

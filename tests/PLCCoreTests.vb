@@ -25,8 +25,11 @@ Public Class PLCCoreTests
         Assert.Equal(1234US, PLC.SaveBase.ReadUInt16(SaveBase.DT_No + 20))
         PLC.SaveBase.Save()
         PLC.DT(10).U = 999
+        PLC.Run_Stop()
+        Threading.Thread.Sleep(100)
         PLC.SaveBase.CloseAll()
         PLC.SaveBase = New SaveBase()
+        PLC.Run()
         Assert.Equal(1234US, PLC.DT(10).U)
     End Sub
 

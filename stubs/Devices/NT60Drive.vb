@@ -1,8 +1,8 @@
 ' Stand-in for NT60 stepper drives on a Modbus RTU line (a ModbusSlave with the drive's registers):
-' status word 1 (bit 0 enabled, 4 homed, 5 ready, 10 powered), position in registers 8-9 (low
-' word first, pulses), 10000 pulses a turn (register 24). Input 6 set to 36 (register 65) enables and 4 disables; 4 in register 287
-' homes (position 0); a start in register 18 (1 or 2) moves at once to the target in registers
-' 73-74 (register 84 = 0 absolute, 1 relative). Speeds and other parameters are only held.
+' status word 1 (bit 0 enabled, 4 homed, 5 ready, 10 powered), position in registers 8-9 (low word
+' first, pulses), 10000 pulses a turn (register 24). Input 6 set to 36 (register 65) enables and 4
+' disables; 4 in register 287 homes (position 0); a start in register 18 (1 or 2) moves at once to
+' the target in registers 73-74 (register 84: 0 absolute, 1 relative). Other parameters are held.
 Namespace Devices
     Public Class NT60Drive
         Inherits ModbusSlave

@@ -1,4 +1,4 @@
-' Stand-in plumbing for the serial devices below: a device opens its end of a serial line (on Linux
+' Stand-in base for the serial device stand-ins in this folder: a device opens its end of a line (on Linux
 ' the other end of a socat pseudo-terminal pair, e.g. "COM3s" beside the program's "COM3"; under
 ' Mono that needs MONO_CONFIG=stubs/serial/mono-serial.config), collects what arrives and answers.
 ' Start/Stop run it in the caller's process on a background thread.

@@ -83,6 +83,8 @@ static int shm_name(const uint16_t *name, char *out, size_t size)
 {
     size_t n = 0;
     out[n++] = '/';
+    /* KERNEL32_SESSION names a session, as Windows keeps one namespace a session. */
+    for (const char *s = getenv("KERNEL32_SESSION"); s && *s && n + 2 < size; s++) out[n++] = *s;
     for (; *name; name++) {
         uint16_t c = *name;
         if (n + 4 >= size) return -1;
