@@ -97,6 +97,7 @@ Partial Public Class PLC
             Directory.CreateDirectory(d)
         Next
         SaveBase = New SaveBase()
+        LoginName = ""
         Language.CurrentLanguage = Language.SysLanguage
     End Sub
 
@@ -126,6 +127,7 @@ Partial Public Class PLC
                 T(i).Ex(Interval)
             Next
             MotionScan()
+            DevicesScan()
         End SyncLock
     End Sub
 
