@@ -12,6 +12,7 @@ gcc -shared -fPIC -O2 -o "$OUT/libkernel32.so" stubs/native/kernel32.c -lpthread
 # The runner is copied beside the tests, so that the program's start-up folder is the tests' folder.
 cp -n ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$OUT/" 2>/dev/null || true
 cd "$OUT"
-rm -rf Soft Data Back
+rm -rf Soft Back
+find Data -mindepth 1 -maxdepth 1 ! -name Images -exec rm -rf {} + 2>/dev/null || true
 export MONO_IOMAP=all MONO_CONFIG="$ROOT/stubs/serial/mono-serial.config" KERNEL32_SESSION="${BUILD_DIR:+$(basename "$BUILD_DIR")}"
 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
