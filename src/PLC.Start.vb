@@ -10,7 +10,7 @@ Partial Public Class PLC
     Public Shared SaveBase As SaveBase
     Public Shared WithEvents DoWork As PLC_Timer
     ''' <summary>Scan period in ms.</summary>
-    Public Shared Interval As Integer = 10
+    Public Shared Interval As Integer = 20
     Public Shared ReadOnly MainSl As New Object
     Private Shared RuningT As Boolean
 

@@ -245,7 +245,7 @@ Partial Public Class XTControler
                 CenPos(1) = CenPosY
                 ' 1 - Arc_Dir flips the value sent, e.g. an Arc_Dir of 0 is passed as 1 and 1 as
                 ' 0.
-                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Vel, Circle, 0, -1, Index)
+                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Circle, Vel, 0, -1, Index)
                 ' The third argument uses Card.MaxInterpolationGroup, not the shared
                 ' MaxInterpolationGroup field; e.g. iDMC 1 with 4 groups gives 5. None of the
                 ' three curve calls has its result checked.
@@ -268,7 +268,7 @@ Partial Public Class XTControler
                 CenPos(0) += AxisX.Target_Position
                 CenPos(1) += AxisY.Target_Position
 
-                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Vel, Circle, 0, -1, Index)
+                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Circle, Vel, 0, -1, Index)
                 XT_MotionControlerExtend_Client_Lib.XT_Controler.Exec_Curve(iDMC, iDMC, iDMC + Card.MaxInterpolationGroup, 1)
 
 
@@ -350,7 +350,7 @@ Partial Public Class XTControler
                 CenPos(0) = CenPosX
                 CenPos(1) = CenPosY
 
-                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Vel, Circle, 0, -1, Index)
+                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Circle, Vel, 0, -1, Index)
                 XT_MotionControlerExtend_Client_Lib.XT_Controler.Exec_Curve(iDMC, iDMC, iDMC + Card.MaxInterpolationGroup, 1)
 
 
@@ -370,7 +370,7 @@ Partial Public Class XTControler
                 CenPos(0) += AxisX.Target_Position
                 CenPos(1) += AxisY.Target_Position
 
-                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Vel, Circle, 0, -1, Index)
+                XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_Arc_Center(iDMC, Axis.Length, Axis, CenPos, TargetPos, 1 - Arc_Dir, Circle, Vel, 0, -1, Index)
                 XT_MotionControlerExtend_Client_Lib.XT_Controler.Exec_Curve(iDMC, iDMC, iDMC + Card.MaxInterpolationGroup, 1)
 
 
