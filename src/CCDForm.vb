@@ -140,6 +140,7 @@ Public Class CCDForm
             Pos.X = 0
             Pos.Y = 0
             Pos.C = 0
+            Axis_Pos = New BaseStructure.XYPosition
             X.Value = 0
             Y.Value = 0
             AxCWIMAQViewer1.Image.Overlays.Default.Clear()

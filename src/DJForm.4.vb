@@ -78,7 +78,7 @@ Partial Public Class DJForm
                     ' starts, always taking the front row. The grid is cleared and Save1 runs
                     ' before the first row is appended.
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                     Save1()
 
@@ -221,7 +221,7 @@ Partial Public Class DJForm
                     Next
                     Dim LineList = ITOAlgorithms.DJ_ITO(m_Produc, Rect, {DefaultValue.Up_Spare, DefaultValue.Down_Spare}, DefaultValue.LeftRight_Spare, DefaultValue.IC_UpDown_Spare, DefaultValue.IC_LeftRight_Spare, DefaultValue.DotMaxWidth, DefaultValue.DotMaxWidthFailover)
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                     Save1()
 
@@ -409,7 +409,7 @@ Partial Public Class DJForm
                             Line(index).END_Y = 0
                         Next
                         For i = 0 To DotTableBindingSource.Count - 1
-                            DotTableDataGridView.Rows.RemoveAt(0)
+                            DotTableBindingSource.RemoveAt(0)
                         Next
 
 
@@ -500,7 +500,7 @@ Partial Public Class DJForm
                             Line(index).END_Y = 0
                         Next
                         For i = 0 To DotTableBindingSource.Count - 1
-                            DotTableDataGridView.Rows.RemoveAt(0)
+                            DotTableBindingSource.RemoveAt(0)
                         Next
 
                         Save1()
@@ -588,7 +588,7 @@ Partial Public Class DJForm
                     End If
                 Case Type.Ag_Dot
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()
@@ -663,7 +663,7 @@ Partial Public Class DJForm
                     End If
                 Case Type.Ag_LineUP
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()
@@ -743,7 +743,7 @@ Partial Public Class DJForm
                     End If
                 Case Type.Ag_LineDown
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()
@@ -820,7 +820,7 @@ Partial Public Class DJForm
                     End If
                 Case Type.Ag_Line
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()
@@ -915,7 +915,7 @@ Partial Public Class DJForm
 
                 Case Type.Vision
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()
@@ -960,7 +960,7 @@ Partial Public Class DJForm
                 ' run.
                 Case Type.TV
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
 
                     Save1()

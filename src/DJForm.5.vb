@@ -6,9 +6,9 @@ Partial Public Class DJForm
     Public EditStr As List(Of String) '自定义命令的容器
     Public MaxSpeed As Double '最大的开放速度
     Public Vision_EN, Adjust_EN As Boolean
-    Private DeleteCount As Integer '删除标记
+    Private DeleteCount As Integer = -1 '删除标记
     Private DeleteTag As Boolean '删除的指针
-    Private ReadOnly TableData(), TableData1() As Table
+    Private ReadOnly TableData(9), TableData1(9) As Table
 
     Private Sub CAD_Auto(ByRef sourceDataTable As DataTable, ByVal Result As List(Of Object))
         Dim DJ_Init_Ptr As Dispensing.DJ_Init
@@ -25,7 +25,7 @@ Partial Public Class DJForm
             For i As Integer = 0 To DotTableBindingSource.Count - 1
                 ' The loop bound is read once, so this removes every row that was there at the
                 ' start, always taking the first one.
-                DotTableDataGridView.Rows.RemoveAt(0)
+                DotTableBindingSource.RemoveAt(0)
             Next i
             Save1()
             '添加数据
@@ -227,7 +227,7 @@ Partial Public Class DJForm
                         For i = TableData(DeleteCount).Rows.Count To sourceDataTable.Rows.Count - 1
                             ' Rows are removed through the grid at a fixed index, so each pass
                             ' removes the next surplus row.
-                            DotTableDataGridView.Rows.RemoveAt(TableData(DeleteCount).Rows.Count)
+                            DotTableBindingSource.RemoveAt(TableData(DeleteCount).Rows.Count)
                         Next
                     Case sourceDataTable.Rows.Count = TableData(DeleteCount).Rows.Count
                         '无变化
@@ -253,7 +253,7 @@ Partial Public Class DJForm
                 If sourceDataTable.Rows.Count > 0 Then
                     '清空数据
                     For j As Integer = 0 To sourceDataTable.Rows.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                 End If
             End If
@@ -285,7 +285,7 @@ Partial Public Class DJForm
                         Next i
                         '删除多余数量
                         For i = TableData1(DeleteCount).Rows.Count To sourceDataTable.Rows.Count - 1
-                            DotTableDataGridView.Rows.RemoveAt(TableData1(DeleteCount).Rows.Count)
+                            DotTableBindingSource.RemoveAt(TableData1(DeleteCount).Rows.Count)
                         Next
                     Case sourceDataTable.Rows.Count = TableData1(DeleteCount).Rows.Count
                         '无变化
@@ -311,7 +311,7 @@ Partial Public Class DJForm
                 If sourceDataTable.Rows.Count > 0 Then
                     '清空数据
                     For j As Integer = 0 To sourceDataTable.Rows.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                 End If
             End If

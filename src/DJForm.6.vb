@@ -101,7 +101,7 @@ Partial Public Class DJForm
                     ' The text is kept before the row is removed, so a cut row can still be pasted
                     ' or inserted.
                     PasteStr = CStr(DotTableDataGridView.SelectedRows(0).Cells(1).Value)
-                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                     Save1()
                     Notes1(DotTableDataGridView)
                     粘贴ToolStripMenuItem1.Enabled = True
@@ -124,7 +124,7 @@ Partial Public Class DJForm
                 If DotTableDataGridView.SelectedRows.Count > 0 Then
                     Notes(DotTableDataGridView)
                     PasteStr = CStr(DotTableDataGridView.SelectedRows(0).Cells(1).Value)
-                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                     Save1()
                     Notes1(DotTableDataGridView)
                     粘贴ToolStripMenuItem1.Enabled = True
@@ -169,7 +169,7 @@ Partial Public Class DJForm
                     ' renumbered below.
                     Select Case DotTableDataGridView.SelectedRows.Count
                         Case 1
-                            DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                            DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                         Case Is > 1
                             ' SelectedRows order follows the way the selection was made. Comparing
                             ' column 0 of its last and first entries tells which way the block
@@ -178,11 +178,11 @@ Partial Public Class DJForm
                                 For i = 0 To DotTableDataGridView.SelectedRows.Count - 1
                                     ' Each RemoveAt at the same Position lets the next row slide
                                     ' into that slot, so repeating it clears the block downward.
-                                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                                 Next
                             Else
                                 For i = 0 To DotTableDataGridView.SelectedRows.Count - 1
-                                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position - DotTableDataGridView.SelectedRows.Count - 1)
+                                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position - DotTableDataGridView.SelectedRows.Count - 1)
                                 Next
                             End If
 
@@ -206,15 +206,15 @@ Partial Public Class DJForm
                     Notes(DotTableDataGridView)
                     Select Case DotTableDataGridView.SelectedRows.Count
                         Case 1
-                            DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                            DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                         Case Is > 1
                             If CInt(DotTableDataGridView.SelectedRows(DotTableDataGridView.SelectedRows.Count - 1).Cells(0).Value) > CInt(DotTableDataGridView.SelectedRows(0).Cells(0).Value) Then
                                 For i = 0 To DotTableDataGridView.SelectedRows.Count - 1
-                                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position)
+                                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position)
                                 Next
                             Else
                                 For i = 0 To DotTableDataGridView.SelectedRows.Count - 1
-                                    DotTableDataGridView.Rows.RemoveAt(DotTableBindingSource.Position - DotTableDataGridView.SelectedRows.Count - 1)
+                                    DotTableBindingSource.RemoveAt(DotTableBindingSource.Position - DotTableDataGridView.SelectedRows.Count - 1)
                                 Next
                             End If
                     End Select
@@ -238,7 +238,7 @@ Partial Public Class DJForm
                     ' VB reads the For bound once, so this runs the starting Count times. Each
                     ' pass removes index 0, so the shrinking count does not stop the loop early.
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                     Save1()
                     Notes1(DotTableDataGridView)
@@ -249,7 +249,7 @@ Partial Public Class DJForm
                 If DotTableBindingSource.Count > 0 Then
                     Notes(DotTableDataGridView)
                     For i = 0 To DotTableBindingSource.Count - 1
-                        DotTableDataGridView.Rows.RemoveAt(0)
+                        DotTableBindingSource.RemoveAt(0)
                     Next
                     Save1()
                     Notes1(DotTableDataGridView)

@@ -23,7 +23,7 @@ Partial Public Class DJForm
   Private RoiMove As Boolean
   Private ArrayTempX() As Double
   Private ArrayTempY() As Double
-  Private ReadOnly DJ_Array As List(Of Dispensing.DJ_Array)
+  Private ReadOnly DJ_Array As New List(Of Dispensing.DJ_Array)
 
   Private Sub AddPoint(Obj As Object)
     Dim a As Dispensing.DJ_Move

@@ -125,14 +125,15 @@ Public Class EFD_PulseValve
     End Sub
 
     ''' <summary>
-    ''' A reply is accepted only when it contains "(" and "~72" and does not contain "NG". Before
+    ''' A reply is accepted only when it contains "(", ends in "~72" and its line end (so a reply
+    ''' still arriving is waited for) and does not contain "NG". Before
     ''' any command has set Ack_Str it is Nothing, so Contains throws and this returns False.
     ''' </summary>
     Private Function CRC_Return(ByRef Data As String) As Boolean
         Try
             If (Ack_Str.Contains("NG")) Then Return False
             If (Not Ack_Str.Contains("(")) Then Return False
-            If (Not Ack_Str.Contains("~72")) Then Return False
+            If (Ack_Str.Length < 4 OrElse Ack_Str.Substring(Ack_Str.Length - 4, 3) <> "~72") Then Return False
             If (Ack_Str.Length >= 6) Then
                 ' The first 2 and last 4 characters are dropped. For example, a 20-character reply
                 ' yields characters 2 to 15, which is 14 characters. A reply of fewer than 6

@@ -40,8 +40,8 @@ Public Class MainForm
                                   End Sub)
         End If
         Dim Lang = Item("语言")
-        Add(Lang, "中文", Sub() Language.SysLanguage = Language.LanguageEnum.中文)
-        Add(Lang, "英文", Sub() Language.SysLanguage = Language.LanguageEnum.英文)
+        Add(Lang, "中文", Sub() ChooseLanguage(Language.LanguageEnum.中文))
+        Add(Lang, "英文", Sub() ChooseLanguage(Language.LanguageEnum.英文))
         Add(Item("帮助"), "关于", Sub() Open(New About, True))
         AddPage("配方", PLC.Product1)
         For Each Camera In PLC.Cam
@@ -76,6 +76,15 @@ Public Class MainForm
         Else
             f.Show(Me)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Switches the language: this process owns the PLC memory, so it writes the language byte there,
+    ''' then Language relabels the open screens.
+    ''' </summary>
+    Public Shared Sub ChooseLanguage(Lang As Language.LanguageEnum)
+        PLC.SaveBase.Write(SaveBase.Language_No, CByte(Lang))
+        Language.SysLanguage = Lang
     End Sub
 
     ''' <summary>Opens the program editor of dispensing head n with its step names and limits.</summary>

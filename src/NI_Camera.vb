@@ -25,6 +25,7 @@ Partial Public Class NIForm
         Dim Snapshot As New NationalInstruments.Vision.VisionImage
         Try
             Algorithms.Copy(Me.AxCWIMAQViewer2.Image, Snapshot)
+            IO.Directory.CreateDirectory(AppDataPath & "\" & CStr(DT(Product1.Addr).S) & "\" & NiCamera.CameraNum)
             Select Case SelectedIndex
                 Case 1
                     Dim point1 As New NationalInstruments.Vision.PointContour

@@ -156,9 +156,12 @@ Partial Public Class PLC
     ''' to +0.07, its panel's buttons) and of each NT60 axis.
     ''' </summary>
     Friend Shared Sub DevicesScan()
+        ' JOG uses the internal timers from InternalTimAddr, as Cylinder does.
+        Tim_Internal = True
         For i = 0 To Robots.Length - 1
             If RobotJogAddr(i) >= 0 Then Robots(i).JOG(RobotJogAddr(i), False, Robots(i).Coordinate)
         Next
+        Tim_Internal = False
         If NT60 IsNot Nothing Then
             For Each a In NT60.Axis
                 NT60.JOG(True, a)

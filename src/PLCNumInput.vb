@@ -57,7 +57,7 @@ Partial Public Class PLCNumInput
             ' Decimal, hexadecimal and time modes show no fractional part. The field is written
             ' directly, so Text is not reformatted here.
             Select Case value
-                Case ShowModeEnum.十进制, ShowModeEnum.十六进制, ShowModeEnum.时间型
+                Case ShowModeEnum.十六进制, ShowModeEnum.时间型
                     MyDecimalPlaces = 0
             End Select
         End Set

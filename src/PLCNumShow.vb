@@ -50,7 +50,7 @@ Public Class PLCNumShow
             ' decimal, hex and binary. Other modes keep the current places.
             MyShowMode = value
             Select Case value
-                Case ShowModeEnum.十进制, ShowModeEnum.HEX, ShowModeEnum.二进制
+                Case ShowModeEnum.HEX, ShowModeEnum.二进制
                     MyDecimalPlaces = 0
                 Case Else
 

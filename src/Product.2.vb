@@ -178,8 +178,8 @@ Partial Public Class Product
                 ' it is empty and an empty file is written.
                 Dim FileData2Excel(Count * 2 - 1) As Byte
                 For I As Integer = 0 To Count - 1
-                    FileData2Excel(I * 2) = CByte(PLC.DT(StartAddr + I)(0))
-                    FileData2Excel(I * 2 + 1) = CByte(PLC.DT(StartAddr + I)(1))
+                    FileData2Excel(I * 2) = CByte(PLC.DT(StartAddr + I).U And &HFF)
+                    FileData2Excel(I * 2 + 1) = CByte(PLC.DT(StartAddr + I).U >> 8)
                 Next
                 ' FileMode.Create replaces any file with the same name in the chosen folder.
                 fsm = New FileStream(FolderBrowserDialog1.SelectedPath & "\基恩士数据.bin", FileMode.Create, FileAccess.Write)

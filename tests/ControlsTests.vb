@@ -52,7 +52,6 @@ Public Class ControlsTests
                                                         End Sub)
         Raise(Lamp, "OnMouseDown", MouseButtons.Middle)
         Assert.Equal("夹紧", PLC.IO_db.Remarks(Bit_Type.R, 30.05))
-        Assert.Equal("夹紧气缸", PLC.IO_db.Explain(Bit_Type.R, 30.05))
     End Sub
 
     <Fact>

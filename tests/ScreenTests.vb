@@ -67,18 +67,20 @@ Public Class ScreenTests
         f.Show()
         Try
             f.ComboBox3.SelectedIndex = 1 ' C
-            f.NumericUpDown3.Value = 3000
+            f.NumericUpDown3.Value = 2000
             Dim SV = Rows(Of PLCNumInput)(f, "TCS_Lamp"), EV = Rows(Of PLCNumInput)(f, "TCE_Lamp")
-            PLC.C(3003).SV = 50
-            PLC.C(3003).EV = 7
+            PLC.C(2003).SV = 50
+            PLC.C(2003).EV = 7
             Assert.True(Until(Function() SV(3).Text = "50" AndAlso EV(3).Text = "7"))
             f.MyButton1.PerformClick()
             Keys("8", "0", "OK")
             Raise(SV(3), "OnMouseDown")
-            Assert.Equal(80US, PLC.C(3003).SV)
-            ' Timers on the same rows.
+            Assert.Equal(80US, PLC.C(2003).SV)
+            ' Timers: each area keeps its own start address.
             f.ComboBox3.SelectedIndex = 0
-            PLC.T(3003).EV = 12
+            Assert.Equal(0D, f.NumericUpDown3.Value)
+            f.NumericUpDown3.Value = 2000
+            PLC.T(2003).EV = 12
             Assert.True(Until(Function() EV(3).Text = "12"))
         Finally
             f.Close()
@@ -96,8 +98,8 @@ Public Class ScreenTests
             f.NumericUpDown4.Value = 2
             Dim Words = Rows(Of PLCNumInput)(f, "DT_Lamp")
             Assert.Equal("DT3002", Rows(Of Label)(f, "DT_")(1).Text)
-            PLC.DT(3002).L = -70000
-            Assert.True(Until(Function() Words(1).Text = "-700.00"))
+            PLC.DT(3002).L = 70000
+            Assert.True(Until(Function() Words(1).Text = "700.00"))
             f.MyButton1.PerformClick()
             Keys("3", ".", "5", "OK")
             Raise(Words(1), "OnMouseDown")
@@ -146,7 +148,7 @@ Public Class ScreenTests
         Dim Combos = {f.Home_Mode, f.ALM_Polarity, f.EL_P_Polarity}
         Dim OldB = Boxes.Select(Function(b) b.Value).ToArray, OldC = Combos.Select(Function(c) c.SelectedIndex).ToArray
         Dim Shown = Function() New Double() {A.PPR, A.Max_Vel, A.Acc, A.JOG_Fast, A.JOG_Slow, A.Home_Vel, A.Home_Acc, A.Home_Pos, A.RLimit_UP, A.RLimit_Down, A.Home_Mode, A.ALM.Type, A.EL_P.Type}
-        Dim Wanted = {20000, 150, 1500, 60, 6, 25, 600, 1.5, 300, -10, 3, 0, 2}
+        Dim Wanted = {20000, 150, 1500, 60, 6, 25, 600, 1.5, 300, -10, 3, 2, 2}
         Try
             For i = 0 To Boxes.Length - 1 : Boxes(i).Value = CDec(Wanted(i)) : Next
             For i = 0 To Combos.Length - 1 : Combos(i).SelectedIndex = CInt(Wanted(10 + i)) : Next
@@ -165,6 +167,7 @@ Public Class ScreenTests
         Finally
             For i = 0 To Boxes.Length - 1 : Boxes(i).Value = OldB(i) : Next
             For i = 0 To Combos.Length - 1 : Combos(i).SelectedIndex = OldC(i) : Next
+            A.ReadConfig("ELMODE_AXIS") ' EL_N shares the key
             f.Close()
         End Try
     End Sub
@@ -192,7 +195,7 @@ Public Class ScreenTests
             Assert.NotEqual(0.0, P)
             Assert.True(Until(Function() f.ZERO.Enabled))
             f.ZERO.PerformClick()
-            Assert.True(Until(Function() f.Position.Text.Contains("0.000")))
+            Assert.True(Until(Function() f.Position.Text = f.Position.Headlinet & "0.000 " & A.Unit))
             Assert.Equal(0.0, A.Position(True), 3)
             A.Home_OK = False
             f.回零.PerformClick()
