@@ -7,6 +7,7 @@ Public Module Program
     Public Sub Start()
         If Started Then Return
         Started = True
+        Application.SetUnhandledExceptionMode(UnhandledExceptionMode.ThrowException)
         MainForm.Start()
         StartRanScan = PLC.PLCRun
         Dog.DogCheck.EN_DoWork.Stop()

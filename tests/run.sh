@@ -15,4 +15,4 @@ cd "$OUT"
 rm -rf Soft Back
 find Data -mindepth 1 -maxdepth 1 ! -name Images -exec rm -rf {} + 2>/dev/null || true
 export MONO_IOMAP=all MONO_CONFIG="$ROOT/stubs/serial/mono-serial.config" KERNEL32_SESSION="${BUILD_DIR:+$(basename "$BUILD_DIR")}"
-xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
+timeout 1500 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
