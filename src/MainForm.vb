@@ -96,7 +96,8 @@ Public Class MainForm
             .CopyStr = Enumerable.Range(0, PLC.Dis.Length).Where(Function(i) i <> n).Select(Function(i) CUInt(i)).ToList,
             .MaxSpeed = 1000,
             .UserDJ = _User.调机员,
-            .L = 10
+            .L = 10,
+            .ImageBuffer = New Global.Vision.VisionImage
         }
         Open(f, False)
     End Sub
@@ -115,6 +116,11 @@ Public Class MainForm
         PLC.Product1.Init()
         PLC.InitCameras()
         PLC.InitDispensing()
+        ' The folders where the heads keep the current recipe's programs.
+        Dim Recipe = PLC.DT(PLC.Product1.Addr).S
+        For Each d In {"DJ\" & Recipe, "Data\Recovery\" & Recipe}.Concat(Enumerable.Range(0, PLC.Dis.Length).Select(Function(i) "DotData\" & Recipe & "\" & i))
+            IO.Directory.CreateDirectory(PLC.AppDataPath & d)
+        Next
         If Licensed Then
             PLC.Run()
             PLC.RunCameras()

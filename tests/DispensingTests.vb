@@ -13,8 +13,7 @@ Public Class DispensingTests
 
     Public Sub New()
         Program.Start()
-        If PLC.Product1 Is Nothing Then PLC.Product1 = New Product : PLC.Product1.Init()
-        ' As the start does after the motion controller (again if another test set up a new one).
+        ' The start made them; again when another test has set up the motion controller anew.
         If PLC.Dis.Length = 0 OrElse PLC.Dis(0).AxisX(0) IsNot XTControler.Card.Axis(0) Then PLC.InitDispensing()
         D = PLC.Dis(0)
         For i = 0 To 2
