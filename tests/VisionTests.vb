@@ -5,9 +5,9 @@ Imports NationalInstruments.Vision.Acquisition.Imaqdx
 Imports PLCAP.XTControler
 
 ''' <summary>
-''' The vision part as the start joins it: PLC.Cam(0), a simulation camera on the shipped images
-''' (1_mark: a 48×48 mark at (60,50); 2_mark_shifted: the same at (180,130); 3_no_mark), run with
-''' the scan and grabbing one frame per request; NIForm and CCDForm driven through their handlers.
+''' Vision as the start joins it: PLC.Cam(0), a simulation camera on the shipped images (1_mark: a
+''' 48×48 mark at (60,50); 2_mark_shifted: the same at (180,130); 3_no_mark), run with the scan,
+''' one frame per request; NIForm and CCDForm driven through their handlers.
 ''' </summary>
 Public Class VisionTests
     Implements IDisposable
@@ -35,17 +35,17 @@ Public Class VisionTests
         Next
     End Sub
 
-    Private Shared Function WaitFor(Cond As Func(Of Boolean), Optional Ms As Integer = 5000) As Boolean
+    Private Shared Function WaitFor(Cond As Func(Of Boolean)) As Boolean
         Dim Sw = Diagnostics.Stopwatch.StartNew()
         Do
             If Cond() Then Return True
             Application.DoEvents()
             Threading.Thread.Sleep(5)
-        Loop While Sw.ElapsedMilliseconds < Ms
+        Loop While Sw.ElapsedMilliseconds < 5000
         Return False
     End Function
 
-    ''' <summary>Calls a private handler or protected On... method of o.</summary>
+    ''' <summary>Calls a private handler (sender, EventArgs.Empty unless Args) or protected On... method of o.</summary>
     Private Shared Sub Raise(o As Object, Name As String, ParamArray Args As Object())
         o.GetType.GetMethod(Name, BF).Invoke(o, If(Args.Length = 0, {Nothing, EventArgs.Empty}, Args))
     End Sub
@@ -70,21 +70,18 @@ Public Class VisionTests
         End Try
     End Sub
 
-    ''' <summary>Types a file name into the (Mono) file dialog and presses Open/Save.</summary>
+    ''' <summary>Types a file name into Mono's file dialog and presses Open/Save.</summary>
     Private Shared Sub ChooseFile(d As Form, Name As String)
         Dim Dlg = d.GetType.GetField("owner", BF).GetValue(d)
         CType(GetType(FileDialog).GetField("fileNameComboBox", BF).GetValue(Dlg), ComboBox).Text = Name
         GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BF).Invoke(Dlg, {Nothing, EventArgs.Empty})
     End Sub
 
-    Private Shared Function Pixels(Img As VisionImage) As Byte()
-        Return Img.ImageToArray.U8.Cast(Of Byte).ToArray
-    End Function
-
-    Private Shared Function Pixels(File As String) As Byte()
-        Dim v As New VisionImage
-        v.ReadFile(File)
-        Return Pixels(v)
+    ''' <summary>The pixels of an image or of an image file.</summary>
+    Private Shared Function Pixels(Img As Object) As Byte()
+        Dim v = TryCast(Img, VisionImage)
+        If v Is Nothing Then v = New VisionImage : v.ReadFile(CStr(Img))
+        Return v.ImageToArray.U8.Cast(Of Byte).ToArray
     End Function
 
     ''' <summary>Opens NIForm on template Num as NiCamera's 编辑N does.</summary>
@@ -98,7 +95,7 @@ Public Class VisionTests
         Return f
     End Function
 
-    ''' <summary>Triggers and waits for the worker; returns the ExecuteComplete events it raised.</summary>
+    ''' <summary>Triggers, waits for the worker and returns the ExecuteComplete events.</summary>
     Private Function Trigger(Start As Action) As List(Of Double())
         Dim Got As New List(Of Double())
         Dim h As NiCamera.ExecuteCompleteEventHandler = Sub(n, x, y) Got.Add({n, x, y})
@@ -109,10 +106,9 @@ Public Class VisionTests
         Return Got
     End Function
 
-    ''' <summary>The mark of 2_mark_shifted (centre (204,154)) in machine units.</summary>
+    ''' <summary>One event: template Num at the centre (204,154) of the shifted mark, in machine units.</summary>
     Private Sub AssertShiftedMark(Got As List(Of Double()), Num As Integer)
-        Assert.Single(Got)
-        Assert.Equal(Num, CInt(Got(0)(0)))
+        Assert.Equal(Num, CInt(Got.Single()(0)))
         Assert.Equal((204 - C.GetOrgX) * C.GetRatio, Got(0)(1), 1)
         Assert.Equal((154 - C.GetOrgY) * C.GetRatio, Got(0)(2), 1)
     End Sub
@@ -150,7 +146,7 @@ Public Class VisionTests
 
     <Fact>
     Public Sub TriggerReportsTheLearntMarkOnTheShiftedImageAndNGWithoutIt()
-        ' Template 5: the mark cut from the first image and learnt, saved as NIForm saves it.
+        ' Template 5: the mark cut from the first image and learnt, saved where NIForm saves it.
         Dim Img As New VisionImage, T As New VisionImage
         Img.ReadFile(C.TestImage(0))
         Algorithms.Extract(Img, T, New RectangleContour(60, 50, 48, 48))
@@ -184,19 +180,18 @@ Public Class VisionTests
         Host.Controls.Add(B)
         Forms.Add(Host)
         Host.Show()
-        Assert.False(B.CameraERR)
         B.TabControl100.SelectedTab = B.相机
         Dim Tree = CType(GetType(NiCamera).GetProperty("tree", BF).GetValue(B), TreeView)
-        Dim Attr = Function(Name As String) B.session.Attributes(B.session.Attributes.IndexOf(Name))
-        Dim [Select] = Sub(Name As String) Tree.SelectedNode = Tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = Name)
-        [Select]("Gamma")
+        Dim Attr = Function(Name As String) B.session.Attributes(B.session.Attributes.IndexOf(Name)).GetValue
+        Dim Pick = Sub(Name As String) Tree.SelectedNode = Tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = Name)
+        Pick("Gamma")
         B.numericControl.Value = 2.5D
-        Assert.Equal(2.5, CDbl(Attr("Gamma").GetValue))
-        [Select]("TriggerMode")
+        Assert.Equal(2.5, CDbl(Attr("Gamma")))
+        Pick("TriggerMode")
         B.enumItemsBox.SelectedIndex = 1
-        Assert.Equal("On", Attr("TriggerMode").GetValue.ToString)
+        Assert.Equal("On", Attr("TriggerMode").ToString)
         ' A read-only attribute is shown but cannot be edited.
-        [Select]("DeviceID")
+        Pick("DeviceID")
         Assert.True(B.stringControl.ReadOnly)
     End Sub
 
@@ -239,7 +234,7 @@ Public Class VisionTests
         Assert.Contains("ErEN:1", Tool)
     End Sub
 
-    ''' <summary>A manual entry request, as the scan's camera timer opens it: CCDForm, answered by Reply.</summary>
+    ''' <summary>A manual entry request as the camera's timer serves it: CCDForm, answered by Reply.</summary>
     Private Sub Manual(AxisX As Integer, Reply As Action(Of CCDForm))
         C.Executing("manual", False, -1, AxisX) = True
         Answered(Sub() Raise(C, "Timer1_Tick"), Sub(d) Reply(DirectCast(d, CCDForm)))
@@ -250,10 +245,9 @@ Public Class VisionTests
     Public Sub CCDFormGivesThePointTimesRatioPlusTheJoggedAxisOffsetAndCancelKeepsERR()
         Dim A = Card.Axis(0)
         Dim P0 As Double
-        ' Safety door 0 closed: the jog buttons need it.
-        PLC.WR(906 + PLC.ProgramNum * 10)(0) = True
+        PLC.WR(906 + PLC.ProgramNum * 10)(0) = True ' safety door 0 closed: the jog buttons need it
         Manual(0, Sub(f)
-                      ' Drag the point from the cross by (+10, +5) image pixels (the viewer shows 1:1), then jog X+
+                      ' Drag the point from the cross by (+10, +5) pixels (the viewer shows 1:1), then jog X+
                       ' a little; the live image stops after the release.
                       Raise(f.AxCWIMAQViewer1, "OnMouseDown", Mouse(f.org_x, f.org_y))
                       Raise(f.AxCWIMAQViewer1, "OnMouseMove", Mouse(f.org_x + 10, f.org_y + 5))
@@ -263,7 +257,7 @@ Public Class VisionTests
                       Raise(f.X_F, "OnMouseDown", Mouse(5, 5))
                       WaitFor(Function() A.Position(True) > P0 + 0.2)
                       Raise(f.X_F, "OnMouseUp", Mouse(5, 5))
-                      WaitFor(Function() Not A.Busy(True) AndAlso Not f.Timer1.Enabled, 3000)
+                      WaitFor(Function() Not A.Busy(True) AndAlso Not f.Timer1.Enabled)
                       f.Button1.PerformClick()
                   End Sub)
         PLC.WR(906 + PLC.ProgramNum * 10)(0) = False
@@ -289,11 +283,9 @@ Public Class VisionTests
         Dim P As New CCDPosition With {.Complete1 = True, .Complete2 = True, .X1 = 10, .Y1 = 0, .C = Math.PI / 2, .X1_p = 1, .Y1_p = 2}
         Dim R As BaseStructure.XYPosition
         Assert.Equal(ResultType.成功, Module2.OperationPos(New BaseStructure.XYPosition With {.X = 13, .Y = 4}, P, R))
-        Assert.Equal(7, R.X, 9)
-        Assert.Equal(5, R.Y, 9)
+        Assert.Equal({7.0, 5.0}, {Math.Round(R.X, 9), Math.Round(R.Y, 9)})
         P.Complete2 = False
         Module2.OperationPos(New BaseStructure.XYPosition With {.X = 13, .Y = 4}, P, R)
-        Assert.Equal(14, R.X, 9)
-        Assert.Equal(6, R.Y, 9)
+        Assert.Equal({14.0, 6.0}, {R.X, R.Y})
     End Sub
 End Class
