@@ -89,6 +89,8 @@ Namespace KeyPads
 
         Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
             MyBase.OnFormClosed(e)
+            ' The keypad is shared: it must not keep the form of its last use as its owner.
+            Owner = Nothing
             InputControl = Nothing
             Text = ""
             SourceValue = Double.NaN

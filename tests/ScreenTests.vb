@@ -2,11 +2,16 @@ Imports System.Reflection
 
 ''' <summary>The I/O monitor (IOForm) and the axis settings screen (XTDMCForm), opened and driven as the operator does, with the scan refreshing them.</summary>
 Public Class ScreenTests
+    Implements IDisposable
     Public Sub New()
         Program.Start()
         PLC.SetUser(_User.景泰, UserChageMode.Man, "t")
         PLC.WR(902).B(0) = True ' manual mode of program 0
         PLC.WR(906).B(0) = True ' door 0 closed
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        PLC.WR(902).B(0) = False
+        PLC.WR(906).B(0) = False
     End Sub
 
     ''' <summary>Lets the form's refresh run until Cond holds.</summary>
@@ -104,6 +109,7 @@ Public Class ScreenTests
             Keys("3", ".", "5", "OK")
             Raise(Words(1), "OnMouseDown")
             Assert.Equal(350, PLC.DT(3002).L)
+            Assert.Null(PLC.NumKeyPad.Owner) ' the shared keypad must not hold on to a screen that may close
             ' A double takes four words a row.
             f.DT_DF.Checked = True
             PLC.DT(3004).DF = 2.5
@@ -186,13 +192,13 @@ Public Class ScreenTests
             ' Jog with the form's + button, then stop.
             Raise(f.PlcButton2, "OnMouseDown")
             Assert.True(Until(Function() f.Busy.Checked AndAlso f.Stop_.Enabled))
-            f.Stop_.PerformClick()
-            Raise(f.PlcButton2, "OnMouseUp")
+            f.Stop_.PerformClick() ' with the + button still held
             Assert.True(Until(Function() Not f.Busy.Checked AndAlso Not A.Busy(True)))
             Dim P = A.Position(True)
             Threading.Thread.Sleep(50)
             Assert.Equal(P, A.Position(True))
             Assert.NotEqual(0.0, P)
+            Raise(f.PlcButton2, "OnMouseUp")
             Assert.True(Until(Function() f.ZERO.Enabled))
             f.ZERO.PerformClick()
             Assert.True(Until(Function() f.Position.Text = f.Position.Headlinet & "0.000 " & A.Unit))

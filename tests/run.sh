@@ -14,5 +14,5 @@ cp -n ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$OUT/" 2>/dev/
 cd "$OUT"
 rm -rf Soft Back
 find Data -mindepth 1 -maxdepth 1 ! -name Images -exec rm -rf {} + 2>/dev/null || true
-export MONO_IOMAP=all MONO_CONFIG="$ROOT/stubs/serial/mono-serial.config" KERNEL32_SESSION="${BUILD_DIR:+$(basename "$BUILD_DIR")}"
+export MONO_IOMAP=all MONO_CONFIG="$ROOT/stubs/serial/mono-serial.config" KERNEL32_SESSION="$(echo "${BUILD_DIR:-}" | tr / _)"
 timeout 1500 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
