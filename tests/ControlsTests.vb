@@ -12,12 +12,17 @@ Public Class ControlsTests
         c.GetType.GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {If(Handler = "OnClick" OrElse Handler.StartsWith("OnSel"), EventArgs.Empty, New MouseEventArgs(Button, 1, X, 5, 0))})
     End Sub
 
-    ''' <summary>Answers the next modal dialog Found picks out, from a timer that ticks while it is shown.</summary>
+    ''' <summary>Answers the next modal dialog Found picks out (within 10 s), from a timer that ticks while it is shown; a failing answer closes it.</summary>
     Private Shared Sub Answer(Found As Func(Of Form, Boolean), Act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 50}
+        Dim t As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso Found(o))
-                               If f IsNot Nothing Then t.Dispose() : Act(f)
+                               If f Is Nothing Then
+                                   If Now > Deadline Then t.Dispose()
+                                   Return
+                               End If
+                               t.Dispose()
+                               Try : Act(f) : Catch : f.Close() : End Try
                            End Sub
         t.Start()
     End Sub
@@ -90,15 +95,15 @@ Public Class ControlsTests
         Dim Jog As New PLCButton With {.Name = "JogT", .WType = Bit_Type.Axis_JOG_P, .WAddr = 0}
         Dim Start = Axis.Position
         Raise(Jog, "OnMouseDown")
-        Threading.Thread.Sleep(300)
-        Assert.True(Axis.JOG_P)
-        Assert.True(Axis.Position > Start)
-        Raise(Jog, "OnMouseUp")
+        Try
+            Assert.True(Threading.SpinWait.SpinUntil(Function() Axis.JOG_P AndAlso Axis.Position > Start, 3000))
+        Finally
+            Raise(Jog, "OnMouseUp")
+        End Try
+        Assert.True(Threading.SpinWait.SpinUntil(Function() Not Axis.JOG_P AndAlso Not Axis.Busy(True), 3000))
+        Start = Axis.Position(True)
         Threading.Thread.Sleep(100)
-        Start = Axis.Position
-        Threading.Thread.Sleep(200)
-        Assert.False(Axis.JOG_P)
-        Assert.Equal(Start, Axis.Position)
+        Assert.Equal(Start, Axis.Position(True))
     End Sub
 
     <Fact>

@@ -56,12 +56,12 @@ Public Class DJFormTests
     Private Sub Press(Handler As String, Optional Fill As Action(Of Form) = Nothing, Optional Answer As DialogResult = DialogResult.OK)
         Dim t As New Timer With {.Interval = 30}
         AddHandler t.Tick, Sub()
-                               Dim Dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o IsNot F)
+                               Dim Dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
                                If Dlg Is Nothing Then Return
                                If Dlg.GetType.Name = "MessageBoxForm" Then
                                    Dlg.DialogResult = Answer
                                ElseIf Fill IsNot Nothing Then
-                                   Fill(Dlg)
+                                   Try : Fill(Dlg) : Catch : Dlg.Close() : End Try ' a failure, not a hang
                                End If
                            End Sub
         t.Start()

@@ -80,14 +80,21 @@ Public Class DeviceTests
     Private Shared Sub Raise(c As Control, Handler As String)
         c.GetType.GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {If(Handler = "OnMouseDown" OrElse Handler = "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0), EventArgs.Empty)})
     End Sub
-    ''' <summary>Presses Keys on the next modal dialog (keypad or message box) once it opens.</summary>
+    ''' <summary>Presses Keys on the next modal dialog (keypad or message box) once it opens (within 10 s); a dialog without them is closed.</summary>
     Private Shared Sub Answer(ParamArray Keys As String())
-        Dim t As New Timer With {.Interval = 50}
+        Dim t As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
-                               If f Is Nothing Then Return
+                               If f Is Nothing Then
+                                   If Now > Deadline Then t.Dispose()
+                                   Return
+                               End If
                                t.Dispose()
-                               For Each k In Keys : Buttons(f).First(Function(b) b.Text = k).PerformClick() : Next
+                               Try
+                                   For Each k In Keys : Buttons(f).First(Function(b) b.Text = k).PerformClick() : Next
+                               Catch
+                                   f.Close()
+                               End Try
                            End Sub
         t.Start()
     End Sub

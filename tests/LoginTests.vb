@@ -49,7 +49,11 @@ Public Class LoginTests
             f.UserComboBox.SelectedIndex = i
             If i < 0 Then f.UserComboBox.Text = Name
             f.PasswordTextBox.Text = Password
-            Return Dialogs.Run(AddressOf f.OK.PerformClick)
+            Try
+                Return Dialogs.Run(AddressOf f.OK.PerformClick)
+            Finally
+                f.Close() ' a PLCForm leaves the scan only when closed
+            End Try
         End Using
     End Function
 
@@ -133,6 +137,7 @@ Public Class LoginTests
                                 DirectCast(f, UserForm).Button1.PerformClick()
                             End If
                         End Sub)
+            Login.Close()
         End Using
         Assert.Equal("C-added", PLC.FindUserCardID("added"))
         Assert.Empty(LogIn("added", "77"))
@@ -142,14 +147,17 @@ Public Class LoginTests
     <Fact>
     Public Sub AddingAUserRefusesMissingFieldsAMismatchedPasswordAndATakenNameOrCard()
         Store("taken", "1", 0)
-        Using f As New NewUserForm
+        Dim f As New NewUserForm
+        Try
             f.Show()
             For Each c In {({"", "C9", "1", "1"}, "请添加新用户名"), ({"u9", "", "1", "1"}, "请刷卡或者输入卡号"), ({"u9", "C9", "", ""}, "请输入密码"),
                            ({"u9", "C9", "1", "2"}, "输入密码与确认密码不匹配"), ({"taken", "C9", "1", "1"}, "用户名 taken 已经存在"), ({"u9", "card-taken", "1", "1"}, "用户名 card-taken 已经存在")}
                 f.用户.Text = c.Item1(0) : f.卡号.Text = c.Item1(1) : f.输入密码.Text = c.Item1(2) : f.再次输入.Text = c.Item1(3)
                 Assert.Equal({c.Item2}, Dialogs.Run(AddressOf f.OK.PerformClick))
             Next
-        End Using
+        Finally
+            f.Close() ' a PLCForm leaves the scan only when closed
+        End Try
         Assert.Equal("", PLC.FindUserCardID("u9"))
         Assert.Equal("taken", PLC.FindCardIDUser("card-taken"))
     End Sub
@@ -168,9 +176,12 @@ Public Class LoginTests
     <Fact>
     Public Sub UserManagementDeletesAUser()
         Store("leaver", "1", 0)
-        Using u = OpenUserForm("leaver")
+        Dim u = OpenUserForm("leaver")
+        Try
             Assert.Single(Dialogs.Run(AddressOf u.删除.PerformClick))
-        End Using
+        Finally
+            u.Close()
+        End Try
         Assert.Equal("", PLC.FindUserCardID("leaver"))
     End Sub
 End Class

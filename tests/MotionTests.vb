@@ -108,6 +108,7 @@ Public Class MotionTests
         Dim A = Card.Axis(1)
         ' The search ends at the home offset, which then reads 0.
         A.Home_Pos = 1.5
+        A.Home_OK = False ' other tests leave it set
         A.Homeing = True
         Assert.True(WaitFor(Function() A.Home_OK, 5000))
         Assert.False(A.Homeing Or A.Home_ERR)

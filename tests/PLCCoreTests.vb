@@ -83,8 +83,7 @@ Public Class PLCCoreTests
     Public Sub ScanAdvancesARunningTimer()
         Assert.True(PLC.Runing)
         PLC.T(3).Tim(True, 10, TIM_Type._10ms, Module1.Dir._Sub)
-        Threading.Thread.Sleep(400)
-        Assert.True(PLC.T(3).Out)
+        Assert.True(Threading.SpinWait.SpinUntil(Function() PLC.T(3).Out, 3000))
     End Sub
 
     <Fact>

@@ -16,12 +16,17 @@ Public Class PanelTests
         Do Until Cond() OrElse Sw.ElapsedMilliseconds > 3000 : Application.DoEvents() : Threading.Thread.Sleep(5) : Loop
         Return Cond()
     End Function
-    ''' <summary>Acts on the next shown form of type T, from a timer that ticks while it is modal.</summary>
+    ''' <summary>Acts on the next shown form of type T (within 10 s), from a timer that ticks while it is modal; a failing act closes it.</summary>
     Private Shared Sub Answer(Of T As Form)(Act As Action(Of T))
-        Dim Tm As New Timer With {.Interval = 50}
+        Dim Tm As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
         AddHandler Tm.Tick, Sub()
                                 Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(o) o.Visible)
-                                If f IsNot Nothing Then Tm.Dispose() : Act(f)
+                                If f Is Nothing Then
+                                    If Now > Deadline Then Tm.Dispose()
+                                    Return
+                                End If
+                                Tm.Dispose()
+                                Try : Act(f) : Catch : f.Close() : End Try
                             End Sub
         Tm.Start()
     End Sub
@@ -108,6 +113,7 @@ Public Class PanelTests
         Dim Empty As New PropertyForm
         Empty.Show()
         Assert.False(Empty.Visible)
+        Empty.Dispose()
     End Sub
 
     <Fact>

@@ -138,7 +138,8 @@ Public Class RecipeTests
 
     <Fact>
     Public Sub ProductionLogShowsTheCountsProduceLogDbHolds()
-        Using f As New ProduceLogForm
+        Dim f As New ProduceLogForm
+        Try
             f.Show()
             Dim Grid = f.ProduceLog.Controls.OfType(Of DataGridView).Single
             Dim Total = Function() CLng(Grid.Rows(24).Cells("OK").Value)
@@ -151,6 +152,8 @@ Public Class RecipeTests
                 Application.DoEvents()
             Loop
             Assert.Equal(Before + 7, Total())
-        End Using
+        Finally
+            f.Close() ' a PLCForm leaves the scan only when closed
+        End Try
     End Sub
 End Class

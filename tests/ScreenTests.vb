@@ -33,7 +33,11 @@ Public Class ScreenTests
                                Dim Pad = Application.OpenForms.OfType(Of KeyPads.NumKeyPad).FirstOrDefault(Function(o) o.Visible)
                                If Pad Is Nothing Then Return
                                t.Dispose()
-                               For Each s In K : Pad.Controls(0).Controls.OfType(Of Button).First(Function(b) b.Text = s).PerformClick() : Next
+                               Try
+                                   For Each s In K : Pad.Controls(0).Controls.OfType(Of Button).First(Function(b) b.Text = s).PerformClick() : Next
+                               Catch
+                                   Pad.Close() ' a failure, not a hang
+                               End Try
                            End Sub
         t.Start()
     End Sub
@@ -208,6 +212,7 @@ Public Class ScreenTests
             Assert.True(Until(Function() f.Homeing.Checked))
             Assert.True(Until(Function() f.Home_OK.Checked AndAlso Not f.Homeing.Checked, 10000))
         Finally
+            Raise(f.PlcButton2, "OnMouseUp") ' a jog left running breaks later moves
             A.Homeing = False
             A.AxisEnable.Out = False
             f.Close()

@@ -60,7 +60,9 @@ Public Class VisionTests
         AddHandler t.Tick, Sub()
                                Dim d = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
                                If d Is Nothing Then Return
-                               t.Stop() : Reply(d) : t.Start()
+                               t.Stop()
+                               Try : Reply(d) : Catch : d.Close() : End Try ' a failure, not a hang
+                               t.Start()
                            End Sub
         t.Start()
         Try
