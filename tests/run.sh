@@ -10,7 +10,8 @@ OUT=${OUT:-tests/bin/Debug/net48}
 dotnet build tests/Tests.vbproj -nologo -v q -clp:ErrorsOnly
 gcc -shared -fPIC -O2 -o "$OUT/libkernel32.so" stubs/native/kernel32.c -lpthread -lrt
 # The runner is copied beside the tests, so that the program's start-up folder is the tests' folder.
-cp -n ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$OUT/" 2>/dev/null || true
+PKG=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+cp -n "$PKG"xunit.runner.console/2.9.3/tools/net48/* "$OUT/" 2>/dev/null || true
 cd "$OUT"
 rm -rf Soft Back
 find Data -mindepth 1 -maxdepth 1 ! -name Images -exec rm -rf {} + 2>/dev/null || true
