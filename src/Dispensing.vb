@@ -20,7 +20,6 @@ Imports FreeSql.Extensions.LinqExpressionVisitor
 Imports NationalInstruments.Vision
 Imports System.Threading.Timer
 Imports System.Linq
-Imports PLCAP.XTControler
 
 Partial Public Class Dispensing
     ''' <summary>
@@ -475,7 +474,7 @@ Partial Public Class Dispensing
         Call XT_Controler.Clear_Exec(iDMC)
         ' Three group numbers spaced by Card.MaxInterpolationGroup. For example, iDMC 1 with a
         ' spacing of 4 gives groups 1, 5 and 9.
-        Dim Group() As Integer = {iDMC, iDMC + Card.MaxInterpolationGroup, iDMC + Card.MaxInterpolationGroup * 2}
+        Dim Group() As Integer = {iDMC, iDMC + XTControler.Card.MaxInterpolationGroup, iDMC + XTControler.Card.MaxInterpolationGroup * 2}
         Dim Axis2D() As Integer = {}
         ' With no valve outputs these are zero-length arrays, so General_Stop gets an empty valve
         ' list.
@@ -538,7 +537,7 @@ Partial Public Class Dispensing
             Next
             ' The second argument is iDMC + 3 × MaxInterpolationGroup, one spacing beyond the last
             ' of the three groups that Stop_Run stops. Each valve is sent PausePos.
-            Call XT_Controler.Pause_Interpolation(iDMC, iDMC + Card.MaxInterpolationGroup * 3, ID.Length, ID, State, Pos, 0)
+            Call XT_Controler.Pause_Interpolation(iDMC, iDMC + XTControler.Card.MaxInterpolationGroup * 3, ID.Length, ID, State, Pos, 0)
             ' Valves are driven off only after the pause call has been issued.
             For A = 0 To ID.Length - 1
                 ValveOut(A).Out = False
