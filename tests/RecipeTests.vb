@@ -55,6 +55,7 @@ Public Class RecipeTests
 
     <Fact>
     Public Sub LoadMakesARecipeCurrentAndTellsTheSubscribers()
+        Dim Current = PLC.DT(P.Addr).S
         PLC.DT(150).S = 321
         NewRecipe(20, "20", "Loaded")
         PLC.DT(150).S = 0
@@ -71,6 +72,7 @@ Public Class RecipeTests
         Assert.Equal("2020Loaded", Got)
         Assert.All(PLC.Dis, Sub(d) Assert.True(d.UpDate))
         Assert.Equal(20S, PLC.DT(P.Addr).S)
+        PLC.DT(P.Addr).S = Current
         Assert.Equal(321S, PLC.DT(150).S)
         Assert.Equal("chef", P.ProductDataSet.prescription.Rows(20)("Loader"))
     End Sub
