@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The bit view of a PLC area: Item("word.bit") reads and writes bit No (the two decimals, 0-15)
-''' of word Int(Addr), as the area's own word accessors give it.
+''' of word Int(Addr), as the area's own word accessors give it. The address is rounded to its hundredths
+''' first, so a computed 2.03 - 0.03 (1.9999999999999998) is bit 0 of word 2.
 ''' </summary>
 Public Class BitClass
     Private ReadOnly GetBit As Func(Of Integer, Byte, Boolean)
@@ -13,10 +14,10 @@ Public Class BitClass
 
     Default Public Property Item(Addr As Double) As Boolean
         Get
-            Return GetBit(Int(Addr), CByte(Math.Round((Addr - Int(Addr)) * 100)))
+            Return GetBit(CInt(Math.Round(Addr * 100)) \ 100, CByte(CInt(Math.Round(Addr * 100)) Mod 100))
         End Get
         Set(value As Boolean)
-            SetBit(Int(Addr), CByte(Math.Round((Addr - Int(Addr)) * 100)), value)
+            SetBit(CInt(Math.Round(Addr * 100)) \ 100, CByte(CInt(Math.Round(Addr * 100)) Mod 100), value)
         End Set
     End Property
 End Class

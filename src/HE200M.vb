@@ -148,8 +148,8 @@ Public Class HE200M
                 CrcHigh = CByte((CrcValue And 65280) / 256)
                 If Ack_Byte(7) = CrcLow And Ack_Byte(8) = CrcHigh Then
                     ' The values are big-endian. Bytes 0x00 and 0xFA give 250.
-                    Data.T = CShort(Ack_Byte(3) * 256 + Ack_Byte(4))
-                    Data.RH = CShort(Ack_Byte(5) * 256 + Ack_Byte(6))
+                    Data.T = BitConverter.ToInt16({Ack_Byte(4), Ack_Byte(3)}, 0)
+                    Data.RH = BitConverter.ToInt16({Ack_Byte(6), Ack_Byte(5)}, 0)
                     Return False
                 End If
                 Return True

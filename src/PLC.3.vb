@@ -478,77 +478,78 @@ Partial Public Class PLC
             Select Case Type
                 Case Module1.Bit_Type.X
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
-                            ' The address is moved one step toward End_CH before each clear, and
-                            ' once Start_CH equals End_CH neither branch moves it. The walk works
-                            ' in either direction, so Start_Addr may be above End_Addr.
+                        For i As Integer = 0 To Interval
+                            ' Each address is cleared, then moved one step toward End_CH; once
+                            ' Start_CH equals End_CH neither branch moves it, so both ends are
+                            ' cleared. The walk works in either direction, so Start_Addr may be
+                            ' above End_Addr.
+                            X(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            X(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.Y
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            Y(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            Y(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.R
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            R(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            R(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.HR
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            HR(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            HR(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.S
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            S(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            S(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.DT
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            DT_B(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            DT_B(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.T '复位如果是逆位则Satrt_Addr>End_Addr，即顺向计数
@@ -574,26 +575,26 @@ Partial Public Class PLC
                     End If
                 Case Module1.Bit_Type.TS
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            T_SV_Bit(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            T_SV_Bit(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.TE
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            T_EV_Bit(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            T_EV_Bit(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.CT
@@ -614,26 +615,26 @@ Partial Public Class PLC
                     End If
                 Case Module1.Bit_Type.CS
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            C_SV_Bit(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            C_SV_Bit(Start_CH.Addr) = False
                         Next
                     End If
                 Case Module1.Bit_Type.CE
                     If Start Then
-                        For i As Integer = 0 To Interval - 1
+                        For i As Integer = 0 To Interval
+                            C_EV_Bit(Start_CH.Addr) = False
                             If End_CH.Addr > Start_CH.Addr Then
                                 Start_CH.Add(1)
                             End If
                             If End_CH.Addr < Start_CH.Addr Then
                                 Start_CH.Dec(1)
                             End If
-                            C_EV_Bit(Start_CH.Addr) = False
                         Next
                     End If
                 ' Any type without a case, such as L, leaves memory untouched.
@@ -653,9 +654,9 @@ Partial Public Class PLC
         Dim Start_CH As New BaseStructure.CHData(Start_Addr), End_CH As New BaseStructure.CHData(End_Addr)
         Dim Interval As Integer
         If PLCRun Then
-            ' This is one less than the CHData interval. The loop below copies Interval times and
-            ' then makes one last pass that writes State.
-            Interval = BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr) - 1
+            ' The loop below copies Interval times, so both ends are included, and then makes
+            ' one last pass that writes State.
+            Interval = BaseStructure.CHData.Interval(Start_CH.Addr, End_CH.Addr)
             Select Case Type
                 Case Module1.Bit_Type.X
                     If Start And Interval >= 0 Then

@@ -397,7 +397,7 @@ Public Class RS485
             DataStr = Data3 & Data4 & Data1 & Data2
         End If
 
-        Data = CInt(CDbl("&H" & DataStr))
+        Data = If(Type, Convert.ToInt16(DataStr, 16), CInt(CDbl("&H" & DataStr)))
 
         Return True
     End Function

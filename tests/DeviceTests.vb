@@ -35,7 +35,7 @@ Public Class DeviceRig
         Line.Unit(1).HoldingRegisters(0) = 100 : Line.Unit(1).HoldingRegisters(25) = 7 : Line.Unit(5).HoldingRegisters(0) = 0
         Line.Unit(9).InputRegisters(3) = 4321 : Line.Unit(9).Inputs(2) = True
         Aot.Values(10) = 12.5 : Lk.Raw(0) = 1.5 : Lk.Raw(1) = 2.25
-        He.Unit(3).HoldingRegisters(0) = 253 : He.Unit(3).HoldingRegisters(1) = 615
+        He.Unit(3).HoldingRegisters(0) = &HFFC9 : He.Unit(3).HoldingRegisters(1) = 615
         Robot.SystemOut(23) = True : Robot.SystemOut(17) = True
         Bus.Start("COM1s") : Scale.Start("COM2s") : Ch6.Start("COM3s", 38400) : Line.Start("COM4s") : Drive.Start("COM5s", 115200)
         Efd.Start("COM6s", 115200) : Aot.Start("COM7s") : Lk.Start("COM8s") : He.Start("COM9s") : Fp.Start("COM10s", 115200)
@@ -204,11 +204,13 @@ Public Class DeviceTests
             Assert.Equal(800US, Dtc(&H1037))
             Answer("2", "OK") : Raise(f.ALM_U, "OnClick")
             Assert.Equal(20US, Dtc(&H1024))
+            Answer("-", "2", ".", "5", "OK") : Raise(f.温度误差, "OnClick")
+            Assert.Equal(&HFFE7US, Dtc(&H1016))
             Raise(f.Run, "OnDoubleClick")
             Assert.Equal(1US, Dtc(&H814))
             Raise(f.AT, "OnDoubleClick")
             Assert.Equal(1US, Dtc(&H813))
-            Assert.True(Until(Function() f.SV.Text = "45.0" AndAlso f.OUT_U.Text = "80.0" AndAlso f.Run.BackColor = Drawing.Color.Lime AndAlso f.AT.BackColor = Drawing.Color.Orange))
+            Assert.True(Until(Function() f.SV.Text = "45.0" AndAlso f.OUT_U.Text = "80.0" AndAlso f.温度误差.Text = "-2.5" AndAlso f.Run.BackColor = Drawing.Color.Lime AndAlso f.AT.BackColor = Drawing.Color.Orange))
             Raise(f.Run, "OnDoubleClick")
             Assert.Equal(0US, Dtc(&H814))
             f.编号.SelectedIndex = 1
@@ -254,6 +256,11 @@ Public Class DeviceTests
         Assert.True(PLC.AOTSensor.ALM)
         Assert.False(PLC.HESensor.Read_Data(7, t))
         Assert.True(PLC.HESensor.ALM)
+        ' A missing NT60 drive times out within the port's ReadTimeout (1 s); the drive present still answers.
+        Dim r As New BaseStructure.Bit16_Base, Sw = Stopwatch.StartNew()
+        Assert.Throws(Of TimeoutException)(Function() PLC.NT60.GetJogSpeed(7, r))
+        Assert.InRange(Sw.ElapsedMilliseconds, 1000L, 2500L)
+        Assert.True(PLC.NT60.GetJogSpeed(1, r))
         Dim k As New LK3000(11) With {.ReturnDelay = 50}
         Assert.True(k.SerialPort_Open())
         Assert.Equal(LK3000.ErrType.超时错误, k.Read_Value(d))
@@ -287,7 +294,7 @@ Public Class DeviceTests
         Assert.Equal(LK3000.ErrType.成功, PLC.LK.Read_Value(d, d2))
         Assert.True(d = 0 AndAlso d2 = 2.25)
         Dim t As HE200M.Data
-        Assert.True(PLC.HESensor.Read_Data(3, t) AndAlso t.T = 253 AndAlso t.RH = 615)
+        Assert.True(PLC.HESensor.Read_Data(3, t) AndAlso t.T = -55 AndAlso t.RH = 615)
     End Sub
 
     <Fact>

@@ -65,12 +65,14 @@ Public Class PLCCoreTests
         PLC.KEEP(True, True, out)
         Assert.False(out)
         ' ZRST clears a range of bits; SR shifts a bit in.
-        PLC.R(1.02) = True
-        PLC.R(1.03) = True
+        PLC.WR(1).U = &HFFFF
         PLC.ZRST(True, 1.0, 1.15)
-        Assert.False(PLC.R(1.02) Or PLC.R(1.03))
-        PLC.SR(True, True, 2.0, 2.03)
-        Assert.True(PLC.R(2.0))
+        Assert.Equal(0US, PLC.WR(1).U)
+        PLC.WR(2).U = 0
+        For Each Bit In {True, False, True}
+            PLC.SR(True, Bit, 2.0, 2.03)
+        Next
+        Assert.Equal(5US, PLC.WR(2).U) ' 1, 0, 1 shifted in: 2.00 and 2.02 on
     End Sub
 
     <Fact>

@@ -77,9 +77,17 @@ Namespace Modbus.Device
             Return reply
         End Function
 
+        ' Mono does not honour ReadTimeout on a pseudo-terminal while other threads run, so the
+        ' deadline on the port's ReadTimeout is kept here.
         Private Sub ReadExactly(buffer As Byte(), offset As Integer, count As Integer)
+            Dim Sw = Diagnostics.Stopwatch.StartNew()
             Do While count > 0
-                Dim n = Port.Read(buffer, offset, count)
+                If Port.BytesToRead = 0 Then
+                    If Port.ReadTimeout >= 0 AndAlso Sw.ElapsedMilliseconds >= Port.ReadTimeout Then Throw New TimeoutException("No Modbus reply within " & Port.ReadTimeout & " ms.")
+                    Threading.Thread.Sleep(1)
+                    Continue Do
+                End If
+                Dim n = Port.Read(buffer, offset, Math.Min(count, Port.BytesToRead))
                 offset += n
                 count -= n
             Loop
