@@ -120,7 +120,9 @@ Partial Public Class BKForm
     End Sub
 
     Private Sub PlcNumInput_TextChanged(sender As Object, e As EventArgs) Handles X2.TextChanged, Y1.TextChanged, X1.TextChanged, Y2.TextChanged, PlcNumInput15.TextChanged, PlcNumInput13.TextChanged, PlcNumInput14.TextChanged, PlcNumInput4.TextChanged, PlcNumInput9.TextChanged, PlcNumInput10.TextChanged, PlcNumInput12.TextChanged, PlcNumInput11.TextChanged, PlcNumInput5.TextChanged, PlcNumInput6.TextChanged, PlcNumInput7.TextChanged, PlcNumInput8.TextChanged, PlcNumInput17.TextChanged, PlcNumInput2.TextChanged, PlcNumInput1.TextChanged, PlcNumInput18.TextChanged, PlcNumInput19.TextChanged, PlcNumInput16.TextChanged
-        ' Redraws the whole preview from scratch on every input change.
+        ' Redraws the whole preview from scratch on every input change. With no panel size (a fresh
+        ' machine) there is nothing to draw.
+        If Panle.Width <= 0 AndAlso Panle.Length <= 0 Then Return
         Dim bitmap As New Bitmap(PictureBox1.Width, PictureBox1.Height)
         Dim ratio As Double
         ' Uses the smaller of the two scales so the whole panel fits the picture box. For example,

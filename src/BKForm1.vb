@@ -135,6 +135,7 @@ Public Class BKForm1
     ''' size.
     ''' </summary>
     Private Sub PlcNumInput_TextChanged(sender As Object, e As EventArgs) Handles PlcNumInput1.TextChanged, PlcNumInput2.TextChanged, PlcNumInput4.TextChanged, PlcNumInput5.TextChanged, PlcNumInput6.TextChanged, PlcNumInput7.TextChanged, XL2.TextChanged
+        If Panle.Width <= 0 AndAlso Panle.Length <= 0 Then Return ' no panel size: nothing to draw
         Dim Bitmap As New Bitmap(PictureBox1.Width, PictureBox1.Height)  '画一个位图
         Dim scale As Double    '计算缩放比例
         ' The smaller of the two ratios is used so the whole panel fits the box. For example, a

@@ -95,6 +95,7 @@ Public Class BKForm3
         End Select
     End Sub
     Private Sub PlcNumInput_TextChanged(sender As Object, e As EventArgs) Handles X1.TextChanged, Y1.TextChanged, X2.TextChanged, Y2.TextChanged, PlcNumInput6.TextChanged, PlcNumInput7.TextChanged, PlcNumInput4.TextChanged, PlcNumInput5.TextChanged, PlcNumInput2.TextChanged, PlcNumInput1.TextChanged
+        If Panle.Width <= 0 AndAlso Panle.Length <= 0 Then Return ' no panel size: nothing to draw
         Dim bitmap As New Drawing.Bitmap(PictureBox1.Width, PictureBox1.Height)
         Dim scale As Double
         ' The smaller of the two ratios is used so the whole panel fits the box in both

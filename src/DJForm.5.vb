@@ -125,6 +125,8 @@ Partial Public Class DJForm
         Try
             SyncLock Dis.ReadLock
                 DJ_dbDataSet.DotTable.WriteXml(AppDataPath & "\Data\Recovery\" & DT(Product1.Addr).S & "\" & Dis.iDMC & "&" & Dis.EditNum & ".xml")
+                ' The head reloads its program from this file when UpDate is set (Dispensing.ReadXml).
+                DJ_dbDataSet.DotTable.WriteXml(AppDataPath & "\DJ\" & DT(Product1.Addr).S & "\" & Dis.iDMC & "_" & Dis.EditNum & ".DJ")
                 Dis.UpDate = True
             End SyncLock
             If Dis.FollowDis.Count > 0 Then
@@ -139,6 +141,7 @@ Partial Public Class DJForm
                         ' The follower gets this table's content under its own iDMC and this
                         ' dispenser's EditNum, while holding the follower's lock.
                         DJ_dbDataSet.DotTable.WriteXml(AppDataPath & "\Data\Recovery\" & DT(Product1.Addr).S & "\" & PLC.Dis(Dis.FollowDis(i)).iDMC & "&" & Dis.EditNum & ".xml")
+                        DJ_dbDataSet.DotTable.WriteXml(AppDataPath & "\DJ\" & DT(Product1.Addr).S & "\" & PLC.Dis(Dis.FollowDis(i)).iDMC & "_" & Dis.EditNum & ".DJ")
                         PLC.Dis(Dis.FollowDis(i)).UpDate = True
                     End SyncLock
                 Next i

@@ -383,11 +383,10 @@ Partial Public Class DJForm
                 DotTableBindingSource.Position = 0
             End If
             ' te maps the longer panel side to 1000 pixels. Example: Width 400 and Length 200 give
-            ' te = 2.5, so the image is 1000 wide. If both sides are zero, te becomes infinite and
-            ' the CInt below throws.
+            ' te = 2.5, so the image is 1000 wide. With no panel size te stays as it is.
             If Me.Panle.Width > Me.Panle.Length Then
                 te = 1000 / Me.Panle.Width
-            Else
+            ElseIf Me.Panle.Length > 0 Then
                 te = 1000 / Me.Panle.Length
             End If
 

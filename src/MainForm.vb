@@ -15,7 +15,6 @@ Public Class MainForm
     Public Sub New()
         Text = "PLCAP " & VersionStr()
         Size = New Size(1280, 800)
-        Start()
         Dim Screens = Item("画面")
         Add(Screens, "登录", Sub() Open(New LoginForm, True))
         Add(Screens, "IO监控", Sub() Open(New IOForm, False))
@@ -29,7 +28,7 @@ Public Class MainForm
         If ST03D.Count > 0 Then Add(Screens, "称重模块ST03D", Sub() Open(New ST03DForm, False))
         If ST06D.Count > 0 Then Add(Screens, "称重模块ST06D", Sub() Open(New ST06DForm, False))
         If PLC.Robots.Length > 0 Then Add(Screens, "机器人", Sub() Open(New ToshibaRobotForm With {.ToshibaRobot = PLC.Robots}, False))
-        Add(Screens, "面板参数", Sub() Open(New BKForm, False))
+        Add(Screens, "面板参数", Sub() Open(New BKForm With {.Vision_EN = True, .Ag_EN = True, .IC_EN = True, .FPC_EN = True}, False))
         Add(Screens, "面板参数1", Sub() Open(New BKForm1, False))
         Add(Screens, "面板参数3", Sub() Open(New BKForm3, False))
         If PLC.Dis.Length > 0 Then
@@ -50,6 +49,8 @@ Public Class MainForm
         Controls.Add(Tabs)
         MainMenuStrip = Menu1
         Controls.Add(Menu1)
+        ' The language that PLC.Init read, as the screens apply it.
+        Language.SetLanguage(Me)
     End Sub
 
     Private Sub AddPage(Text As String, c As Control)
@@ -105,7 +106,7 @@ Public Class MainForm
     ''' <summary>
     ''' The start: PLC memory, areas, paths and language; the databases; the licence check; motion,
     ''' recipes, cameras and dispensing heads. The scan, the cameras' work and the devices run only
-    ''' behind the licence check.
+    ''' behind the licence check. The application runs it before it makes the main window.
     ''' </summary>
     Public Shared Sub Start()
         PLC.Init()

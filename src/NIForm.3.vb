@@ -454,7 +454,8 @@ Partial Public Class NIForm
             AxCWIMAQViewer2.Dispose()
 
             ' Cleared only after every SetINI call, since each one reads NiCamera.CameraNum to
-            ' build the section name.
+            ' build the section name, and after Timer1 stops, since its tick reads NiCamera.
+            Timer1.Stop()
             NiCamera = Nothing
         Catch ex As Exception
             ' The window stays open after an error, so it is enabled again to accept input.

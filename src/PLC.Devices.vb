@@ -90,7 +90,11 @@ Partial Public Class PLC
             For i = 0 To Val(Ini("NT60", "AxisCount", "0")) - 1
                 Dim a As New NtAxis(NT60)
                 NT60.Axis.Add(a)
-                a.Init(Val(GetINI("Axis." & a.Num, "TurnDistance", "10", Path)))
+                Try ' a drive that does not answer times out; the others still start
+                    a.Init(Val(GetINI("Axis." & a.Num, "TurnDistance", "10", Path)))
+                Catch ex As Exception
+                    Debug.WriteLine(ex.Message)
+                End Try
                 a.Remarks = GetINI("Axis." & a.Num, "Remarks", "", Path)
                 a.Unit = Val(GetINI("Axis." & a.Num, "Unit", "0", Path))
                 a.MaxVel = Val(GetINI("Axis." & a.Num, "MaxVel", "10000", Path))

@@ -246,6 +246,8 @@ Partial Public Class XTControler
                 Card.Axis(ax).ReadConfig("ENCODER_NUM_PER_V")
                 Card.Axis(ax).ReadConfig("CONNECT_ENC")
                 Card.Axis(ax).ReadConfig("ELMODE_AXIS")
+                Card.Axis(ax).ReadConfig("HOME_TYPE")
+                Card.Axis(ax).ReadConfig("ENABLE_TYPE")
                 Card.Axis(ax).ReadConfig("HOME_DIR")
                 Card.Axis(ax).ReadConfig("HOME_FAST_VEL")
                 Card.Axis(ax).ReadConfig("HOME_LOW_VEL")

@@ -389,6 +389,8 @@ Public Class XT_Axis
             Case "ELMODE_AXIS"
                 EL_P.Type = CInt(Val(v))
                 EL_N.Type = CInt(Val(v))
+            Case "HOME_TYPE" : Home.Type = CInt(Val(v))
+            Case "ENABLE_TYPE" : AxisEnable.Type = CInt(Val(v))
             Case "HOME_FAST_VEL" : Home_Vel = Val(v)
             Case "HOME_MODE" : Home_Mode = CInt(Val(v))
             Case "JOG_FAST_V" : JOG_Fast = Val(v)

@@ -178,6 +178,28 @@ Public Class DJFormTests
     End Sub
 
     <Fact>
+    Public Sub TheHeadRunsTheProgramTheEditorSaved()
+        Open()
+        Press("新建ToolStripMenuItem_Click", Edit(DJ_Type.初始化))
+        Press("新建ToolStripMenuItem_Click", Edit(DJ_Type.起始点, 4, 6))
+        Press("新建ToolStripMenuItem_Click", Edit(DJ_Type.直线, 14, 6))
+        Press("新建ToolStripMenuItem_Click", Edit(DJ_Type.结束点))
+        F.Close()
+        For i = 0 To 2
+            XTControler.Card.Axis(i).Home_OK = True
+            XTControler.Card.Axis(i).DotMaxVel(0) = 200
+        Next
+        D.ALM_Code = DJ_ALM.正常
+        Assert.True(D.Run(New CCDPosition, New BaseStructure.XYPosition, True, True, Nothing))
+        Assert.Equal(4, D.DJ_dbDataSet.DotTable.Rows.Count)
+        Dim Sw = Diagnostics.Stopwatch.StartNew()
+        Do While D.Busy AndAlso Sw.ElapsedMilliseconds < 10000 : Threading.Thread.Sleep(5) : Loop
+        Assert.Equal(DJ_ALM.正常, D.ALM_Code)
+        Assert.Equal(14, XTControler.Card.Axis(0).Position(True), 3)
+        Assert.Equal(6, XTControler.Card.Axis(1).Position(True), 3)
+    End Sub
+
+    <Fact>
     Public Sub CadImportReplacesTheListWithTheDrawingsPath()
         Open(L(1))
         Dim Dxf = IO.Path.Combine(Application.StartupPath, "path.dxf")

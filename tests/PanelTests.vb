@@ -49,6 +49,53 @@ Public Class PanelTests
         Return Enumerable.Range(0, b.Width).Count(Function(x) b.GetPixel(x, b.Height \ 2).A = 255) / Enumerable.Range(0, b.Height).Count(Function(y) b.GetPixel(b.Width \ 2, y).A = 255)
     End Function
 
+    ''' <summary>The main window as the application makes it after the start; its pages are given back and its screens closed after Act.</summary>
+    Private Shared Sub WithMainForm(Act As Action(Of MainForm))
+        Dim m As New MainForm
+        Try
+            Act(m)
+        Finally
+            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Owner Is m).ToList : f.Close() : Next
+            For Each Page As TabPage In m.Controls.OfType(Of TabControl).Single.TabPages : Page.Controls.Clear() : Next
+            m.Dispose()
+        End Try
+    End Sub
+    Private Shared Sub Click(m As MainForm, Text As String)
+        m.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).SelectMany(Function(i) i.DropDownItems.Cast(Of ToolStripItem)).First(Function(i) i.Text = Text).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub OnAFreshMachineThePanelScreensAndTheEditorOpenFromTheMainWindow()
+        Panle.Width = 0 : Panle.Length = 0
+        WithMainForm(Sub(m)
+                         For Each Item In {"面板参数", "面板参数1", "面板参数3", "点胶程序 " & PLC.Dis(0).Name}
+                             Click(m, Item)
+                         Next
+                         Dim Bk = Application.OpenForms.OfType(Of BKForm).Last
+                         Assert.True(Application.OpenForms.OfType(Of BKForm1).Last.Visible AndAlso Application.OpenForms.OfType(Of BKForm3).Last.Visible)
+                         Assert.True(Application.OpenForms.OfType(Of DJForm).Last.Timer1.Enabled)
+                         ' Every group of 面板参数 is there, and the size entered (within its 200 limits) draws the preview.
+                         Assert.DoesNotContain(Nothing, {Bk.Vision.Parent, Bk.银胶.Parent, Bk.IC.Parent, Bk.FPC.Parent, Bk.ITO.Parent})
+                         Enter(Bk, "PlcNumInput1", "150")
+                         Enter(Bk, "PlcNumInput2", "50")
+                         Assert.Equal(15000, PLC.DT(0).L)
+                         Assert.True(Until(Function() Bk.PictureBox1.Image IsNot Nothing))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheMainWindowComesUpInTheLanguageStored()
+        PLC.SaveBase.Write(SaveBase.Language_No, CByte(Language.LanguageEnum.英文)) ' chosen before a restart
+        WithMainForm(Sub(m)
+                         Try
+                             Assert.Equal("Load", PLC.Product1.加载.Text)
+                         Finally
+                             PLC.SaveBase.Write(SaveBase.Language_No, CByte(Language.LanguageEnum.中文))
+                             Language.SetLanguage(m)
+                         End Try
+                     End Sub)
+    End Sub
+
     <Fact>
     Public Sub BKFormWithCentredOriginLimitsXToHalfTheWidth()
         Dim f As New BKForm With {.Max_L = 1300, .Max_W = 1300, .UDCenPos_EN = True}

@@ -155,17 +155,17 @@ Public Class ScreenTests
         Assert.Equal(CDec(A.PPR), f.PPR.Value)
         Assert.Equal("R", f.Remarks.Text)
         Dim Boxes = {f.PPR, f.Max_Vel, f.Acc, f.JOG_Fast, f.JOG_Slow, f.Home_Vel, f.Home_Acc, f.Home_Pos, f.RLimit_U, f.RLimit_D}
-        Dim Combos = {f.Home_Mode, f.ALM_Polarity, f.EL_P_Polarity}
+        Dim Combos = {f.Home_Mode, f.ALM_Polarity, f.EL_P_Polarity, f.Home_Polarity, f.Enable_Polarity}
         Dim OldB = Boxes.Select(Function(b) b.Value).ToArray, OldC = Combos.Select(Function(c) c.SelectedIndex).ToArray
-        Dim Shown = Function() New Double() {A.PPR, A.Max_Vel, A.Acc, A.JOG_Fast, A.JOG_Slow, A.Home_Vel, A.Home_Acc, A.Home_Pos, A.RLimit_UP, A.RLimit_Down, A.Home_Mode, A.ALM.Type, A.EL_P.Type}
-        Dim Wanted = {20000, 150, 1500, 60, 6, 25, 600, 1.5, 300, -10, 3, 2, 2}
+        Dim Shown = Function() New Double() {A.PPR, A.Max_Vel, A.Acc, A.JOG_Fast, A.JOG_Slow, A.Home_Vel, A.Home_Acc, A.Home_Pos, A.RLimit_UP, A.RLimit_Down, A.Home_Mode, A.ALM.Type, A.EL_P.Type, A.Home.Type, A.AxisEnable.Type}
+        Dim Wanted = {20000, 150, 1500, 60, 6, 25, 600, 1.5, 300, -10, 3, 2, 2, 2, 0}
         Try
             For i = 0 To Boxes.Length - 1 : Boxes(i).Value = CDec(Wanted(i)) : Next
             For i = 0 To Combos.Length - 1 : Combos(i).SelectedIndex = CInt(Wanted(10 + i)) : Next
             Assert.Equal(Wanted, Shown())
             ' A new start reads the settings back from section AXIS#3.
-            A.PPR = 0 : A.Max_Vel = 0 : A.Acc = 1 : A.JOG_Fast = 0 : A.JOG_Slow = 0 : A.Home_Vel = 0 : A.Home_Acc = 0 : A.Home_Pos = 0 : A.RLimit_UP = 0 : A.RLimit_Down = 0 : A.Home_Mode = 0 : A.ALM.Type = 1 : A.EL_P.Type = 0
-            For Each k In {"AXIS", "MOTOR", "JOG_FAST_V", "JOG_LOW_V", "HOME_FAST_VEL", "HOME_OFFSET", "AXIS_UPPER_LIMIT", "AXIS_LOWER_LIMIT", "HOME_MODE", "SER_ERR_TYPE", "ELMODE_AXIS"}
+            A.PPR = 0 : A.Max_Vel = 0 : A.Acc = 1 : A.JOG_Fast = 0 : A.JOG_Slow = 0 : A.Home_Vel = 0 : A.Home_Acc = 0 : A.Home_Pos = 0 : A.RLimit_UP = 0 : A.RLimit_Down = 0 : A.Home_Mode = 0 : A.ALM.Type = 1 : A.EL_P.Type = 0 : A.Home.Type = 0 : A.AxisEnable.Type = 1
+            For Each k In {"AXIS", "MOTOR", "JOG_FAST_V", "JOG_LOW_V", "HOME_FAST_VEL", "HOME_OFFSET", "AXIS_UPPER_LIMIT", "AXIS_LOWER_LIMIT", "HOME_MODE", "SER_ERR_TYPE", "ELMODE_AXIS", "HOME_TYPE", "ENABLE_TYPE"}
                 A.ReadConfig(k)
             Next
             Assert.Equal(Wanted, Shown())

@@ -224,6 +224,22 @@ Public Class VisionTests
     End Sub
 
     <Fact>
+    Public Sub EditorOpenedFromTheCameraClosesWithItsTimerStoppedAndTheButtonWorksAgain()
+        Dim TimerStopped As Boolean
+        Answered(Sub() Raise(C, "编辑N_Click"), Sub(d)
+                                                   If TypeOf d Is NIForm Then
+                                                       ' Its timer, which reads the camera that the closing clears, must not tick on.
+                                                       AddHandler d.FormClosed, Sub() TimerStopped = Not DirectCast(d, NIForm).Timer1.Enabled
+                                                       d.BeginInvoke(New Action(AddressOf d.Close))
+                                                   Else
+                                                       d.DialogResult = DialogResult.Yes ' its questions on closing
+                                                   End If
+                                               End Sub)
+        Assert.True(TimerStopped)
+        Assert.True(C.编辑N.EEnabled)
+    End Sub
+
+    <Fact>
     Public Sub NIFormToolFollowsItsControlsAndTheDrawnROI()
         Dim f = Edit(2)
         f.Mode.SelectedIndex = NiCamera.NI_Type.边缘定位
@@ -249,11 +265,12 @@ Public Class VisionTests
         Dim P0 As Double
         PLC.WR(906 + PLC.ProgramNum * 10)(0) = True ' safety door 0 closed: the jog buttons need it
         Manual(0, Sub(f)
-                      ' Drag the point from the cross by (+10, +5) pixels (the viewer shows 1:1), then jog X+
+                      ' Drag the point from the cross by (+10, +5) image pixels (the viewer shows the image at Z), then jog X+
                       ' a little; the live image stops after the release.
-                      Raise(f.AxCWIMAQViewer1, "OnMouseDown", Mouse(f.org_x, f.org_y))
-                      Raise(f.AxCWIMAQViewer1, "OnMouseMove", Mouse(f.org_x + 10, f.org_y + 5))
-                      Raise(f.AxCWIMAQViewer1, "OnMouseUp", Mouse(f.org_x + 10, f.org_y + 5))
+                      Dim Z = f.AxCWIMAQViewer1.Zoom
+                      Raise(f.AxCWIMAQViewer1, "OnMouseDown", Mouse(f.org_x * Z, f.org_y * Z))
+                      Raise(f.AxCWIMAQViewer1, "OnMouseMove", Mouse((f.org_x + 10) * Z, (f.org_y + 5) * Z))
+                      Raise(f.AxCWIMAQViewer1, "OnMouseUp", Mouse((f.org_x + 10) * Z, (f.org_y + 5) * Z))
                       P0 = A.Position(True)
                       WaitFor(Function() f.X_F.Enabled)
                       Raise(f.X_F, "OnMouseDown", Mouse(5, 5))
@@ -273,9 +290,14 @@ Public Class VisionTests
                        f.Button1.PerformClick()
                    End Sub)
         Assert.Equal(20 * C.GetRatio, C.CCD_Result.Single.X, 6)
-        ' Cancel: no result, ERR as it was.
+        ' Cancel: no result, ERR as it was. Its buttons and fields lie inside the window as it is sized to the image.
         C.ERR = NiCamera.NICamera_ERR.NG
-        Manual(-1, Sub(f) f.Button2.PerformClick())
+        Dim Reachable As Boolean
+        Manual(-1, Sub(f)
+                       Reachable = {f.Button1, f.Button2, f.Button3, f.X, f.Y, f.C}.All(Function(c) f.ClientRectangle.Contains(f.RectangleToClient(c.RectangleToScreen(c.ClientRectangle))))
+                       f.Button2.PerformClick()
+                   End Sub)
+        Assert.True(Reachable)
         Assert.Empty(C.CCD_Result)
         Assert.Equal(NiCamera.NICamera_ERR.NG, C.ERR)
     End Sub
