@@ -68,18 +68,20 @@ Public Class PanelTests
     Public Sub OnAFreshMachineThePanelScreensAndTheEditorOpenFromTheMainWindow()
         Panle.Width = 0 : Panle.Length = 0
         WithMainForm(Sub(m)
-                         For Each Item In {"面板参数", "面板参数1", "面板参数3", "点胶程序 " & PLC.Dis(0).Name}
+                         For Each Item In {"面板参数", "面板参数1", "面板参数3"}
                              Click(m, Item)
                          Next
                          Dim Bk = Application.OpenForms.OfType(Of BKForm).Last
                          Assert.True(Application.OpenForms.OfType(Of BKForm1).Last.Visible AndAlso Application.OpenForms.OfType(Of BKForm3).Last.Visible)
-                         Assert.True(Application.OpenForms.OfType(Of DJForm).Last.Timer1.Enabled)
                          ' Every group of 面板参数 is there, and the size entered (within its 200 limits) draws the preview.
                          Assert.DoesNotContain(Nothing, {Bk.Vision.Parent, Bk.银胶.Parent, Bk.IC.Parent, Bk.FPC.Parent, Bk.ITO.Parent})
                          Enter(Bk, "PlcNumInput1", "150")
                          Enter(Bk, "PlcNumInput2", "50")
                          Assert.Equal(15000, PLC.DT(0).L)
                          Assert.True(Until(Function() Bk.PictureBox1.Image IsNot Nothing))
+                         Panle.Width = 0 : Panle.Length = 0
+                         Click(m, "点胶程序 " & PLC.Dis(0).Name)
+                         Assert.True(Application.OpenForms.OfType(Of DJForm).Last.Timer1.Enabled)
                      End Sub)
     End Sub
 
