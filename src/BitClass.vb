@@ -14,10 +14,12 @@ Public Class BitClass
 
     Default Public Property Item(Addr As Double) As Boolean
         Get
-            Return GetBit(CInt(Math.Round(Addr * 100)) \ 100, CByte(CInt(Math.Round(Addr * 100)) Mod 100))
+            Dim n = CInt(Math.Round(Addr * 100))
+            Return GetBit(n \ 100, CByte(n Mod 100))
         End Get
         Set(value As Boolean)
-            SetBit(CInt(Math.Round(Addr * 100)) \ 100, CByte(CInt(Math.Round(Addr * 100)) Mod 100), value)
+            Dim n = CInt(Math.Round(Addr * 100))
+            SetBit(n \ 100, CByte(n Mod 100), value)
         End Set
     End Property
 End Class
