@@ -342,6 +342,7 @@ Partial Public Class DJForm
             If PLC.PLCRun = False Then
 
                 Me.Close()
+                Exit Sub
             End If
             PLC.SetManualNum(Me, Dis.ProgramNum)
             DotTableDataGridView.Focus()

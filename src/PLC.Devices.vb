@@ -7,7 +7,7 @@ Imports System.IO.Ports
 ''' values current while the PLC runs.
 ''' </summary>
 Partial Public Class PLC
-    Public Shared RS485 As RS485
+    Public Shared RS485 As New RS485
     Public Shared ST03D As ST03D() = {}
     Public Shared ST06D As ST06D() = {}
     Public Shared ModbusMaster As ModbusRTU
@@ -33,7 +33,6 @@ Partial Public Class PLC
 
     ''' <summary>Call once after PLC.Init and PLC.Run.</summary>
     Public Shared Sub InitDevices()
-        RS485 = New RS485
         If Ini("Setting", "COM") <> "" Then
             PLCAP.RS485.DTC_Count = Val(Ini("Setting", "DTC_Count", "0"))
             PLCAP.RS485.ST03D_Count = Val(Ini("Setting", "ST03D_Count", "0"))

@@ -97,6 +97,7 @@ Partial Public Class PLC
             Directory.CreateDirectory(d)
         Next
         SaveBase = New SaveBase()
+        DoWork = New PLC_Timer("PLC", Interval)
         LoginName = ""
         Language.CurrentLanguage = Language.SysLanguage
     End Sub
@@ -107,7 +108,6 @@ Partial Public Class PLC
     Public Shared Sub Run()
         RuningT = True
         PLCRun = True
-        DoWork = New PLC_Timer("PLC", Interval)
         DoWork.Start()
     End Sub
 

@@ -4,14 +4,42 @@
 Public Module Program
     Private Started As Boolean
     Public StartRanScan As Boolean
+    ''' <summary>What the items of 画面 and 帮助 threw, opened and closed from the main window with the licence refused.</summary>
+    Public RefusedScreens As New List(Of String)
     Public Sub Start()
         If Started Then Return
         Started = True
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.ThrowException)
         MainForm.Start()
         StartRanScan = PLC.PLCRun
+        OpenEveryScreen()
         Dog.DogCheck.EN_DoWork.Stop()
         PLC.Run()
+    End Sub
+    Private Sub OpenEveryScreen()
+        Dim m As New MainForm, Thrown As Threading.ThreadExceptionEventHandler = Sub(s, e) RefusedScreens.Add(e.Exception.ToString)
+        AddHandler Application.ThreadException, Thrown
+        m.Show()
+        Dim Closer As New Timer With {.Interval = 100}
+        ' A dialog is closed, then hidden, so that a close that throws still ends it.
+        AddHandler Closer.Tick, Sub()
+                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList : f.Close() : f.Hide() : Next
+                                End Sub
+        Closer.Start()
+        For Each Item In {"画面", "帮助"}.SelectMany(Function(t) m.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).First(Function(i) i.Text = t).DropDownItems.Cast(Of ToolStripItem)).ToList
+            Try
+                m.Activate()
+                Item.PerformClick()
+                Application.DoEvents()
+                Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot m).ToList.ForEach(Sub(f) f.Close())
+            Catch ex As Exception
+                RefusedScreens.Add(Item.Text & ": " & ex.GetType.Name)
+            End Try
+        Next
+        Closer.Dispose()
+        RemoveHandler Application.ThreadException, Thrown
+        For Each Page As TabPage In m.Controls.OfType(Of TabControl).Single.TabPages : Page.Controls.Clear() : Next
+        m.Dispose()
     End Sub
 End Module
 
@@ -91,6 +119,7 @@ Public Class PLCCoreTests
     <Fact>
     Public Sub LicenceRefusedKeepsThePLCStopped()
         Assert.False(Program.StartRanScan)
+        Assert.Empty(Program.RefusedScreens)
         Assert.False(Dog.DogCheck.Init())
     End Sub
 End Class
