@@ -88,11 +88,17 @@ Public Class MainForm
         Language.SysLanguage = Lang
     End Sub
 
-    ''' <summary>Opens the program editor of dispensing head n with its step names and limits.</summary>
+    ''' <summary>
+    ''' Opens the program editor of dispensing head n with its step names and limits, and its own
+    ''' preview words (DT1000 + 20n) and 移动到 input (X230 + n) unless the head's section names others:
+    ''' past the recipe's DT0–DT199, the screens' DT440–DT443 and the motion I/O's X words.
+    ''' </summary>
     Public Sub OpenDJForm(n As Integer)
         Dim Names = If(Language.SysLanguage = Language.LanguageEnum.英文, Dispensing.CmdStrE, Dispensing.CmdStr)
         Dim f As New DJForm With {
             .Dis = PLC.Dis(n),
+            .OperationAddr = CUShort(Val(GetINI("DISPENSING#" & n, "OPERATION_ADDR", CStr(1000 + 20 * n), PLC.ConfigPath))),
+            .Go_Addr = Val(GetINI("DISPENSING#" & n, "GO_ADDR", CStr(230 + n), PLC.ConfigPath)),
             .EditStr = Names.Skip(9).ToList,
             .CopyStr = Enumerable.Range(0, PLC.Dis.Length).Where(Function(i) i <> n).Select(Function(i) CUInt(i)).ToList,
             .MaxSpeed = 1000,

@@ -34,12 +34,15 @@ Public Class DJFormTests
 
     ''' <summary>Saves the steps as the editor's file and opens the editor on it.</summary>
     Private Sub Open(ParamArray Steps As Object())
+        Write(Steps)
+        Reopen()
+    End Sub
+    Private Sub Write(ParamArray Steps As Object())
         Dim T As New DJ_dbDataSet
         For Each S In Steps
             T.DotTable.Rows.Add(T.DotTable.Rows.Count, DJ_GetStr(S))
         Next
         T.DotTable.WriteXml(Recovery)
-        Reopen()
     End Sub
 
     Private Sub Reopen()
@@ -197,6 +200,28 @@ Public Class DJFormTests
         Assert.Equal(DJ_ALM.正常, D.ALM_Code)
         Assert.Equal(14, XTControler.Card.Axis(0).Position(True), 3)
         Assert.Equal(6, XTControler.Card.Axis(1).Position(True), 3)
+    End Sub
+
+    <Fact>
+    Public Sub TheMainWindowsEditorPreviewsAStepAtItsOwnAddresses()
+        Panle.Width = 150 : Panle.Length = 50
+        Write(New DJ_Move With {.X = 12.5, .Y = 7.25, .Z = 3}, New DJ_Move With {.X = 22.5, .Y = 17.25, .Z = 3})
+        Dim Recipe = Enumerable.Range(0, 200).Select(Function(i) PLC.DT(i).U).ToArray
+        WithMainForm(Sub(m)
+                         m.OpenDJForm(0)
+                         F = Application.OpenForms.OfType(Of DJForm).Last
+                         Sel(1)
+                         ' The panel size and the rest of the recipe stay; the preview is at the head's own words.
+                         Assert.Equal(Recipe, Enumerable.Range(0, 200).Select(Function(i) PLC.DT(i).U))
+                         Assert.Equal({4, 2250, 1725, 300}, {PLC.DT(F.OperationAddr).S, PLC.DT(F.OperationAddr + 1).L, PLC.DT(F.OperationAddr + 3).L, PLC.DT(F.OperationAddr + 5).L})
+                         ' 移动到 holds its input through the scans, which rewrite the motion I/O's inputs.
+                         Press("移动到_MouseDown")
+                         Threading.Thread.Sleep(200)
+                         Assert.True(PLC.X(F.Go_Addr))
+                         Press("移动到_MouseLeave1")
+                         Assert.False(PLC.X(F.Go_Addr))
+                     End Sub)
+        F = Nothing
     End Sub
 
     <Fact>

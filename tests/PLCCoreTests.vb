@@ -16,30 +16,41 @@ Public Module Program
         Dog.DogCheck.EN_DoWork.Stop()
         PLC.Run()
     End Sub
+    ''' <summary>The main window as the application makes it after the start; its pages are given back and its screens closed after Act.</summary>
+    Public Sub WithMainForm(Act As Action(Of MainForm))
+        Dim m As New MainForm
+        Try
+            Act(m)
+        Finally
+            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Owner Is m).ToList : f.Close() : Next
+            For Each Page As TabPage In m.Controls.OfType(Of TabControl).Single.TabPages : Page.Controls.Clear() : Next
+            m.Dispose()
+        End Try
+    End Sub
     Private Sub OpenEveryScreen()
-        Dim m As New MainForm, Thrown As Threading.ThreadExceptionEventHandler = Sub(s, e) RefusedScreens.Add(e.Exception.ToString)
+        Dim Thrown As Threading.ThreadExceptionEventHandler = Sub(s, e) RefusedScreens.Add(e.Exception.ToString)
         AddHandler Application.ThreadException, Thrown
-        m.Show()
         Dim Closer As New Timer With {.Interval = 100}
         ' A dialog is closed, then hidden, so that a close that throws still ends it.
         AddHandler Closer.Tick, Sub()
                                     For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList : f.Close() : f.Hide() : Next
                                 End Sub
         Closer.Start()
-        For Each Item In {"画面", "帮助"}.SelectMany(Function(t) m.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).First(Function(i) i.Text = t).DropDownItems.Cast(Of ToolStripItem)).ToList
-            Try
-                m.Activate()
-                Item.PerformClick()
-                Application.DoEvents()
-                Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot m).ToList.ForEach(Sub(f) f.Close())
-            Catch ex As Exception
-                RefusedScreens.Add(Item.Text & ": " & ex.GetType.Name)
-            End Try
-        Next
+        WithMainForm(Sub(m)
+                         m.Show()
+                         For Each Item In {"画面", "帮助"}.SelectMany(Function(t) m.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).First(Function(i) i.Text = t).DropDownItems.Cast(Of ToolStripItem)).ToList
+                             Try
+                                 m.Activate()
+                                 Item.PerformClick()
+                                 Application.DoEvents()
+                                 Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot m).ToList.ForEach(Sub(f) f.Close())
+                             Catch ex As Exception
+                                 RefusedScreens.Add(Item.Text & ": " & ex.GetType.Name)
+                             End Try
+                         Next
+                     End Sub)
         Closer.Dispose()
         RemoveHandler Application.ThreadException, Thrown
-        For Each Page As TabPage In m.Controls.OfType(Of TabControl).Single.TabPages : Page.Controls.Clear() : Next
-        m.Dispose()
     End Sub
 End Module
 

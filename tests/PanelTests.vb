@@ -49,17 +49,6 @@ Public Class PanelTests
         Return Enumerable.Range(0, b.Width).Count(Function(x) b.GetPixel(x, b.Height \ 2).A = 255) / Enumerable.Range(0, b.Height).Count(Function(y) b.GetPixel(b.Width \ 2, y).A = 255)
     End Function
 
-    ''' <summary>The main window as the application makes it after the start; its pages are given back and its screens closed after Act.</summary>
-    Private Shared Sub WithMainForm(Act As Action(Of MainForm))
-        Dim m As New MainForm
-        Try
-            Act(m)
-        Finally
-            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Owner Is m).ToList : f.Close() : Next
-            For Each Page As TabPage In m.Controls.OfType(Of TabControl).Single.TabPages : Page.Controls.Clear() : Next
-            m.Dispose()
-        End Try
-    End Sub
     Private Shared Sub Click(m As MainForm, Text As String)
         m.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).SelectMany(Function(i) i.DropDownItems.Cast(Of ToolStripItem)).First(Function(i) i.Text = Text).PerformClick()
     End Sub
