@@ -12,21 +12,6 @@ Public Class ControlsTests
         c.GetType.GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {If(Handler = "OnClick" OrElse Handler.StartsWith("OnSel"), EventArgs.Empty, New MouseEventArgs(Button, 1, X, 5, 0))})
     End Sub
 
-    ''' <summary>Answers the next modal dialog Found picks out (within 10 s), from a timer that ticks while it is shown; a failing answer closes it.</summary>
-    Private Shared Sub Answer(Found As Func(Of Form, Boolean), Act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso Found(o))
-                               If f Is Nothing Then
-                                   If Now > Deadline Then t.Dispose()
-                                   Return
-                               End If
-                               t.Dispose()
-                               Try : Act(f) : Catch : f.Close() : End Try
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>Presses a dialog's buttons by their text or name.</summary>
     Private Shared Sub Press(f As Control, ParamArray Keys As String())
         For Each k In Keys

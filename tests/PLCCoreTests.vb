@@ -27,6 +27,20 @@ Public Module Program
             m.Dispose()
         End Try
     End Sub
+    ''' <summary>Answers the next modal dialog Found picks out (within 10 s), from a timer that ticks while it is shown; a failing answer closes it.</summary>
+    Public Sub Answer(Found As Func(Of Form, Boolean), Act As Action(Of Form))
+        Dim t As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso Found(o))
+                               If f Is Nothing Then
+                                   If Now > Deadline Then t.Dispose()
+                                   Return
+                               End If
+                               t.Dispose()
+                               Try : Act(f) : Catch : f.Close() : End Try
+                           End Sub
+        t.Start()
+    End Sub
     Private Sub OpenEveryScreen()
         Dim Thrown As Threading.ThreadExceptionEventHandler = Sub(s, e) RefusedScreens.Add(e.Exception.ToString)
         AddHandler Application.ThreadException, Thrown

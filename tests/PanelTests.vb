@@ -16,19 +16,9 @@ Public Class PanelTests
         Do Until Cond() OrElse Sw.ElapsedMilliseconds > 3000 : Application.DoEvents() : Threading.Thread.Sleep(5) : Loop
         Return Cond()
     End Function
-    ''' <summary>Acts on the next shown form of type T (within 10 s), from a timer that ticks while it is modal; a failing act closes it.</summary>
+    ''' <summary>Acts on the next shown form of type T, as Program.Answer does.</summary>
     Private Shared Sub Answer(Of T As Form)(Act As Action(Of T))
-        Dim Tm As New Timer With {.Interval = 50}, Deadline = Now.AddSeconds(10)
-        AddHandler Tm.Tick, Sub()
-                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(o) o.Visible)
-                                If f Is Nothing Then
-                                    If Now > Deadline Then Tm.Dispose()
-                                    Return
-                                End If
-                                Tm.Dispose()
-                                Try : Act(f) : Catch : f.Close() : End Try
-                            End Sub
-        Tm.Start()
+        Program.Answer(Function(f) TypeOf f Is T, Sub(f) Act(CType(f, T)))
     End Sub
     ''' <summary>Clicks the box and types Value and OK on its keypad.</summary>
     Private Shared Sub Enter(f As Form, Box As String, Value As String)
