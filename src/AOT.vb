@@ -40,6 +40,7 @@ Public Class AOT
 
     Private Ack_Str As String
     Public Busy As Boolean
+    Private ReadOnly BusyLock As New Object
     Public ALM As Boolean
     ''' <summary>
     ''' Returns False and leaves Data unchanged on any failure. ALM is set on a timeout but not
@@ -51,10 +52,16 @@ Public Class AOT
                 Return False
             End If
             If MyBase.IsOpen Then
-                While Busy = True
-                    Threading.Thread.Sleep(1)
+                Dim Acquired As Boolean = False
+                While Not Acquired
+                    SyncLock BusyLock
+                        If Busy = False Then
+                            Busy = True
+                            Acquired = True
+                        End If
+                    End SyncLock
+                    If Not Acquired Then Threading.Thread.Sleep(1)
                 End While
-                Busy = True
                 Dim Request_Str As String = ""
                 ' Hex gives uppercase digits, padded here to two, so Addr 10 sends "&0A" plus
                 ' LF.
