@@ -23,9 +23,9 @@ Public Class AlarmLog_db
         Dim Rtn As List(Of AlarmLog_row)
         ' Keyword must not be Nothing; an empty keyword returns every entry in the date range.
         If Keyword.Length > 0 Then
-            Rtn = Me._repository.GetListAsync(Of AlarmLog_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso (s.Alarm.Contains(Keyword) OrElse s.AlarmE.Contains(Keyword)), 0, 50, False, Nothing).Result.Item1.OrderByDescending(Function(s) s.CreationTime).ToList
+            Rtn = Me._repository.GetListAsync(Of AlarmLog_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso (s.Alarm.Contains(Keyword) OrElse s.AlarmE.Contains(Keyword)), 0, Integer.MaxValue, False, Nothing).Result.Item1.OrderByDescending(Function(s) s.CreationTime).ToList
         Else
-            Rtn = Me._repository.GetListAsync(Of AlarmLog_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2, 0, 50, False, Nothing).Result.Item1.OrderByDescending(Function(s) s.CreationTime).ToList
+            Rtn = Me._repository.GetListAsync(Of AlarmLog_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2, 0, Integer.MaxValue, False, Nothing).Result.Item1.OrderByDescending(Function(s) s.CreationTime).ToList
         End If
         Return Rtn
     End Function

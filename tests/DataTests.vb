@@ -40,6 +40,20 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub AlarmAndOperationLogSearchesReturnEveryMatchPastFifty()
+        Dim From = Now.AddMinutes(-1)
+        For i = 1 To 51
+            PLC.AlarmLogDb.Add(New AlarmLog_row With {.Addr = 78.0, .Trigger = False, .Alarm = "气压低 page", .AlarmE = "Low air page"})
+        Next
+        Assert.Equal(51, PLC.AlarmLogDb.Find(From, Now.AddMinutes(1), "Low air page").Count)
+        PLC.LogDb.DelAll(Log_db.LogType.Program4)
+        For i = 1 To 51
+            PLC.AddLog("entry " & i, Log_db.LogType.Program4)
+        Next
+        Assert.Equal(51, PLC.LogDb.Find(Log_db.LogType.Program4, From, Now.AddMinutes(1), "").Count)
+    End Sub
+
+    <Fact>
     Public Sub ProductionLogAddsCountsOfATypeInTheHour()
         Dim Before = PLC.ProduceLogDb._repository.GetListAsync(Of ProduceLog_row)(Function(r) r.Type = ProduceLog_db.ProduceLogType.NG).Result.Item1.Sum(Function(r) r.Data)
         PLC.ProduceLogDb.Update(10, ProduceLog_db.ProduceLogType.NG)
