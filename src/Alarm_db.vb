@@ -7,7 +7,7 @@ Public Class Alarm_db
     Public Function Find() As List(Of Alarm_row)
         Dim Rtn As List(Of Alarm_row)
         ' Rows are sorted by address after they are fetched.
-        Rtn = Me._repository.GetListAsync(Of Alarm_row)(Function(s) True, 0, 50, False, Nothing).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+        Rtn = Me._repository.GetListAsync(Of Alarm_row)(Function(s) True, 0, Integer.MaxValue, False, Nothing).Result.Item1.OrderBy(Function(s) s.Addr).ToList
         Return Rtn
     End Function
     ''' <summary>

@@ -58,22 +58,22 @@ Public MustInherit Class Base_db(Of T As {New, Kintai.Entities.Entity})
 
     Public Function Find_ID_OrderBy() As List(Of T)
         ' Sorting happens in memory on the returned rows only, not in the query.
-        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, 50, False, Nothing).Result.Item1
+        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, Integer.MaxValue, False, Nothing).Result.Item1
         Return Rows.OrderBy(Function(s) s.Id).ToList
     End Function
 
     Public Function Find_ID_OrderByDescending() As List(Of T)
-        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, 50, False, Nothing).Result.Item1
+        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, Integer.MaxValue, False, Nothing).Result.Item1
         Return Rows.OrderByDescending(Function(s) s.Id).ToList
     End Function
 
     Public Function Find_Time_OrderBy() As List(Of T)
-        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, 50, False, Nothing).Result.Item1
+        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, Integer.MaxValue, False, Nothing).Result.Item1
         Return Rows.OrderBy(Function(s) s.CreationTime).ToList
     End Function
 
     Public Function Find_Time_OrderByDescending() As List(Of T)
-        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, 50, False, Nothing).Result.Item1
+        Dim Rows As List(Of T) = _repository.GetListAsync(Of T)(Function(s) True, 0, Integer.MaxValue, False, Nothing).Result.Item1
         Return Rows.OrderByDescending(Function(s) s.CreationTime).ToList
     End Function
 
