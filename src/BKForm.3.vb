@@ -164,7 +164,9 @@ Partial Public Class BKForm
         picOffset.X = (PictureBox1.Width / ratio - Panle.Width) / 2
         picOffset.Y = (PictureBox1.Height / ratio - Panle.Length) / 2
         Panle.Draw_MK(ratio, picOffset, CenPos, bitmap, UnitObject.PanelState.有)
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = bitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
         ' Any failure to open the tutorial document shows a message box instead of an exception.
