@@ -175,7 +175,9 @@ Public Class BKForm1
         Pos.X = (PictureBox1.Width / scale - Panle.Width) / 2
         Pos.Y = (PictureBox1.Height / scale - Panle.Length) / 2
         Draw_MK(scale, Pos, Bitmap)
+        Dim OldImage As Image = PictureBox1.Image
         PictureBox1.Image = Bitmap
+        If OldImage IsNot Nothing Then OldImage.Dispose()
     End Sub
 
 
