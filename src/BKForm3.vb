@@ -126,7 +126,9 @@ Public Class BKForm3
         pos.Y = (PictureBox1.Height / scale - Panle.Length) / 2
 
         Draw_MK(scale, pos, bitmap)
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = bitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
