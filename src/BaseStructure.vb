@@ -1691,14 +1691,14 @@ Public Module BaseStructure
             Return Int(Addr) * 16 + (Addr - Int(Addr)) * 100
         End Function
         ''' <summary>
-        ''' Each unit adds 0.01, and the Addr setter carries past bit 15. For example, 12.14 plus 3
-        ''' is 12.17, which is stored as 13.01.
+        ''' Each unit adds one bit, carrying past bit 15 into the channel. For example, 12.14 plus 3
+        ''' gives 13.01.
         ''' </summary>
         Public Sub Add(Optional Value As UShort = 1)
-            Addr += Value * 0.01
+            Addr = No_To_Addr(CInt(Addr_To_No(Addr)) + Value)
         End Sub
         Public Sub Dec(Optional Value As UShort = 1)
-            Addr -= Value * 0.01
+            Addr = No_To_Addr(CInt(Addr_To_No(Addr)) - Value)
         End Sub
         ''' <summary>
         ''' Works on a local copy, so the address passed in is left unchanged. The returned value is
@@ -1900,17 +1900,17 @@ Public Module BaseStructure
                     Dim Time As Integer
                     Select Case Type
                         Case TIM_Type._10ms
-                            ' CInt rounds to nearest, with halves to even, instead of truncating.
-                            ' With the 10ms unit, TimeT 15 gives 2 and TimeT 25 also gives 2.
-                            Time = CInt(TimeT / 10)
+                            ' Int truncates, so only whole elapsed units are counted.
+                            ' With the 10ms unit, TimeT 15 gives 1 and TimeT 25 gives 2.
+                            Time = CInt(Int(TimeT / 10))
                         Case TIM_Type._100ms
-                            Time = CInt(TimeT / 100)
+                            Time = CInt(Int(TimeT / 100))
                         Case TIM_Type._1s
-                            Time = CInt(TimeT / 1000)
+                            Time = CInt(Int(TimeT / 1000))
                         Case TIM_Type._1min
-                            Time = CInt(TimeT / 60000)
+                            Time = CInt(Int(TimeT / 60000))
                         Case TIM_Type._1h
-                            Time = CInt(TimeT / 3600000)
+                            Time = CInt(Int(TimeT / 3600000))
                     End Select
                     Select Case Dir
                         Case Dir._Sub

@@ -126,6 +126,29 @@ Public Class PLCCoreTests
             PLC.SR(True, Bit, 2.0, 2.03)
         Next
         Assert.Equal(5US, PLC.WR(2).U) ' 1, 0, 1 shifted in: 2.00 and 2.02 on
+        ' SR carries a bit across a word boundary.
+        PLC.WR(3).U = &H8000
+        PLC.WR(4).U = 0
+        Try
+            PLC.SR(True, False, 3.15, 4.0)
+            Assert.Equal(1US, PLC.WR(4).U)
+            Assert.Equal(0US, PLC.WR(3).U)
+        Finally
+            PLC.WR(3).U = 0
+            PLC.WR(4).U = 0
+        End Try
+        ' Only whole elapsed units count: a 1 s timer is still off at 0.6 s.
+        SyncLock PLC.MainSl
+            Try
+                PLC.T(5).Tim(True, 1, TIM_Type._1s, Module1.Dir._Sub)
+                For i = 1 To 30 : PLC.T(5).Ex(20) : Next
+                Assert.False(PLC.T(5).Out)
+                For i = 1 To 21 : PLC.T(5).Ex(20) : Next
+                Assert.True(PLC.T(5).Out)
+            Finally
+                PLC.T(5).Tim(False, 1)
+            End Try
+        End SyncLock
     End Sub
 
     <Fact>
