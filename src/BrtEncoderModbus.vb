@@ -9,6 +9,7 @@ Public Class BrtEncoderModbus
     Public StopBits As StopBits = StopBits.One
     Public Parity As Parity = Parity.None
     Public CircleAddr As UShort
+    Private LastReadFailed As Boolean
 
     ''' <summary>
     ''' Applies this device's line settings to the shared port under its lock, changing each
@@ -69,6 +70,7 @@ Public Class BrtEncoderModbus
         If EncodeCount > 0 Then
             For i = 0 To EncodeCount - 1
                 Dim NewValue As UShort = EncodeValue(i).GetValue
+                If LastReadFailed Then Continue For
                 ' CInt makes the difference signed, because a UShort minus a larger UShort
                 ' would overflow.
                 If Math.Abs(CInt(NewValue) - EncodeValue(i).SingleValue) > PPR / 2 Then
@@ -96,15 +98,17 @@ Public Class BrtEncoderModbus
 
     Public Function ReadEncoderValue1(EncoderNo As UShort) As UShort
         Dim Result As UShort = 0
+        LastReadFailed = True
         Try
             If Master.IsOpen Then
                 SetParameter()
                 ' Encoder n is Modbus unit n + 1, and register 0 is read as its in-turn count.
                 Result = Master.ReadHoldingRegisters(EncoderNo + 1, 0, 1)(0)
+                LastReadFailed = False
                 Thread.Sleep(1)
             End If
-            ' Returns 0 when the port is closed or the read fails, so callers can't tell that
-            ' from a real zero.
+            ' Returns 0 when the port is closed or the read fails, and leaves LastReadFailed set
+            ' so the poll can tell that from a real zero.
             Return Result
         Catch ex As Exception
             Debug.WriteLine(ex.ToString, "BrtEncoderModbus.vb-118")
