@@ -21,6 +21,9 @@ Public Class CCDForm
 
     Private Sub CCDForm_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         CCDFormCheck0(Me)
+        If Template >= 0 Then
+            RemoveHandler Cam(CameraNum).ExecuteComplete, AddressOf ExecuteComplete
+        End If
     End Sub
     Public Function SetImage(ByVal image As Bitmap) As Boolean
         If image IsNot Nothing Then
@@ -309,6 +312,7 @@ Public Class CCDForm
     Private Sub X_F_MouseDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles X_F.MouseDown, X_R.MouseDown, Y_F.MouseDown, Y_R.MouseDown
         ' Pressing any jog button starts the live refresh. It continues until shortly after the
         ' button is released.
+        Timer2.Stop()
         ImageUpdata = True
         Timer1.Start()
     End Sub
