@@ -21,7 +21,9 @@ Public Class ComputerInfo
         Try
             Dim cpuInfo As String = ""
             Dim cimobject As ManagementClass = New ManagementClass("Win32_Processor")
+            Using cimobject
             Dim moc = cimobject.GetInstances()
+            Using moc
             For Each mo As ManagementObject In moc
                 ' Each processor overwrites the previous value, so on a multi-socket machine the
                 ' last instance's ID is returned; with no instances the result is an empty string.
@@ -30,6 +32,8 @@ Public Class ComputerInfo
             moc = Nothing
             cimobject = Nothing
             Return cpuInfo
+            End Using
+            End Using
         Catch
             ' Any WMI failure or missing property returns the literal text "Erorr" instead of
             ' throwing, so callers must compare against that exact spelling.
@@ -41,16 +45,19 @@ Public Class ComputerInfo
     ''' </summary>
     Public Function GetDiskID() As String
         Try
-            Dim searcher As ManagementObjectSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia")
+            Using searcher As ManagementObjectSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia")
             Dim hardDisk As String = ""
-            For Each mo As ManagementObject In searcher.Get()
+            Using results = searcher.Get()
+            For Each mo As ManagementObject In results
                 ' Only the first physical medium is read, and underscores are stripped from its
                 ' serial.
                 hardDisk = mo.Properties("SerialNumber").Value.ToString()
                 hardDisk = hardDisk.Replace("_", "")
                 Exit For
             Next
+            End Using
             Return hardDisk
+            End Using
         Catch
             Return "Erorr"
         End Try
@@ -120,7 +127,9 @@ Public Class ComputerInfo
         Try
             Dim ipStr = New List(Of String)()
             Dim objMC As ManagementClass = New ManagementClass("Win32_NetworkAdapterConfiguration")
+            Using objMC
             Dim objMOC = objMC.GetInstances()
+            Using objMOC
             For Each objMO As ManagementObject In objMOC
                 If CBool(objMO("IPEnabled")) Then
                     ' Only element 0 of each adapter's address array is kept, so an adapter with
@@ -135,6 +144,8 @@ Public Class ComputerInfo
             ' the field keeps its previous value.
             IpAddress = ipStr.ToArray()
             Return IpAddress
+            End Using
+            End Using
         Catch
             Return Nothing
         End Try
