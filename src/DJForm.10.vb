@@ -35,10 +35,10 @@ Partial Public Class DJForm
             ' angle finite.
             If Cos >= 0.99999 Then Cos = 0.99999
             If Cos <= -0.99999 Then Cos = -0.99999
-            Tan = Math.Acos(Cos) / 3.14 * 180
+            Tan = Math.Acos(Cos) / Math.PI * 180
             ' Acos only yields 0..180 degrees, so points below the centre are mapped into
             ' 180..360.
-            If (Sin < -0.05) Then
+            If (Sin < 0) Then
                 Tan = 360 - Tan
             End If
 
@@ -47,8 +47,8 @@ Partial Public Class DJForm
             Cos = (PassDot.X - X0) / R
             If Cos >= 0.99999 Then Cos = 0.99999
             If Cos <= -0.99999 Then Cos = -0.99999
-            Tan = Math.Acos(Cos) / 3.14 * 180
-            If Sin < -0.05 Then
+            Tan = Math.Acos(Cos) / Math.PI * 180
+            If Sin < 0 Then
                 Tan = 360 - Tan
             End If
             Deg2 = Tan
@@ -57,8 +57,8 @@ Partial Public Class DJForm
             Cos = (EndDot.X - X0) / R
             If Cos >= 0.99999 Then Cos = 0.99999
             If Cos <= -0.99999 Then Cos = -0.99999
-            Tan = Math.Acos(Cos) / 3.14 * 180
-            If Sin < -0.05 Then
+            Tan = Math.Acos(Cos) / Math.PI * 180
+            If Sin < 0 Then
                 Tan = 360 - Tan
             End If
             Deg3 = Tan
