@@ -255,6 +255,7 @@ Partial Public Class DJForm
                         MsgBox("X轴位置修改成功!", , "提示!")
                 End Select
             End If
+            Change.Dispose()
         End If
     End Sub
 
@@ -333,6 +334,7 @@ Partial Public Class DJForm
                         MsgBox("Y轴位置修改成功!", , "提示!")
                 End Select
             End If
+            Change.Dispose()
         End If
     End Sub
 
@@ -415,6 +417,7 @@ Partial Public Class DJForm
                         MsgBox("Z轴位置修改成功!", , "提示!")
                 End Select
             End If
+            Change.Dispose()
         End If
     End Sub
 End Class

@@ -102,6 +102,7 @@ Partial Public Class DJForm
                     MsgBox(C_Init_frmDJ_002_批量修改速度_Click_004_Z, 0, C_Init_F_ModbusTCP_004_Z1)
             End Select
         End If
+        batchForm.Dispose()
     End Sub
 
     Private Sub DotTableDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles DotTableDataGridView.KeyDown
