@@ -109,7 +109,7 @@ Partial Public Class DJForm
         ' Shortcuts in this block need both enough user rights and manual mode for the current
         ' program; Enter below needs rights only.
         If User >= UserDJ And Manual(Dis.ProgramNum) Then
-            If (sender.SelectionMode And Keys.Control) = Keys.Control Then
+            If (e.Modifiers And Keys.Control) = Keys.Control Then
                 Select Case CType(e.KeyCode, Windows.Forms.Keys)
                     Case Keys.N
                         ' Each shortcut first checks its toolbar button's Enabled state, so a key
@@ -132,7 +132,7 @@ Partial Public Class DJForm
                 End Select
             End If
 
-            If (sender.SelectionMode And Keys.Shift) = Keys.Shift Then
+            If (e.Modifiers And Keys.Shift) = Keys.Shift Then
                 Select Case CType(e.KeyCode, Windows.Forms.Keys)
                     Case Keys.Up
                         If 上移.Enabled Then MoveUp()
