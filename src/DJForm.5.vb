@@ -176,6 +176,7 @@ Partial Public Class DJForm
             '移动数据
             For j As Integer = 1 To TableData.Count - 1
                 TableData(j - 1) = TableData(j)
+                TableData1(j - 1) = TableData1(j)
             Next
             '数据最后一个数组清0
             TableData(TableData.Count - 1).Rows = Nothing
@@ -192,7 +193,7 @@ Partial Public Class DJForm
     End Sub
     Private Sub Notes1(ByVal sourceDataTable As DataGridView)
         DeleteTag = True
-        If DeleteCount < TableData1.Count - 1 Then
+        If DeleteCount <= TableData1.Count - 1 Then
             ' The clearing starts at DeleteCount itself, so the snapshot after the change replaces
             ' whatever redo state was in this slot.
             For j1 As Integer = DeleteCount To TableData1.Count - 1
@@ -360,7 +361,10 @@ Partial Public Class DJForm
         If New_Edit_Form.ShowDialog() = DialogResult.OK Then
             DJ_Str = Dispensing.DJ_GetStr(New_Edit_Form.Obj)
             ' An empty command string adds no row and records no undo step.
-            If DJ_Str = "" Then Return
+            If DJ_Str = "" Then
+                New_Edit_Form.Dispose()
+                Return
+            End If
             '记录撤销数据
             Notes(DotTableDataGridView)
             ' The new ID is the current row count, which is the next 0-based index.

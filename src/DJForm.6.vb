@@ -313,7 +313,10 @@ Partial Public Class DJForm
         If SF.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim s As String = Dispensing.DJ_GetStr(SF.Obj)
             ' An empty result leaves the row as it was, and Notes is not called.
-            If s = "" Then Exit Sub
+            If s = "" Then
+                SF.Dispose()
+                Exit Sub
+            End If
             Notes(DotTableDataGridView)
             DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position).Item("参数") = s
             Save1()

@@ -157,6 +157,24 @@ Public Class DJFormTests
     End Sub
 
     <Fact>
+    Public Sub UndoAndRedoPastAFullUndoListGiveTheListBack()
+        Open()
+        For k = 1 To 11
+            Press("新建ToolStripMenuItem_Click", Edit(DJ_Type.直线, k))
+        Next
+        Press("恢复ToolStripMenuItem_Click")
+        Press("恢复ToolStripMenuItem_Click")
+        Assert.Equal({1.0, 2, 3, 4, 5, 6, 7, 8, 9}, Lines.Select(Function(x) x.X))
+        Press("重做ToolStripMenuItem_Click")
+        Press("重做ToolStripMenuItem_Click")
+        Assert.Equal(Enumerable.Range(1, 11).Select(Function(k) CDbl(k)), Lines.Select(Function(x) x.X))
+        ' The editor's file holds the list redo gave back.
+        Dim Saved As New DJ_dbDataSet
+        Saved.DotTable.ReadXml(Recovery)
+        Assert.Equal(Steps, Saved.DotTable.Rows.Cast(Of DJ_dbDataSet.DotTableRow).Select(Function(r) r.参数))
+    End Sub
+
+    <Fact>
     Public Sub BatchChangesShiftXAndSetTheSpeedOfTheChosenRows()
         Open(L(10), L(10), L(10), L(10), L(10), L(10))
         Press("批量修改X轴位置_Click", Batch(2, 4, -2.5D))
