@@ -273,6 +273,7 @@ Partial Public Class DJForm
         Dim newDJVision2 As DJ_Vision2
         Dim newDJAOI As DJ_AOI
         Dim newAltimetry As DJ_Altimetry
+        Dim curRow As DataRow = Nothing
 
         newx = Nothing
         Dim OffsetAngle As Double
@@ -294,7 +295,10 @@ Partial Public Class DJForm
                         Dim Shp As PointContour = CType(ImageViewer1.Roi.Item(k).Shape, PointContour)
                         ' The instruction is parsed only for the first ROI point. Later points
                         ' reuse it, so the ROI order fixes which field each point sets.
-                        If k = 0 Then newx = DJ_SetStr(DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释))
+                        If k = 0 Then
+                            curRow = CType(DotTableBindingSource.Current, DataRowView).Row
+                            newx = DJ_SetStr(curRow(注释))
+                        End If
 
                         Select Case True
                             Case TypeOf newx Is DJ_Move
@@ -311,7 +315,7 @@ Partial Public Class DJForm
                                 newDJMove.Y = (Shp.Y / Multiple - Origin.Y)
                                 ' The edit always goes to the row at the binding source's current
                                 ' position, so the ROI must belong to the selected row.
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJMove.ToString
+                                curRow(注释) = newDJMove.ToString
 
 
                             Case TypeOf newx Is DJ_Start
@@ -322,7 +326,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJStart.X = (Shp.X / Multiple - Origin.X)
                                 newDJStart.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJStart.ToString
+                                curRow(注释) = newDJStart.ToString
 
 
                             Case TypeOf newx Is DJ_Line
@@ -333,7 +337,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJLine.X = (Shp.X / Multiple - Origin.X)
                                 newDJLine.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJLine.ToString
+                                curRow(注释) = newDJLine.ToString
 
                             ' Point 0 sets the start and point 1 sets the end. The row is written
                             ' only when point 1 arrives, so one ROI point alone changes nothing in
@@ -352,7 +356,7 @@ Partial Public Class DJForm
                                 If k = 1 Then
                                     newDJGroupLine.END_X = (Shp.X / Multiple - Origin.X)
                                     newDJGroupLine.END_Y = (Shp.Y / Multiple - Origin.Y)
-                                    DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJGroupLine.ToString
+                                    curRow(注释) = newDJGroupLine.ToString
                                 End If
 
                             Case TypeOf newx Is DJ_Dot
@@ -363,7 +367,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJDot.X = (Shp.X / Multiple - Origin.X)
                                 newDJDot.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJDot.ToString
+                                curRow(注释) = newDJDot.ToString
 
                             ' Point 0 is the pass-through point and point 1 is the end point. The
                             ' row is written only after point 1.
@@ -380,7 +384,7 @@ Partial Public Class DJForm
                                 If k = 1 Then
                                     newDJArc_Pass.End_X = (Shp.X / Multiple - Origin.X)
                                     newDJArc_Pass.End_Y = (Shp.Y / Multiple - Origin.Y)
-                                    DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJArc_Pass.ToString
+                                    curRow(注释) = newDJArc_Pass.ToString
                                 End If
 
                             ' Point 0 is the centre and point 1 is the end point. The row is
@@ -398,7 +402,7 @@ Partial Public Class DJForm
                                 If k = 1 Then
                                     newDJArc_Cen.End_X = (Shp.X / Multiple - Origin.X)
                                     newDJArc_Cen.End_Y = (Shp.Y / Multiple - Origin.Y)
-                                    DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJArc_Cen.ToString
+                                    curRow(注释) = newDJArc_Cen.ToString
                                 End If
                             Case TypeOf newx Is DJ_Curve
                                 If newx Is Nothing Then
@@ -408,7 +412,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJCurve.X = (Shp.X / Multiple - Origin.X)
                                 newDJCurve.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJCurve.ToString
+                                curRow(注释) = newDJCurve.ToString
 
                             Case TypeOf newx Is DJ_Curve_End
                                 If newx Is Nothing Then
@@ -418,7 +422,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJCurve_End.X = (Shp.X / Multiple - Origin.X)
                                 newDJCurve_End.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJCurve_End.ToString
+                                curRow(注释) = newDJCurve_End.ToString
 
                             ' Point 0 gives the offset angle and radius, point 1 the inner radius,
                             ' and point 2 the outer radius. The row is written only at point 2.
@@ -461,7 +465,7 @@ Partial Public Class DJForm
                                         If distance > 0 Then OffsetAngle = Angle(org, distance)
                                         newDJAnnular.ImageAngle = OffsetAngle * (180 / Math.PI)
                                         newDJAnnular.OuterRadius = distance
-                                        DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJAnnular.ToString
+                                        curRow(注释) = newDJAnnular.ToString
                                 End Select
 
 
@@ -473,7 +477,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJVision1.X = (Shp.X / Multiple - Origin.X)
                                 newDJVision1.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJVision1.ToString
+                                curRow(注释) = newDJVision1.ToString
 
                             Case TypeOf newx Is DJ_Vision2
                                 If newx Is Nothing Then
@@ -483,7 +487,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJVision2.X = (Shp.X / Multiple - Origin.X)
                                 newDJVision2.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJVision2.ToString
+                                curRow(注释) = newDJVision2.ToString
 
                             Case TypeOf newx Is DJ_AOI
                                 If newx Is Nothing Then
@@ -493,7 +497,7 @@ Partial Public Class DJForm
                                 End If
                                 newDJAOI.X = (Shp.X / Multiple - Origin.X)
                                 newDJAOI.Y = (Shp.Y / Multiple - Origin.Y)
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = newDJAOI.ToString
+                                curRow(注释) = newDJAOI.ToString
 
                             Case TypeOf newx Is DJ_Altimetry
                                 If newx Is Nothing Then
@@ -506,7 +510,7 @@ Partial Public Class DJForm
 
                                 ' This type is stored through DJ_GetStr, while the other types are
                                 ' stored with ToString.
-                                DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释) = DJ_GetStr(newAltimetry)
+                                curRow(注释) = DJ_GetStr(newAltimetry)
 
                         End Select
                     End If
@@ -552,7 +556,7 @@ Partial Public Class DJForm
         ImageViewer1.Roi.Clear()
         ' Guards against indexing an empty table when the last row has been deleted.
         If DJ_dbDataSet.DotTable.Rows.Count > 0 Then
-            Dim newx = DJ_SetStr(DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释))
+            Dim newx = DJ_SetStr(CType(DotTableBindingSource.Current, DataRowView)(注释))
             AddPoint(newx)
         End If
         WriteXml()
@@ -572,7 +576,7 @@ Partial Public Class DJForm
         Try
             If LoadComp Then
                 If DJ_dbDataSet.DotTable.Rows.Count > 0 Then
-                    Dim newx = DJ_SetStr(DJ_dbDataSet.DotTable.Rows(DotTableBindingSource.Position)(注释))
+                    Dim newx = DJ_SetStr(CType(DotTableBindingSource.Current, DataRowView)(注释))
                     AddPoint(newx)
                 End If
 
