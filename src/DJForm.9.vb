@@ -551,7 +551,7 @@ Partial Public Class DJForm
                                         End If
                                     Next
                                 Case Annular_Type.圆弧
-                                    For j = 0 To Annular.Count
+                                    For j = 0 To Annular.Count - 1
                                         ' Each arc runs from Angle degrees before to Angle degrees
                                         ' after its slot angle and passes through the slot point.
                                         P1.X = (Annular.Radius * Math.Cos((2 * Math.PI / Annular.Count * j) + (Annular.OffsetAngle / 57.29577951308232) - (Annular.Angle / 57.29577951308232)) + jz.X) * SimulationImageScale
@@ -567,7 +567,7 @@ Partial Public Class DJForm
                                         End If
                                     Next
                                 Case Annular_Type.直线
-                                    For j = 0 To Annular.Count
+                                    For j = 0 To Annular.Count - 1
                                         ' Each line is the chord between Angle degrees before and
                                         ' Angle degrees after the slot angle.
                                         P1.X = (Annular.Radius * Math.Cos((2 * Math.PI / Annular.Count * j) + (Annular.OffsetAngle / 57.29577951308232) - (Annular.Angle / 57.29577951308232)) + jz.X) * SimulationImageScale
