@@ -16,10 +16,10 @@ Partial Public Class Dispensing
             SyncLock ReadLock
                 If UpDate Or ForceUpdate Then
                     ' For slot 0, a table file without a slot suffix is adopted by renaming it to
-                    ' the slot-0 name. The file of the slot currently in use is deleted first.
+                    ' the slot-0 name. An existing slot-0 file is deleted first.
                     If Num = 0 AndAlso IO.File.Exists(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.XXXmlExtZ) Then
-                        If IO.File.Exists(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.UseS & UseNum & My.Resources.XXXmlExtZ) Then
-                            IO.File.Delete(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.UseS & UseNum & My.Resources.XXXmlExtZ)
+                        If IO.File.Exists(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.UseS & Num & My.Resources.XXXmlExtZ) Then
+                            IO.File.Delete(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.UseS & Num & My.Resources.XXXmlExtZ)
                         End If
                         IO.File.Move(PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.XXXmlExtZ, PLC.AppDataPath & My.Resources.SolbeTorAP & PLC.DT(PLC.Product1.Addr).S & My.Resources.PMc & iDMC & My.Resources.UseS & Num & My.Resources.XXXmlExtZ)
                     End If
@@ -35,8 +35,8 @@ Partial Public Class Dispensing
                 End If
             End SyncLock
         Catch ex As Exception
-            ' Errors are only shown to the operator and are not rethrown, so callers cannot tell a
-            ' failed load from a successful one.
+            ' Errors are only shown to the operator and are not rethrown, so callers can tell a
+            ' failed load only by UpDate staying True.
             MsgBox(ex.ToString)
         End Try
     End Sub
@@ -48,6 +48,7 @@ Partial Public Class Dispensing
         If EN AndAlso Not Busy Then
             ' False converts to UShort 0, so a run always loads table slot 0.
             ReadXml(False)
+            If UpDate Then Return False
             Dim i As Int32
             Me.Camera = NiCamera
             Me.CCD_Pos = CCD_Pos
@@ -107,7 +108,7 @@ Partial Public Class Dispensing
                 ' Interval is stretched to fit exactly. Example: Len1 50, Len2 10, StartDistance
                 ' 1, EndDistance 1 gives Len3 38; with Value 5, Num is 8 (from 7.6) and Interval
                 ' is 4.75.
-                Dim Num As Integer = CInt(Len3 / Valve.Value)
+                Dim Num As Integer = Math.Max(1, CInt(Len3 / Valve.Value))
                 Dim Interval As Double = Len3 / Num
                 ' Stretches shorter than 0.2 get no trigger outputs at all.
                 If Len3 >= 0.2 Then
@@ -304,7 +305,7 @@ Partial Public Class Dispensing
                 dbAxis_Dist(i * 2 + 0) = Dot(i).X + Me.OriginPos1.X + Me.DJOriginPosOffset.X
                 dbAxis_Dist(i * 2 + 1) = Dot(i).Y + Me.OriginPos1.Y + Me.DJOriginPosOffset.Y
             Next
-            XT_Controler.Append_Free_Curve(Me.iDMC, iAxis_ID.Length, iAxis_ID, dbAxis_Dist.Length, dbAxis_Dist, Vel, EndVel, Mark, Me.pnPoint_ID)
+            XT_Controler.Append_Free_Curve(Me.iDMC, iAxis_ID.Length, iAxis_ID, Dot.Count, dbAxis_Dist, Vel, EndVel, Mark, Me.pnPoint_ID)
             Me.EndVel = EndVel
             Exit Sub
         End If

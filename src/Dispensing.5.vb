@@ -32,7 +32,7 @@ Partial Public Class Dispensing
                 Pos(i * 2 + 1) = Dot(i).Y + OriginPos1.Y + DJOriginPosOffset.Y
             Next
             ' The private pnPoint_ID field is passed here, not a variable of the caller.
-            XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_SpaceArc(iDMC, ID.Length, ID, Pos.Length, Pos, Vel, EndVel, Mark, pnPoint_ID)
+            XT_MotionControlerExtend_Client_Lib.XT_Controler.Append_SpaceArc(iDMC, ID.Length, ID, Dot.Count, Pos, Vel, EndVel, Mark, pnPoint_ID)
             ' Stores the end velocity of the last queued arc for later calls in this class to
             ' read.
             Me.EndVel = EndVel

@@ -126,6 +126,30 @@ Public Class DispensingTests
     End Sub
 
     <Fact>
+    Public Sub DistanceValveDotsAShortSpanAndClosesWithinIt()
+        ' Valve 0 as a pulse valve by distance, glued from X 1 to 4 at a pitch of 10.
+        D.Valve(0) = New DistanceValve(Valve)
+        Try
+            Assert.True(Start(New DJ_Init With {.Vel = 20}, New DJ_Start With {.Speed = 200}, New DJ_Line With {.X = 1, .Speed = 100},
+                              New DJ_Actuate With {.Num = 0, .Value = 10}, New DJ_Line With {.X = 4, .Speed = 100}, New DJ_Actuate With {.Num = 0, .Value = 0},
+                              New DJ_Line With {.X = 20, .Speed = 100}, New DJ_End With {.Slow = 10}))
+            Dim X = Card.Axis(0), Opened, OpenPastIt As Boolean
+            Assert.True(WaitFor(Function()
+                                    Dim L = Level(Valve), P = X.Position(True)
+                                    Opened = Opened OrElse L = 1
+                                    OpenPastIt = OpenPastIt OrElse (L = 1 AndAlso P > 4)
+                                    Return Not D.Busy
+                                End Function))
+            Assert.Equal(DJ_ALM.正常, D.ALM_Code)
+            Assert.True(Opened)
+            Assert.False(OpenPastIt)
+            Assert.Equal(20, X.Position(True), 3)
+        Finally
+            D.Valve(0) = Valve
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PauseHoldsTheProgramAndResumeFinishesIt()
         Dim X = Card.Axis(0)
         Assert.True(Start(New DJ_Init With {.Vel = 20}, New DJ_Start With {.X = 1, .Y = 1, .Speed = 200},
