@@ -268,7 +268,7 @@ Partial Public Class Dispensing
                                         ' pitch here. For example, DistR 10 and Value 3 give W 3
                                         ' and LengH 3.333.
                                         W = DistR / Value
-                                        LengH = DistR / W
+                                        LengH = DistR / Math.Max(W, 1)
                                         ' Spans shorter than 0.2 get no pulses at all.
                                         If DistR >= 0.2 Then
                                             ' vel / LengH is the required pulse rate; vel 100 with
@@ -338,7 +338,7 @@ Partial Public Class Dispensing
                                 DistR = XT_Controler.Curve_Get_LengthPos(Dis.iDMC, Dis.pnPoint_ID) - XT_Controler.Curve_Get_LengthPos(Dis.iDMC, Dis.pnPoint_ID - 1) - Extend_F - Extend_R
                                 With CType(Dis.Valve(Dis.ValveNum), DistanceValve)
                                     W = DistR / Value
-                                    LengH = DistR / W
+                                    LengH = DistR / Math.Max(W, 1)
                                     If DistR >= 0.2 Then
                                         If vel / LengH > .fFreq_Max Then
                                             MsgBox("要求速度" & vel & "超阀的最大速度" & LengH & "," & .fFreq_Max)
