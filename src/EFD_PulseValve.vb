@@ -80,7 +80,7 @@ Public Class EFD_PulseValve
             ' For an Integer, Nothing is 0, so this tests for at least one byte waiting.
             If (Me.BytesToRead > Nothing) Then
                 Dim A_Byte(Me.BytesToRead - 1) As Byte
-                Me.Read(A_Byte, 0, Me.BytesToRead)
+                Me.Read(A_Byte, 0, A_Byte.Length)
                 For Each Ack_Byte In A_Byte
                     Ack_Str += Chr(Ack_Byte)
                 Next
@@ -183,6 +183,7 @@ Public Class EFD_PulseValve
                     ' Stale bytes from an earlier or late reply are discarded before each send, so
                     ' they cannot be mixed into this reply.
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     ' WriteLine appends the port's NewLine after the command text.
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
@@ -275,6 +276,7 @@ Public Class EFD_PulseValve
                 Command = "(TE "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -337,6 +339,7 @@ Public Class EFD_PulseValve
                 Command = "(ALARM "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -390,6 +393,7 @@ Public Class EFD_PulseValve
                 Command = Value & "(md "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -446,6 +450,7 @@ Public Class EFD_PulseValve
                 Command = Format(Value, "0000") & "(gpc "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -501,9 +506,10 @@ Public Class EFD_PulseValve
                 Ack_Str = ""
                 ' The value is sent as four integer digits and two fractional digits. For example,
                 ' 12.5 goes out as "0012.50(ont ". Only two fractional digits are sent.
-                Command = Format(Int(Value), "0000") & "." & Format((Value - Int(Value)) * 100, "00") & "(ont "
+                Command = Value.ToString("0000.00", System.Globalization.CultureInfo.InvariantCulture) & "(ont "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -554,9 +560,10 @@ Public Class EFD_PulseValve
                 St.Reset()
                 St.Start()
                 Ack_Str = ""
-                Command = Format(Int(Value), "0000") & "." & Format((Value - Int(Value)) * 100, "00") & "(cyc "
+                Command = (ON_Time + Value).ToString("0000.00", System.Globalization.CultureInfo.InvariantCulture) & "(cyc "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -610,6 +617,7 @@ Public Class EFD_PulseValve
                 Command = Math.Abs(CInt(Value)) & "(ef "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -671,6 +679,7 @@ Public Class EFD_PulseValve
                 Command = Math.Abs(CInt(Value)) & "(ope "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -729,16 +738,17 @@ Public Class EFD_PulseValve
                 Command = Value & "(te "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
                         If (CRC_Return(Data1)) Then
                             Select Case True
                                 ' The "0" case is tested before the "1" case. HeaterStatus is
-                                ' taken from the reply, not from Value, so any reply containing a
-                                ' 0 sets 无效.
-                                Case Data1.Contains("0") : Ready = True : HeaterStatus = HeaterStatusType.无效
-                                Case Data1.Contains("1") : Ready = True : HeaterStatus = HeaterStatusType.使能
+                                ' taken from the reply, and a reply that does not match the
+                                ' requested state is not confirmed.
+                                Case Value <> HeaterStatusType.使能 And Data1.Contains("0") : Ready = True : HeaterStatus = HeaterStatusType.无效
+                                Case Value <> HeaterStatusType.无效 And Data1.Contains("1") : Ready = True : HeaterStatus = HeaterStatusType.使能
                             End Select
 
                             Exit For
@@ -785,14 +795,15 @@ Public Class EFD_PulseValve
                 Ack_Str = ""
                 ' The value is sent as three integer digits and one fractional digit. For example,
                 ' 45.5 goes out as "045.5(td ".
-                Command = Format(Int(Value), "000") & "." & Format((Value - Int(Value)) * 10, "0") & "(td "
+                Command = Value.ToString("000.0", System.Globalization.CultureInfo.InvariantCulture) & "(td "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
                         If (CRC_Return(Data1)) Then
-                            If (Right <> CBool(Format(Int(Value), "000") & "." & Format((Value - Int(Value)) * 10, "0"))) Then Exit For
+                            If (Right <> Data1.Contains(Value.ToString("000.0", System.Globalization.CultureInfo.InvariantCulture))) Then Exit For
 
                             TemperatureSV = Value
                             Ready = True
@@ -842,6 +853,7 @@ Public Class EFD_PulseValve
                 Command = Format(Value, "000") & "(ds "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -899,6 +911,7 @@ Public Class EFD_PulseValve
                 Command = Format(Value, "000") & "(VCR "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -955,6 +968,7 @@ Public Class EFD_PulseValve
                 Command = Format(Value, "0000") & "(DcR "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
@@ -1011,6 +1025,7 @@ Public Class EFD_PulseValve
                 Command = Format(Value, "0000") & "(DoR "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
+                    Ack_Str = ""
                     Me.WriteLine(Command)
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1

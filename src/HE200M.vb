@@ -164,7 +164,7 @@ Public Class HE200M
             ' Reads only when exactly 9 bytes are waiting. A partial reply is left until a later
             ' event.
             If MyBase.BytesToRead = 9 Then
-                MyBase.Read(Ack_Byte, 0, MyBase.BytesToRead)
+                MyBase.Read(Ack_Byte, 0, 9)
             End If
         Catch ex As Exception
         End Try

@@ -291,7 +291,7 @@ Public Class RS485
                 Case Choose_.ST03D
                     ' The binary reply is read only when exactly 9 bytes (Ack_Byte indices 0 to 8)
                     ' are waiting. A partial frame stays buffered for a later event.
-                    If BytesToRead = Ack_Byte.Length Then Read(Ack_Byte, 0, BytesToRead)
+                    If BytesToRead = Ack_Byte.Length Then Read(Ack_Byte, 0, Ack_Byte.Length)
             End Select
         Catch ex As Exception
 

@@ -73,7 +73,7 @@ Public Class ST03D
             ' A frame is taken only when exactly 9 bytes are pending. A partial arrival is left
             ' for a later event, and more than 9 pending bytes are not read at all.
             If BytesToRead = Ack_Byte.Length Then
-                Read(Ack_Byte, 0, BytesToRead)
+                Read(Ack_Byte, 0, Ack_Byte.Length)
             End If
         Catch ex As Exception
 

@@ -167,6 +167,17 @@ Public Class DeviceTests
         v(0) = 321
         Assert.Equal(321US, PLC.EPV.PressureGet(5))
         Assert.True(PLC.EPV.ZeroSet(5) AndAlso v(3) = 1)
+        ' A poll whose read gets no answer leaves the turn and the count as they were.
+        Dim m As New ModbusRTU("COM11", 9600), Saved = {PLC.DT(240).U, PLC.DT(241).U}
+        m.ModbusOpen() : m.Time.Stop()
+        Try
+            PLC.DT(240).S = 0 : PLC.DT(241).U = 1000
+            Dim b As New BrtEncoderModbus(m, 1, 240)
+            b.GetType.GetMethod("EncodeEx", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(b, Nothing)
+            Assert.True(PLC.DT(240).S = 0 AndAlso PLC.DT(241).U = 1000)
+        Finally
+            m.Close() : PLC.DT(240).U = Saved(0) : PLC.DT(241).U = Saved(1)
+        End Try
     End Sub
 
     <Fact>
@@ -226,8 +237,10 @@ Public Class DeviceTests
         Assert.True(Until(Function() PLC.RS485.ST03D_Weight(0) = 1000 AndAlso PLC.ST03D(0).Weight = -250 AndAlso PLC.ST06D(0).Weight(5) = 77))
         Assert.True(PLC.ST03D(0).SetData(ST03D.Command_FUN.零点值, 1000))
         Assert.Equal(1000, Rig.Scale.Modules(1).Values(3))
-        Dim f3 As New ST03DForm, f6 As New ST06DForm
+        Dim f3 As New ST03DForm, f6 As New ST06DForm, r As BaseStructure.Bit16_Base() = Nothing
         Try
+            Rig.Ch6.Unit(1).Coils(12) = True
+            Assert.True(PLC.ST06D(0).ReadBit(0, ST06D.CommandCode.PC2, 1, r) AndAlso r.Length = 1 AndAlso r(0).U = 1)
             f3.Show()
             Assert.True(Until(Function() f3.PV.Text = "-250"))
             f6.Show()
@@ -238,6 +251,7 @@ Public Class DeviceTests
             Answer("OK") : Raise(f6.MyButton1, "OnClick")
             Assert.True(Rig.Ch6.Unit(1).Coils(13))
         Finally
+            Rig.Ch6.Unit(1).Coils(12) = False
             f3.Close() : f6.Close()
         End Try
     End Sub
@@ -282,6 +296,10 @@ Public Class DeviceTests
         e.Alarm = "03"
         Dim Alarm As String = Nothing
         Assert.True(v.ReadyAlarm(Alarm) AndAlso Alarm = "03")
+        ' The off time goes out as the cycle; a time just below a whole number is rounded; a zero setpoint is taken.
+        Assert.True(v.SetOFF_Time(4.75) AndAlso e.Cycle = 8)
+        Assert.True(v.SetON_Time(2.999) AndAlso e.OnTime = 3)
+        Assert.True(v.SetHeaterTem(0) AndAlso e.TemperatureSV = 0)
     End Sub
 
     <Fact>
@@ -336,7 +354,7 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub RobotPanelShowsTheRobotAndItsButtonsReachIt()
-        Dim rb = PLC.Robots(0), c = Rig.Robot.Commands
+        Dim rb = PLC.Robots(0), c = Rig.Robot.Commands, Culture = Threading.Thread.CurrentThread.CurrentCulture
         Dim f As New ToshibaRobotForm With {.ToshibaRobot = PLC.Robots}
         f.Show()
         Try
@@ -352,13 +370,35 @@ Public Class DeviceTests
             Answer("1", "2", ".", "5", "OK") : Raise(f.PlcNumInput17, "OnMouseDown")
             Assert.Equal(12500S, PLC.DT(210).S)
             Assert.True(Until(Function() rb.PresetAngle = 12.5))
+            ' The move keeps its decimal point under a comma-decimal culture.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
             rb.PMoveC(10, 50)
             Assert.Contains("DO,PM,4,2.5,50", c)
             Raise(f.SVOFF, "OnClick")
             Assert.False(rb.SO_Open)
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
             f.Close()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub RobotPointMoveDroppedByItsEnableFreesThePointMoves()
+        Dim rb = PLC.Robots(0), Run = True
+        ' The program's steps call Dot_Run once a scan, on the row SNum the scan starts at 0.
+        SyncLock PLC.MainSl
+            Try
+                rb.Z_DotPOS(3) = 500
+                PLC.SNum = 0
+                rb.Dot_Run_Z(3, True, Run)
+                Assert.True(PLC.DotBusy)
+                PLC.SNum = 0
+                rb.Dot_Run_Z(3, False, Run)
+                Assert.False(PLC.DotBusy)
+            Finally
+                rb.Z_DotPOS(3) = 0 : rb.RobotBusy = False : PLC.DotBusy = False
+            End Try
+        End SyncLock
     End Sub
 
     <Fact>
@@ -371,6 +411,10 @@ Public Class DeviceTests
         LightEConfocal.LEConfocalDLL.SimulatedValues = {1500.0, 2500.0}
         Dim v As Double
         Assert.True(PLC.Confocal.OpenState AndAlso PLC.Confocal.GetValue(2, v) AndAlso v = 2)
+        Dim a As Double() = Nothing
+        Assert.True(PLC.Confocal.GetValue(a, 0, 1) AndAlso a.Length = 1 AndAlso a(0) = 2.5)
         Assert.True(PLC.Confocal.Close())
+        Assert.False(PLC.Confocal.OpenState)
+        Assert.False(PLC.Confocal.GetValue(1, v))
     End Sub
 End Class
