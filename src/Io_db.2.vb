@@ -38,7 +38,7 @@ Partial Public Class Io_db
                                 ' Only the fields of the selected language were changed on the
                                 ' loaded row, so the other language's text is written back
                                 ' unchanged.
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 ' A new row gets the English text in the fourth and sixth
                                 ' arguments and empty strings in the other two text slots, the
@@ -52,7 +52,7 @@ Partial Public Class Io_db
                             If lst2.Count > 0 Then
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
 
                             Else
                                 ' The Chinese text goes in the third and fifth arguments. The
@@ -73,7 +73,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.Y.ToString(), "", Remarks, "", Explain)
 
@@ -86,7 +86,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.Y.ToString(), Remarks, "", Explain, "")
 
@@ -103,7 +103,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.R.ToString(), "", Remarks, "", Explain)
 
@@ -116,7 +116,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.R.ToString(), Remarks, "", Explain, "")
 
@@ -132,7 +132,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.HR.ToString(), "", Remarks, "", Explain)
 
@@ -145,7 +145,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.HR.ToString(), Remarks, "", Explain, "")
 
@@ -162,7 +162,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.S.ToString(), "", Remarks, "", Explain)
 
@@ -175,7 +175,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.S.ToString(), Remarks, "", Explain, "")
 
@@ -192,7 +192,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.L.ToString(), "", Remarks, "", Explain)
 
@@ -204,7 +204,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.L.ToString(), Remarks, "", Explain, "")
 
@@ -220,7 +220,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.DT.ToString(), "", Remarks, "", Explain)
 
@@ -232,7 +232,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.DT.ToString(), Remarks, "", Explain, "")
 
@@ -248,7 +248,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.LW.ToString(), "", Remarks, "", Explain)
 
@@ -261,7 +261,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.LW.ToString(), Remarks, "", Explain, "")
 
@@ -281,7 +281,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.T.ToString(), "", Remarks, "", Explain)
 
@@ -293,7 +293,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.T.ToString(), Remarks, "", Explain, "")
 
@@ -311,7 +311,7 @@ Partial Public Class Io_db
                                 lst2(0).R_EN = Remarks
                                 lst2(0).E_EN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.CT.ToString(), "", Remarks, "", Explain)
 
@@ -323,7 +323,7 @@ Partial Public Class Io_db
                                 lst2(0).R_CN = Remarks
                                 lst2(0).E_CN = Explain
 
-                                _repository.UpdateAsync(lst2(0))
+                                _repository.UpdateAsync(lst2(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.CT.ToString(), Remarks, "", Explain, "")
 

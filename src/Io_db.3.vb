@@ -31,10 +31,10 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                ' The task returned here is not awaited, so the method can return
-                                ' before the write has finished. A failure inside that task does
-                                ' not reach the Catch.
-                                _repository.UpdateAsync(Tmp(0))
+                                ' The task returned here is waited on, so the method returns
+                                ' after the write has finished, and a failure inside that task
+                                ' reaches the Catch.
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 ' A new row is created only when no row matched, under the type
                                 ' name used in the lookup above.
@@ -46,7 +46,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
@@ -58,7 +58,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
@@ -66,7 +66,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
@@ -78,7 +78,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
@@ -86,7 +86,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
@@ -99,7 +99,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
@@ -107,7 +107,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
@@ -119,7 +119,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
@@ -127,7 +127,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
@@ -139,7 +139,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
@@ -147,7 +147,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
@@ -159,7 +159,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
@@ -167,7 +167,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
@@ -179,7 +179,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
@@ -187,7 +187,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
@@ -201,7 +201,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
@@ -209,7 +209,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
@@ -222,7 +222,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_EN = Remarks
                                 Tmp(0).E_EN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
@@ -230,7 +230,7 @@ Partial Public Class Io_db
                             If Tmp.Count > 0 Then
                                 Tmp(0).R_CN = Remarks
                                 Tmp(0).E_CN = Explain
-                                _repository.UpdateAsync(Tmp(0))
+                                _repository.UpdateAsync(Tmp(0)).Wait()
                             Else
                                 Add(Addr, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
