@@ -19,8 +19,8 @@ Partial Public Class Io_db
             .R_EN = R_EN
             .E_CN = E_CN
             .E_EN = E_EN
-            ' The insert is started but not awaited, so Add returns before the row is stored.
-            _repository.InsertAsync(Of Io_row)(row, Nothing)
+            ' The insert is waited on, so Add returns only after the row is stored.
+            _repository.InsertAsync(Of Io_row)(row, Nothing).GetAwaiter().GetResult()
         End With
     End Sub
 
