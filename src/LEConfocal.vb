@@ -18,7 +18,7 @@ Public Class LEConfocal
     End Property
     Public ReadOnly Property OpenState As Boolean
         Get
-            ' A zero handle counts as not open. Only Open passes the handle to the DLL.
+            ' A zero handle counts as not open. Open sets the handle and Close clears it.
             Return m_hDevice <> 0
         End Get
     End Property
@@ -162,7 +162,11 @@ Public Class LEConfocal
         Dim LockTaken As Boolean = False
         Try
             Busy_sl.Enter(LockTaken)
-            Return LEConfocalDLL.LE_Close(m_hDevice) <> 0
+            Dim rst As Boolean = LEConfocalDLL.LE_Close(m_hDevice) <> 0
+            If rst Then
+                m_hDevice = 0
+            End If
+            Return rst
         Catch ex As Exception
             Return False
         Finally
@@ -248,7 +252,7 @@ Public Class LEConfocal
                 ' captured points.
                 Do While rt < rAverageCount
                     Threading.Thread.Sleep(1)
-                    LEConfocalDLL.LE_GetCapturedPoints(rt, m_hDevice, 1)
+                    LEConfocalDLL.LE_GetCapturedPoints(rt, m_hDevice, TempChannel)
                 Loop
                 '求平均得到最终值
                 For i As Integer = 0 To rAverageCount - 1
@@ -274,7 +278,7 @@ Public Class LEConfocal
     End Function
 
     ''' <summary>
-    ''' Count 0 returns every captured point. Count is used only when Count + startIndex fits within
+    ''' Count 0 returns every captured point from startIndex on. Count is used only when Count + startIndex fits within
     ''' the captured total. With 100 captured, Count 20 and startIndex 50 return points 50 to 69.
     ''' </summary>
     Public Function GetValue(ByRef Value As Double(), Optional Count As Integer = 0, Optional startIndex As Integer = 0) As Boolean '多条Get
@@ -286,6 +290,8 @@ Public Class LEConfocal
                 LEConfocalDLL.LE_GetCapturedPoints(rCount, m_hDevice, 1)
                 If Count > 0 AndAlso Count + startIndex <= rCount Then
                     rCount = Count
+                ElseIf startIndex > 0 Then
+                    rCount = Math.Max(rCount - startIndex, 0)
                 End If
                 ' With nothing captured, rCount is 0 and this gives an empty array.
                 ReDim Value(rCount - 1)
