@@ -96,12 +96,16 @@ Public Class LK3000
     ''' 触发数据接收事件
     ''' </summary>
     Private Sub MyDataReceived()
+        ' Reads only while no command holds Busy, so a reply is left for the command waiting on it.
+        If Interlocked.CompareExchange(Busy, 1, 0) <> 0 Then Return
         Try
             If MyBase.BytesToRead > 0 Then
-                MyBase.ReadLine()
+                MyBase.ReadExisting()
             End If
         Catch ex As TimeoutException
             Debug.WriteLine(ex.ToString)
+        Finally
+            Interlocked.Exchange(Busy, 0)
         End Try
     End Sub
 
