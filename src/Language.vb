@@ -52,7 +52,7 @@ Public Class Language
             ' Only visible forms are refreshed. Hidden forms keep their text until SetLanguage is
             ' called on them.
             For Each a As Form In Application.OpenForms
-                If a.Visible Then SetLanguage(a)
+                If a.Visible Then SetLanguage(value, a)
             Next
             ' Forms are refreshed first, then listeners are notified, then CurrentLanguage
             ' changes. Keep this order so handlers still get the old language.
