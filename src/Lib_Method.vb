@@ -423,8 +423,9 @@ Public Class RunnelList(Of T)
     ''' <remarks>只移除第一个数，其它重复数保留在队列中</remarks>
     Public Function Remove(item As T) As Boolean
         Dim index As Integer = alist.IndexOf(item)
-        If index >= 0 Then alist(index) = Nothing
-        Return alist.Remove(item)
+        If index < 0 Then Return False
+        alist.RemoveAt(index)
+        Return True
     End Function
     ''' <summary>
     ''' 删除对应索引位的数字
