@@ -28,7 +28,7 @@ Public Class Log_db
         _repository.InsertAsync(New Log_row With {
             .Type = Type,
             .Log = Log
-        })
+        }).Wait()
     End Sub
 
     ''' <summary>
@@ -52,14 +52,14 @@ Public Class Log_db
     End Sub
 
     ''' <summary>
-    ''' Both date bounds are inclusive, and an empty Keyword drops the text filter. Only the first
-    ''' page of 50 matching rows is read, and the newest-first order applies to that page.
+    ''' Both date bounds are inclusive, and an empty Keyword drops the text filter. Every matching
+    ''' row is read and returned newest first.
     ''' </summary>
     Public Function Find(Type As LogType, date1 As DateTime, date2 As DateTime, Keyword As String) As List(Of Log_row)
         Return If(
             Keyword.Length > 0,
-            _repository.GetListAsync(Of Log_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso s.Type = Type AndAlso s.Log.Contains(Keyword), 0, 50).Result.Item1.OrderByDescending(Function(s) s.CreationTime),
-            _repository.GetListAsync(Of Log_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso s.Type = Type, 0, 50).Result.Item1.OrderByDescending(Function(s) s.CreationTime)
+            _repository.GetListAsync(Of Log_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso s.Type = Type AndAlso s.Log.Contains(Keyword), 0, Integer.MaxValue).Result.Item1.OrderByDescending(Function(s) s.CreationTime),
+            _repository.GetListAsync(Of Log_row)(Function(s) s.CreationTime >= date1 AndAlso s.CreationTime <= date2 AndAlso s.Type = Type, 0, Integer.MaxValue).Result.Item1.OrderByDescending(Function(s) s.CreationTime)
         ).ToList
     End Function
 #End Region
