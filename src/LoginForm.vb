@@ -21,6 +21,14 @@ Public Class LoginForm
         Me.LonginTableAdapter.Fill(Me.Db_jtDataSet.longin)
 
         Me.PasswordTextBox.Text = ""
+        FillUsers()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the stored users, then the two built-in accounts, and selects the first.
+    ''' </summary>
+    Private Sub FillUsers()
+        Me.UserComboBox.Items.Clear()
         If Me.Db_jtDataSet.User.Rows.Count > 0 Then
             For i As Integer = 0 To Me.Db_jtDataSet.User.Rows.Count - 1
                 Me.UserComboBox.Items.Add(Me.Db_jtDataSet.User.Rows(i).Item("loginName"))
@@ -159,6 +167,7 @@ Public Class LoginForm
         PLC.AddLog(PLC.LoginName & "操作用户管理", Log_db.LogType.Program0)
         If fm.ShowDialog = DialogResult.OK Then
             Me.UserTableAdapter.Fill(Me.Db_jtDataSet.User)
+            FillUsers()
         End If
         Me.用户管理.EEnabled = True
         fm.Dispose()

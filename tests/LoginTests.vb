@@ -124,6 +124,7 @@ Public Class LoginTests
 
     <Fact>
     Public Sub AUserAddedThroughUserManagementLogsIn()
+        Dim Said As List(Of String), SameScreen As _User
         Using Login As New LoginForm
             Login.Show()
             Dialogs.Run(AddressOf Login.用户管理.PerformClick,
@@ -137,9 +138,16 @@ Public Class LoginTests
                                 DirectCast(f, UserForm).Button1.PerformClick()
                             End If
                         End Sub)
+            ' The list follows the change, so the user logs in on the same screen too.
+            Login.UserComboBox.SelectedIndex = Login.UserComboBox.Items.IndexOf("added")
+            Login.PasswordTextBox.Text = "77"
+            Said = Dialogs.Run(AddressOf Login.OK.PerformClick)
+            SameScreen = PLC.User
             Login.Close()
         End Using
         Assert.Equal("C-added", PLC.FindUserCardID("added"))
+        Assert.Empty(Said)
+        Assert.Equal(_User.调机员, SameScreen)
         Assert.Empty(LogIn("added", "77"))
         Assert.Equal(_User.调机员, PLC.User)
     End Sub
