@@ -73,6 +73,7 @@ Public Class MelsecMC
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If Not IsNothing(TcpClient) Then TcpClient.Close()
             End If
         End If
         Me.disposedValue = True
@@ -93,15 +94,16 @@ Public Class MelsecMC
     End Sub
     Public Function Tcp_Client() As Boolean
         Dim MyPing As New System.Net.NetworkInformation.Ping()
+        Do While Interlocked.Exchange(Busy, 1)
+            Thread.Sleep(1)
+        Loop
         Try
             ' Status 0 is IPStatus.Success, and the TCP connection is attempted only when the
             ' ping answers. Exceptions from Send or from the connect land in the Catch.
             If MyPing.Send(PLC_IP).Status = 0 Then
+                If Not IsNothing(Me.TcpClient) Then Me.TcpClient.Close()
                 Me.TcpClient = New System.Net.Sockets.TcpClient(PLC_IP, port)
                 ALM = False
-                ' Clears the busy flag so that calls made after a reconnect are not held by
-                ' it.
-                Interlocked.Exchange(Busy, 0)
                 Return True
             Else
                 ALM = True
@@ -113,6 +115,7 @@ Public Class MelsecMC
             Return False
         Finally
             MyPing.Dispose()
+            Interlocked.Exchange(Busy, 0)
         End Try
     End Function
     Public Sub Close()
@@ -122,6 +125,8 @@ Public Class MelsecMC
                 TcpClient.Client.Close()
                 TcpClient.Close()
                 ALM = False
+            Else
+                TcpClient.Close()
             End If
         End If
     End Sub

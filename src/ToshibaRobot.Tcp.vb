@@ -42,6 +42,7 @@ Partial Public Class ToshibaRobot
         Try
             Dim c As New TcpClient
             If c.ConnectAsync(IP, Port).Wait(500) AndAlso c.Connected Then
+                If tcpClient IsNot Nothing Then tcpClient.Close()
                 tcpClient = c
                 Return True
             End If
