@@ -94,6 +94,7 @@ Module Module2
                     RCpos.X = r * Math.Cos(Angle1)
                     RCpos.Y = r * Math.Sin(Angle1)
                 Else
+                    o1.C = CCD_Pos.C
                     RCpos.X = 0
                     RCpos.Y = 0
                 End If
@@ -222,8 +223,8 @@ Module Module2
         End If
         ' Point 1's offset is overwritten before point 2 is checked, so a 同一位置 return from point 2
         ' leaves CCD_Pos half updated.
-        CCD_Pos.X1_p = RCpos.X - CCD_Pos.X1
-        CCD_Pos.Y1_p = RCpos.Y - CCD_Pos.Y1
+        CCD_Pos.X1_p = RCpos.X + RotateCenPos.X - CCD_Pos.X1
+        CCD_Pos.Y1_p = RCpos.Y + RotateCenPos.Y - CCD_Pos.Y1
 
         ppp.X = (CCD_Pos.X2 + CCD_Pos.X2_p) - RotateCenPos.X
         ppp.Y = (CCD_Pos.Y2 + CCD_Pos.Y2_p) - RotateCenPos.Y
@@ -237,8 +238,8 @@ Module Module2
         Else
             Return ResultType.同一位置
         End If
-        CCD_Pos.X2_p = RCpos.X - CCD_Pos.X2
-        CCD_Pos.Y2_p = RCpos.Y - CCD_Pos.Y2
+        CCD_Pos.X2_p = RCpos.X + RotateCenPos.X - CCD_Pos.X2
+        CCD_Pos.Y2_p = RCpos.Y + RotateCenPos.Y - CCD_Pos.Y2
 
         Dim ppp1 As New XYPosition
         ppp1.X = (CCD_Pos.X1_p + CCD_Pos.X2_p) / 2
