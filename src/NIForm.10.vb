@@ -69,12 +69,15 @@ Partial Public Class NIForm
                             AxCWIMAQViewer1.Roi.Add(S3)
                     End Select
                 Case 1
-
+                    AxCWIMAQViewer1.Roi.Clear()
                     S4.Top = N20.Value
                     S4.Left = N21.Value
                     S4.Width = N22.Value
                     S4.Height = N23.Value
-                    AxCWIMAQViewer1.Roi.Add(S4)
+                    Select Case Mode.SelectedIndex
+                        Case 1, 2, 3, 7, 10, 12, 13, 14, 15, 16, 17
+                            AxCWIMAQViewer1.Roi.Add(S4)
+                    End Select
             End Select
             ' Rights are re-applied after the ROI is drawn. If anything above throws, this is
             ' skipped and the viewers keep their previous Enabled state.
