@@ -9,6 +9,7 @@ Public Class LoginForm
         '判断是否登录打开
         If PLC.PLCRun = False Then
             Me.Close()
+            Exit Sub
         End If
         Me.用户管理.UserNum = User
         '防止数据库损坏

@@ -13,6 +13,7 @@ Partial Public Class NIForm
         Try
             If PLC.PLCRun = False Then
                 Me.Close()
+                Return
             End If
             PLC.SetManualNum(Me, NiCamera.ProgramNum)
 

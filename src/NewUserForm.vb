@@ -4,7 +4,7 @@ Public Class NewUserForm
 
     Private Sub NewUserForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If DesignMode Then Exit Sub
-        If PLCRun = False Then Me.Close()
+        If PLCRun = False Then Me.Close() : Exit Sub
         Me.UserTableAdapter.Fill(Me.JT_dbDataSet.User)
         Me.LonginTableAdapter.Fill(Me.JT_dbDataSet.longin)
     End Sub

@@ -58,9 +58,9 @@ Public Class StrKeyPad
     End Sub
 
     Private Sub StrKeyPad_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Close does not leave Load, so the statements below still run.
         If PLC.PLCRun = False Then
             Me.Close()
+            Exit Sub
         End If
 
         If Password Then

@@ -7,6 +7,7 @@ Public Class UserForm
         If Me.DesignMode = False Then
             If PLC.PLCRun = False Then
                 Me.Close()
+                Exit Sub
             End If
             password.UserNum = User
             LonginTableAdapter.Fill(JT_dbDataSet.longin)
