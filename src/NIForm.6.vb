@@ -17,10 +17,11 @@ Partial Public Class NIForm
 
         Dim CC As New NationalInstruments.Vision.PointContour '定义ROI数据
         Dim NI_Type As Object
+        Dim WasLod As Boolean = Lod
         Try
             ' Lod stays False while N1 and N2 are set below, so a re-entry during that update does
-            ' nothing. Finally sets it True again on every exit, including errors and the early
-            ' exit.
+            ' nothing. When Lod was True on entry, Finally sets it True again on every exit,
+            ' including errors and the early exit.
             If Lod Then
                 保存.Enabled = True
 
@@ -80,7 +81,7 @@ Partial Public Class NIForm
             CC = Nothing
 
             NI_Type = Nothing
-            Lod = True
+            If WasLod Then Lod = True
 
         End Try
     End Sub
