@@ -17,7 +17,7 @@ Partial Public Class NIForm
     Private Sub 编辑_Click(sender As Object, e As EventArgs) Handles 编辑.Click
         ' Opens the bitmap for the current product, camera and template. In SaveFile only the
         ' shape-model branch writes this .bmp; the other branches write .vis files.
-        Process.Start("Paint.exe", AppDataPath & "\" & CStr(DT(Product1.Addr).S) & "\" & NiCamera.CameraNum & "\" & Num & ".bmp")
+        Process.Start("Paint.exe", """" & AppDataPath & "\" & CStr(DT(Product1.Addr).S) & "\" & NiCamera.CameraNum & "\" & Num & ".bmp" & """")
     End Sub
 
     Private Sub SaveFile(Optional init As Boolean = False)
@@ -89,11 +89,12 @@ Partial Public Class NIForm
 
                         ' N6 takes its limits from the learned template, so they change with every
                         ' learn.
+                        Dim levelUnset As Boolean = (N6.Value = -1)
                         N6.Minimum = patternInfo.PyramidMatchInfo.MaxPyramidLevelToStoreData
                         N6.Maximum = patternInfo.PyramidMatchInfo.MaxPyramidLevel
                         ' Or evaluates both sides. A value of -1 in N6 is treated as unset, so it
                         ' is replaced by the optimal level, just as on a first learn.
-                        If init Or N6.Value = -1 Then
+                        If init Or levelUnset Then
                             N6.Value = patternInfo.PyramidMatchInfo.OptimalPyramidLevel
                             NI_Pattern.Level = patternInfo.PyramidMatchInfo.OptimalPyramidLevel
                         End If
