@@ -883,7 +883,7 @@ Public Class NT60_Modbus
         For i As Integer = 0 To Axis.Length - 1
             If (Not Axis(i).Servo_On) Then Return False
             If RunMode = Posi_Mode.绝对 AndAlso (Not Axis(i).Home_OK) Then Return False
-            AxisDiffPos(i) = Math.Abs(Axis(i).Position - TargetPos(i))
+            AxisDiffPos(i) = If(RunMode = Posi_Mode.绝对, Math.Abs(Axis(i).Position - TargetPos(i)), Math.Abs(TargetPos(i)))
         Next
         For i As Integer = 0 To Axis.Length - 1
             ' LineFast takes the longest single-axis distance as the path length. Otherwise the
