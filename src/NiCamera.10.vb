@@ -138,12 +138,12 @@ Partial Public Class NiCamera
             If Not Double_equals(Distance_sqr(insect2, center2), r2 * r2) Then
                 insect2.Y = center1.Y - r1 * p(1)
             End If
-            ' When both roots give the same point, one Y is negated so the two entries differ.
+            ' When both roots give the same point, one Y is mirrored about center1 so the two entries differ.
             If Double_equals(insect1.Y, insect2.Y) And Double_equals(insect1.X, insect2.X) Then
-                If insect1.Y > 0 Then
-                    insect2.Y = -insect2.Y
+                If insect1.Y > center1.Y Then
+                    insect2.Y = 2 * center1.Y - insect2.Y
                 Else
-                    insect1.Y = -insect1.Y
+                    insect1.Y = 2 * center1.Y - insect1.Y
                 End If
             End If
             points.Add(insect1)
@@ -181,9 +181,9 @@ Partial Public Class NiCamera
     ''' <remarks></remarks>
     Public Shared Sub Smooth_10(ByVal In_ As Collections.ObjectModel.Collection(Of NationalInstruments.Vision.PointContour), ByRef Out_ As Collections.ObjectModel.Collection(Of NationalInstruments.Vision.PointContour))
 
-        ' Averages each run of ten points into one. In_ is changed: items from index 1 to 30 are
-        ' appended to it, so the caller's collection grows by 30 on every call and the last
-        ' windows wrap onto the start of the contour.
+        ' Averages each run of ten points into one. A copy of In_ gets items from index 1 to 30
+        ' appended, so the last windows wrap onto the start of the contour, and the caller's
+        ' collection is not changed.
         Dim vv1 As Integer
         Dim vv2 As Integer
         Dim vv3 As Integer
@@ -192,6 +192,7 @@ Partial Public Class NiCamera
         vv2 = In_.Count Mod 10
 
         Out_.Clear()
+        In_ = New Collections.ObjectModel.Collection(Of NationalInstruments.Vision.PointContour)(New List(Of NationalInstruments.Vision.PointContour)(In_))
         For Count1 = 1 To 30
             In_.Add(In_.Item(Count1))
         Next
