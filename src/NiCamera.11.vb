@@ -195,7 +195,7 @@ Partial Public Class NiCamera
                                         If (Temp(y, x) * Intensify.Value <= 5) Then
                                             Temp(y, x) = 0
                                         Else
-                                            Temp(y, x) = (Temp(y, x) * Intensify.Value)
+                                            Temp(y, x) = Math.Min(255, Temp(y, x) * Intensify.Value)
                                         End If
                                     Else
                                         Temp(y, x) = 0
@@ -222,7 +222,7 @@ Partial Public Class NiCamera
                                         If (Temp(y, x) * Intensify.Value <= 5) Then
                                             Temp(y, x) = 0
                                         Else
-                                            Temp(y, x) = (Temp(y, x) * Intensify.Value)
+                                            Temp(y, x) = Math.Min(255, Temp(y, x) * Intensify.Value)
                                         End If
                                     Else
                                         Temp(y, x) = 0
