@@ -34,9 +34,9 @@ Partial Public Class NiCamera
                         GrayValue = pixel.Grayscale
                     Case NationalInstruments.Vision.ImageType.Rgb32
                         ' Colour images show the plain mean of the three channels.
-                        GrayValue = (pixel.Rgb32.Red + pixel.Rgb32.Green + pixel.Rgb32.Blue) / 3
+                        GrayValue = (CInt(pixel.Rgb32.Red) + CInt(pixel.Rgb32.Green) + CInt(pixel.Rgb32.Blue)) / 3
                     Case NationalInstruments.Vision.ImageType.RgbU64
-                        GrayValue = (pixel.RgbU64.Red + pixel.RgbU64.Green + pixel.RgbU64.Blue) / 3
+                        GrayValue = (CInt(pixel.RgbU64.Red) + CInt(pixel.RgbU64.Green) + CInt(pixel.RgbU64.Blue)) / 3
                     Case NationalInstruments.Vision.ImageType.U16
                         GrayValue = pixel.Grayscale
                     Case Else
