@@ -534,7 +534,7 @@ Partial Public Class NiCamera
         If PLC.PLCRun Then
             If (d < 0.0000001) Or (r * r < d) Then Return False
 
-            d = Math.Sqrt(r * r - d) / Sqrt(r)
+            d = Math.Sqrt(r * r - d) / Sqrt(d)
             x *= d
             y *= d
 
@@ -565,7 +565,7 @@ Partial Public Class NiCamera
         If PLC.PLCRun Then
 
             If (d < 0.0000001) Or (r * r < d) Then Return False
-            d = Math.Sqrt(r * r - d) / Sqrt(r)
+            d = Math.Sqrt(r * r - d) / Sqrt(d)
             x *= d
             y *= d
 
