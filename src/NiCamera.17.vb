@@ -32,14 +32,17 @@ Partial Class NiCamera
                 ' The pattern's own ErEN and MorphologyEN are applied to the camera only for this
                 ' grab and put back after it. Up to five grabs are tried until ImageComplete is
                 ' set.
-                For i As Integer = 0 To 4
-                    Algorithms.Copy(Camera.GetImage(-1), Model)
-                    If Camera.ImageComplete Then
-                        Exit For
-                    End If
-                Next
-                Camera.ErEN = ErEN1
-                Camera.MorphologyEN = MorphologyEN1
+                Try
+                    For i As Integer = 0 To 4
+                        Algorithms.Copy(Camera.GetImage(-1), Model)
+                        If Camera.ImageComplete Then
+                            Exit For
+                        End If
+                    Next
+                Finally
+                    Camera.ErEN = ErEN1
+                    Camera.MorphologyEN = MorphologyEN1
+                End Try
                 Val.TemplateFile = PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & If(Algorithm = CType(0, MatchingAlgorithm), ".bmp", ".vis")
                 ' The template image is cached on the camera and read from disk only when flagged
                 ' for refill or not yet loaded.

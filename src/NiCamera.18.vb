@@ -57,20 +57,23 @@ Partial Public Class NiCamera
                 End If
 
                 ' This step's erosion and morphology switches are put on the camera only while
-                ' grabbing, and the camera's own values are put back afterwards. An exception from
-                ' the grab skips the restore.
+                ' grabbing, and the camera's own values are put back afterwards, also when the
+                ' grab throws.
                 Dim OldErEN As Boolean = Camera.ErEN ' 腐蚀
                 Dim OldMorphologyEN As Boolean = Camera.MorphologyEN
                 Camera.ErEN = ErEN
                 Camera.MorphologyEN = MorphologyEN
                 ' Grabs up to 5 times and stops at the first complete image. After 5 incomplete
                 ' grabs the last copy is used anyway.
-                For i = 0 To 4
-                    Algorithms.Copy(Camera.GetImage(-1), Image)
-                    If Camera.ImageComplete = True Then Exit For
-                Next
-                Camera.ErEN = OldErEN '腐蚀
-                Camera.MorphologyEN = OldMorphologyEN
+                Try
+                    For i = 0 To 4
+                        Algorithms.Copy(Camera.GetImage(-1), Image)
+                        If Camera.ImageComplete = True Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = OldErEN '腐蚀
+                    Camera.MorphologyEN = OldMorphologyEN
+                End Try
                 Select Case Shape
                     Case ShapeType.圆
                         Dim 旋转角度(2) As Double
@@ -360,27 +363,29 @@ Partial Public Class NiCamera
 
             Dim roiIn As Roi = New Roi
             roiIn.Add(vaRect)
-            Select Case Shape
-                Case ShapeType.圆
-                    Dim CircleParameter = DirectCast(parameter, CircleDescriptor)
-                    Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, CircleParameter, roiIn, vaCurveOptions, vaShapeOptions, 0)
-                    CircleParameter = Nothing
-                Case ShapeType.椭圆
-                    Dim 椭圆对象 = DirectCast(parameter, EllipseDescriptor)
-                    Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, 椭圆对象, roiIn, vaCurveOptions, vaShapeOptions, 0)
-                    椭圆对象 = Nothing
-                Case ShapeType.矩形
-                    Dim Rectangle = DirectCast(parameter, RectangleDescriptor)
-                    Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, Rectangle, roiIn, vaCurveOptions, vaShapeOptions, 0)
-                    Rectangle = Nothing
-                Case ShapeType.直线
-                    Dim Line = DirectCast(parameter, LineDescriptor)
-                    Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, Line, roiIn, vaCurveOptions, vaShapeOptions, 0)
-                    Line = Nothing
-            End Select
-            ' The region is disposed only on the normal path; an exception from the search skips
-            ' it.
-            roiIn.Dispose()
+            Try
+                Select Case Shape
+                    Case ShapeType.圆
+                        Dim CircleParameter = DirectCast(parameter, CircleDescriptor)
+                        Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, CircleParameter, roiIn, vaCurveOptions, vaShapeOptions, 0)
+                        CircleParameter = Nothing
+                    Case ShapeType.椭圆
+                        Dim 椭圆对象 = DirectCast(parameter, EllipseDescriptor)
+                        Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, 椭圆对象, roiIn, vaCurveOptions, vaShapeOptions, 0)
+                        椭圆对象 = Nothing
+                    Case ShapeType.矩形
+                        Dim Rectangle = DirectCast(parameter, RectangleDescriptor)
+                        Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, Rectangle, roiIn, vaCurveOptions, vaShapeOptions, 0)
+                        Rectangle = Nothing
+                    Case ShapeType.直线
+                        Dim Line = DirectCast(parameter, LineDescriptor)
+                        Results = Vision_Assistant.Image_Processing.IVA_ShapeFind(image, Line, roiIn, vaCurveOptions, vaShapeOptions, 0)
+                        Line = Nothing
+                End Select
+            Finally
+                ' The region is disposed on every path, including an exception from the search.
+                roiIn.Dispose()
+            End Try
 
             Return PaletteType.Gray
         End Function
@@ -429,28 +434,28 @@ Partial Public Class NiCamera
                             ' accepts decimals and rounds half to even, so 12.5 becomes 12.
                             Me.X = CInt(CDbl(strs(1).Remove(0, 2)))
                             Me.Y = CInt(CDbl(strs(2).Remove(0, 2)))
-                            Me.Width = CInt(CDbl(strs(3).Remove(0, 6)))
-                            Me.Height = CInt(CDbl(strs(4).Remove(0, 7)))
+                            Me.Width = CInt(CDbl(strs(3).Remove(0, 2)))
+                            Me.Height = CInt(CDbl(strs(4).Remove(0, 2)))
                             ' Angle, Exposure and Gamma are converted from text in the current
                             ' culture, so text written under a decimal-comma culture reads back
                             ' correctly only under the same culture.
-                            Me.Angle = strs(5).Remove(0, 6)
+                            Me.Angle = strs(5).Remove(0, 3)
                             ' Enum values are stored as numbers and cast back. A number outside
                             ' the enum is accepted as is.
-                            Me.Polarity = CType(CDbl(strs(6).Remove(0, 9)), EdgePolaritySearchMode)
-                            Me.Threshold = CInt(CDbl(strs(7).Remove(0, 10)))
-                            Me.KernelSize = CInt(CDbl(strs(8).Remove(0, 11)))
-                            Me.ProjectionWidth = CInt(CDbl(strs(9).Remove(0, 16)))
-                            Me.StepSize = CInt(CDbl(strs(10).Remove(0, 9)))
-                            Me.SearchMode = CType(CDbl(strs(11).Remove(0, 11)), StraightEdgeSearchMode)
-                            Me.Direction = CType(CDbl(strs(12).Remove(0, 10)), RakeDirection)
-                            Me.Exposure = strs(13).Remove(0, 9)
+                            Me.Polarity = CType(CDbl(strs(6).Remove(0, 3)), EdgePolaritySearchMode)
+                            Me.Threshold = CInt(CDbl(strs(7).Remove(0, 3)))
+                            Me.KernelSize = CInt(CDbl(strs(8).Remove(0, 4)))
+                            Me.ProjectionWidth = CInt(CDbl(strs(9).Remove(0, 5)))
+                            Me.StepSize = CInt(CDbl(strs(10).Remove(0, 3)))
+                            Me.SearchMode = CType(CDbl(strs(11).Remove(0, 5)), StraightEdgeSearchMode)
+                            Me.Direction = CType(CDbl(strs(12).Remove(0, 3)), RakeDirection)
+                            Me.Exposure = strs(13).Remove(0, 3)
                             Me.Gamma = strs(14).Remove(0, 6)
-                            Me.Gain = strs(15).Remove(0, 5)
+                            Me.Gain = strs(15).Remove(0, 3)
                             ' Any nonzero integer reads as True, and 0 reads as False.
                             Me.ErEN = CBool(CInt(strs(16).Remove(0, 5))) '腐蚀
-                            Me.MorphologyEN = CBool(CInt(strs(17).Remove(0, 6)))
-                            Me.DefaultEN = CBool(CInt(strs(18).Remove(0, 10)))
+                            Me.MorphologyEN = CBool(CInt(strs(17).Remove(0, 5)))
+                            Me.DefaultEN = CBool(CInt(strs(18).Remove(0, 5)))
                             Return True
                         Else
                             Return False
