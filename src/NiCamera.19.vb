@@ -45,12 +45,15 @@ Partial Public Class NiCamera
                 Camera.MorphologyEN = MorphologyEN
                 ' This tries up to five grabs and stops at the first one where ImageComplete is
                 ' True. If none completes, the fifth copy is used.
-                For i = 0 To 4
-                    Algorithms.Copy(Camera.GetImage, Image1)
-                    If Camera.ImageComplete Then Exit For
-                Next
-                Camera.ErEN = TempErEN
-                Camera.MorphologyEN = TempMorphologyEN
+                Try
+                    For i = 0 To 4
+                        Algorithms.Copy(Camera.GetImage, Image1)
+                        If Camera.ImageComplete Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = TempErEN
+                    Camera.MorphologyEN = TempMorphologyEN
+                End Try
 
                 vaContourFrame.Center.X = X
                 vaContourFrame.Center.Y = Y
@@ -164,8 +167,8 @@ Partial Public Class NiCamera
                             ' CDbl results are assigned to Integer fields and enums, so fractional
                             ' values are rounded, with halves going to the even number (2.5
                             ' becomes 2).
-                            X = CDbl(info(1).Remove(0, 2))
-                            Y = CDbl(info(2).Remove(0, 2))
+                            X = CDbl(info(1).Remove(0, 3))
+                            Y = CDbl(info(2).Remove(0, 3))
                             InnerRadius = CDbl(info(3).Remove(0, 12))
                             OuterRadius = CDbl(info(4).Remove(0, 12))
                             StartAngle = CDbl(info(5).Remove(0, 11))
@@ -182,7 +185,7 @@ Partial Public Class NiCamera
                             Gain = CInt(info(15).Remove(0, 5))
                             ' Any nonzero number reads back as True.
                             ErEN = CInt(info(16).Remove(0, 5))
-                            MorphologyEN = CInt(info(17).Remove(0, 6))
+                            MorphologyEN = CInt(info(17).Remove(0, 13))
                             DefaultEN = CInt(info(18).Remove(0, 10))
                             Return True
                         End If
@@ -219,12 +222,15 @@ Partial Public Class NiCamera
 
                 Camera.ErEN = ErEN
                 Camera.MorphologyEN = MorphologyEN
-                For i = 0 To 4
-                    Algorithms.Copy(Camera.GetImage, Image1)
-                    If Camera.ImageComplete Then Exit For
-                Next
-                Camera.ErEN = TempErEN
-                Camera.MorphologyEN = TempMorphologyEN
+                Try
+                    For i = 0 To 4
+                        Algorithms.Copy(Camera.GetImage, Image1)
+                        If Camera.ImageComplete Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = TempErEN
+                    Camera.MorphologyEN = TempMorphologyEN
+                End Try
 
                 vaContourFrame.Center.X = X
                 vaContourFrame.Center.Y = Y
