@@ -45,7 +45,7 @@ Partial Public Class NiCamera
                             Gain = CInt(MyStrs(17).Remove(0, 5))
                             ' Any nonzero number loads as True and zero loads as False.
                             ErEN = CInt(MyStrs(18).Remove(0, 5))
-                            MorphologyEN = CInt(MyStrs(19).Remove(0, 6))
+                            MorphologyEN = CInt(MyStrs(19).Remove(0, 13))
                             DefaultEN = CInt(MyStrs(20).Remove(0, 10))
                             Return True
                         End If
@@ -111,12 +111,15 @@ Partial Public Class NiCamera
                 Camera.MorphologyEN = Me.MorphologyEN
                 ' Tries up to 5 frames and stops at the first one where ImageComplete is set. If
                 ' none completes, the last frame copied is still processed.
-                For I = 0 To 4              '取图
-                    Algorithms.Copy(Camera.GetImage(-1), image)
-                    If Camera.ImageComplete Then Exit For '返回下一张图                     
-                Next
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
+                Try
+                    For I = 0 To 4              '取图
+                        Algorithms.Copy(Camera.GetImage(-1), image)
+                        If Camera.ImageComplete Then Exit For '返回下一张图                     
+                    Next
+                Finally
+                    Camera.ErEN = ErEN
+                    Camera.MorphologyEN = MorphologyEN
+                End Try
                 '匹配''''''''''''''''''''''''''''
                 Dim Min_Rot(2) As Double
                 Dim Max_Rot(2) As Double
@@ -248,7 +251,7 @@ Partial Public Class NiCamera
                             Gamma = CDbl(MyStrs(5).Remove(0, 6))
                             Gain = CInt(MyStrs(6).Remove(0, 5))
                             ErEN = CInt(MyStrs(7).Remove(0, 5))
-                            MorphologyEN = CInt(MyStrs(8).Remove(0, 6))
+                            MorphologyEN = CInt(MyStrs(8).Remove(0, 13))
                             DefaultEN = CInt(MyStrs(9).Remove(0, 10))
                             Return True
                         End If
@@ -298,12 +301,15 @@ Partial Public Class NiCamera
                 Dim MorphologyEN As Boolean = Camera.MorphologyEN
                 Camera.ErEN = Me.ErEN
                 Camera.MorphologyEN = Me.MorphologyEN
-                For I = 0 To 4              '取图
-                    Algorithms.Copy(Camera.GetImage(-1), image)
-                    If Camera.ImageComplete Then Exit For '返回下一张图
-                Next
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
+                Try
+                    For I = 0 To 4              '取图
+                        Algorithms.Copy(Camera.GetImage(-1), image)
+                        If Camera.ImageComplete Then Exit For '返回下一张图
+                    Next
+                Finally
+                    Camera.ErEN = ErEN
+                    Camera.MorphologyEN = MorphologyEN
+                End Try
 
                 '第一定位'''''''''''''''''''''''''''''''
                 X = Camera.GetTemplateInfo(Num1)
