@@ -55,7 +55,7 @@ Partial Public Class NiCamera
                             ' Flags are stored as 0/1. CInt("1") is 1, which becomes True, and 0
                             ' becomes False.
                             ErEN = CInt(StrList(16).Remove(0, 5))
-                            MorphologyEN = CInt(StrList(17).Remove(0, 6))
+                            MorphologyEN = CInt(StrList(17).Remove(0, 13))
                             DefaultEN = CInt(StrList(18).Remove(0, 10))
                             Return True
 
@@ -121,15 +121,18 @@ Partial Public Class NiCamera
 
                 ' Up to 5 captures are tried until one is complete. If none completes, Buf holds
                 ' the fifth frame.
-                For Per = 0 To 4
-                    NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
-                    If Camera.ImageComplete Then
-                        Exit For
-                    End If
-                Next
+                Try
+                    For Per = 0 To 4
+                        NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
+                        If Camera.ImageComplete Then
+                            Exit For
+                        End If
+                    Next
 
-                Camera.ErEN = TempEN
-                Camera.MorphologyEN = TempMor
+                Finally
+                    Camera.ErEN = TempEN
+                    Camera.MorphologyEN = TempMor
+                End Try
 
                 SearchFrameROI = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
 
@@ -140,31 +143,35 @@ Partial Public Class NiCamera
 
                 Dim Session As OcrSession = New Analysis.OcrSession(OCRfile, CType(0, OcrReadMode))
                 Dim TextRoi As Roi = New Roi
+                Dim OCRReadTextReport2 As ReadTextReport2 = Nothing
+                Try
 
-                TextRoi.Add(SearchFrameROI)
+                    TextRoi.Add(SearchFrameROI)
 
-                ' The stored level is one tenth of the session's value, and scores are divided by
-                ' 10 below, so settings and reported scores share one scale. For example, a stored
-                ' 75 sets 750, and a score of 820 reports as 82.
-                Session.ReadTextOptions.AcceptanceLevel = AcceptanceLevel * 10
-                Session.ProcessingOptions.Mode = Mode
-                ' Only 0 and 1 are mapped. Any other value leaves the session's own setting.
-                Select Case DarkCharacters
-                    Case 0
-                        Session.ProcessingOptions.DarkCharacters = False
-                    Case 1
-                        Session.ProcessingOptions.DarkCharacters = True
-                End Select
+                    ' The stored level is one tenth of the session's value, and scores are divided by
+                    ' 10 below, so settings and reported scores share one scale. For example, a stored
+                    ' 75 sets 750, and a score of 820 reports as 82.
+                    Session.ReadTextOptions.AcceptanceLevel = AcceptanceLevel * 10
+                    Session.ProcessingOptions.Mode = Mode
+                    ' Only 0 and 1 are mapped. Any other value leaves the session's own setting.
+                    Select Case DarkCharacters
+                        Case 0
+                            Session.ProcessingOptions.DarkCharacters = False
+                        Case 1
+                            Session.ProcessingOptions.DarkCharacters = True
+                    End Select
 
-                Session.ProcessingOptions.ErosionCount = ErosionCount
-                Session.SpacingOptions.MinimumCharSpacing = MinimumCharSpacing
+                    Session.ProcessingOptions.ErosionCount = ErosionCount
+                    Session.SpacingOptions.MinimumCharSpacing = MinimumCharSpacing
 
-                Dim OCRReadTextReport2 As ReadTextReport2 = Session.ReadText2(Buf, LineNum, TextRoi)
+                    OCRReadTextReport2 = Session.ReadText2(Buf, LineNum, TextRoi)
 
-                ' The report stays in Camera.Results after the session is disposed.
-                Camera.Results = OCRReadTextReport2
-                TextRoi.Dispose()
-                Session.Dispose()
+                    ' The report stays in Camera.Results after the session is disposed.
+                    Camera.Results = OCRReadTextReport2
+                Finally
+                    TextRoi.Dispose()
+                    Session.Dispose()
+                End Try
 
 
                 ' CCD_Result is cleared on every outcome, so a caller never sees entries from an
@@ -246,7 +253,7 @@ Partial Public Class NiCamera
                             Gamma = StrList(6).Remove(0, 6)
                             Gain = StrList(7).Remove(0, 5)
                             ErEN = CInt(StrList(8).Remove(0, 5))
-                            MorphologyEN = CInt(StrList(9).Remove(0, 6))
+                            MorphologyEN = CInt(StrList(9).Remove(0, 13))
                             DefaultEN = CInt(StrList(10).Remove(0, 10))
 
                             Return True
@@ -297,15 +304,18 @@ Partial Public Class NiCamera
                 Camera.ErEN = ErEN
                 Camera.MorphologyEN = MorphologyEN
 
-                For Per = 0 To 4
-                    NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
-                    If Camera.ImageComplete Then
-                        Exit For
-                    End If
-                Next
+                Try
+                    For Per = 0 To 4
+                        NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
+                        If Camera.ImageComplete Then
+                            Exit For
+                        End If
+                    Next
 
-                Camera.ErEN = TempEN
-                Camera.MorphologyEN = TempMor
+                Finally
+                    Camera.ErEN = TempEN
+                    Camera.MorphologyEN = TempMor
+                End Try
 
                 SearchFrameROI = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
 
@@ -357,11 +367,14 @@ Partial Public Class NiCamera
                 Return 0
             End If
             Dim searchRoi As NationalInstruments.Vision.Roi = New NationalInstruments.Vision.Roi
-            searchRoi.Add(vaRect)
+            Try
+                searchRoi.Add(vaRect)
 
-            Report = NationalInstruments.Vision.Analysis.Algorithms.ReadBarcode(image, Type, searchRoi, False)
+                Report = NationalInstruments.Vision.Analysis.Algorithms.ReadBarcode(image, Type, searchRoi, False)
 
-            searchRoi.Dispose()
+            Finally
+                searchRoi.Dispose()
+            End Try
 
             Return 0
 
@@ -431,7 +444,7 @@ Partial Public Class NiCamera
                             Gain = StrList(7).Remove(0, 5)
 
                             ErEN = CInt(StrList(8).Remove(0, 5))
-                            MorphologyEN = CInt(StrList(9).Remove(0, 6))
+                            MorphologyEN = CInt(StrList(9).Remove(0, 13))
                             DefaultEN = CInt(StrList(10).Remove(0, 10))
 
                             ' 2024-3-30
