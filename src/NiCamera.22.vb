@@ -34,12 +34,15 @@ Partial Public Class NiCamera
                 Camera.MorphologyEN = MorphologyEN
                 ' Up to five grabs are made, stopping at the first one that reports ImageComplete.
                 ' If none does, the fifth copy is still decoded.
-                For I = 0 To 4
-                    Algorithms.Copy(Camera.GetImage(-1), image)
-                    If Camera.ImageComplete Then Exit For
-                Next
-                Camera.ErEN = ErEN_0
-                Camera.MorphologyEN = MorphologyEN_0
+                Try
+                    For I = 0 To 4
+                        Algorithms.Copy(Camera.GetImage(-1), image)
+                        If Camera.ImageComplete Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = ErEN_0
+                    Camera.MorphologyEN = MorphologyEN_0
+                End Try
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 ' The region is added to SearchFrame before decoding, so it is recorded whether or
                 ' not a code is found.
@@ -124,9 +127,12 @@ Partial Public Class NiCamera
             ' then judges the fresh, empty report it created.
             If Not PLCRun Then Return Nothing
             Dim vaRoi As New Roi
-            vaRoi.Add(vaRect)
-            Report = Algorithms.ReadDataMatrixBarcode4(image, vaRoi, Mode, vaDescriptionOptions, vaSizeOptions, vaSearchOptions, advancedOptions)
-            vaRoi.Dispose()
+            Try
+                vaRoi.Add(vaRect)
+                Report = Algorithms.ReadDataMatrixBarcode4(image, vaRoi, Mode, vaDescriptionOptions, vaSizeOptions, vaSearchOptions, advancedOptions)
+            Finally
+                vaRoi.Dispose()
+            End Try
             ' The options are passed ByRef, so the caller's three option variables are Nothing
             ' after this call and cannot be reused.
             vaDescriptionOptions = Nothing
@@ -230,12 +236,15 @@ Partial Public Class NiCamera
                 MorphologyEN_0 = Camera.MorphologyEN
                 Camera.ErEN = ErEN
                 Camera.MorphologyEN = MorphologyEN
-                For I = 0 To 4
-                    Algorithms.Copy(Camera.GetImage(-1), image)
-                    If Camera.ImageComplete Then Exit For
-                Next
-                Camera.ErEN = ErEN_0
-                Camera.MorphologyEN = MorphologyEN_0
+                Try
+                    For I = 0 To 4
+                        Algorithms.Copy(Camera.GetImage(-1), image)
+                        If Camera.ImageComplete Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = ErEN_0
+                    Camera.MorphologyEN = MorphologyEN_0
+                End Try
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 Camera.SearchFrame.Add(searchRoi)
 
@@ -277,8 +286,11 @@ Partial Public Class NiCamera
             Dim qrDescriptionOptions As New QRDescriptionOptions With {.Dimensions = Dimensions, .MirrorMode = QRMirrorMode.Automatic, .ModelType = ModelType, .Polarity = Polarity}
             Dim qrSizeOptions As New QRSizeOptions(3, 15)
             Dim qrSearchOptions As New QRSearchOptions With {.CellFilterMode = QRCellFilterMode.Automatic, .CellSampleSize = QRCellSampleSize.Automatic, .DemodulationMode = QRDemodulationMode.Automatic, .EdgeThreshold = EdgeThreshold, .RotationMode = QRRotationMode.Unlimited, .SkewDegreesAllowed = 5, .SkipLocation = False}
-            Report = Algorithms.ReadQRCode(image, vaRoi, qrDescriptionOptions, qrSizeOptions, qrSearchOptions)
-            vaRoi.Dispose()
+            Try
+                Report = Algorithms.ReadQRCode(image, vaRoi, qrDescriptionOptions, qrSizeOptions, qrSearchOptions)
+            Finally
+                vaRoi.Dispose()
+            End Try
             Return Nothing
         End Function
     End Structure
@@ -356,12 +368,15 @@ Partial Public Class NiCamera
                 MorphologyEN_0 = Camera.MorphologyEN
                 Camera.ErEN = ErEN
                 Camera.MorphologyEN = MorphologyEN
-                For I = 0 To 4
-                    Algorithms.Copy(Camera.GetImage(-1), image)
-                    If Camera.ImageComplete Then Exit For
-                Next
-                Camera.ErEN = ErEN_0
-                Camera.MorphologyEN = MorphologyEN_0
+                Try
+                    For I = 0 To 4
+                        Algorithms.Copy(Camera.GetImage(-1), image)
+                        If Camera.ImageComplete Then Exit For
+                    Next
+                Finally
+                    Camera.ErEN = ErEN_0
+                    Camera.MorphologyEN = MorphologyEN_0
+                End Try
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 Camera.SearchFrame.Add(searchRoi)
 
@@ -401,8 +416,11 @@ Partial Public Class NiCamera
             vaRoi.Add(vaRect)
             ' Only the search mode is passed, so the stored Exposure, Gamma, Gain and DefaultEN
             ' values play no part in decoding here.
-            Report = Algorithms.ReadPdf417Barcode(image, vaRoi, Pdf417SearchMode.Normal)
-            vaRoi.Dispose()
+            Try
+                Report = Algorithms.ReadPdf417Barcode(image, vaRoi, Pdf417SearchMode.Normal)
+            Finally
+                vaRoi.Dispose()
+            End Try
             Return Nothing
         End Function
     End Structure
