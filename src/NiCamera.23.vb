@@ -41,21 +41,21 @@ Partial Public Class NiCamera
                             ' Each value is taken by removing a fixed count of leading characters,
                             ' so changing a label's length breaks the parse. A field shorter than
                             ' its count throws instead of returning False.
-                            Me.LightType = CType(CInt(strArray(1).Remove(0, 10)), VeriCodeLightType)
-                            Me.Width = CInt(strArray(2).Remove(0, 6))
-                            Me.Cell = CInt(strArray(3).Remove(0, 5))
-                            Me.GrabNum = CInt(strArray(4).Remove(0, 8))
-                            Me.Search_Top = CInt(strArray(5).Remove(0, 11))
-                            Me.Search_Left = CInt(strArray(6).Remove(0, 12))
-                            Me.Search_Width = CInt(strArray(7).Remove(0, 13))
-                            Me.Search_High = CInt(strArray(8).Remove(0, 12))
-                            Me.Exposure = CDbl(strArray(9).Remove(0, 9))
-                            Me.Gamma = CDbl(strArray(10).Remove(0, 6))
-                            Me.Gain = CInt(strArray(11).Remove(0, 5))
+                            Me.LightType = CType(CInt(strArray(1).Remove(0, 4)), VeriCodeLightType)
+                            Me.Width = CInt(strArray(2).Remove(0, 3))
+                            Me.Cell = CInt(strArray(3).Remove(0, 4))
+                            Me.GrabNum = CInt(strArray(4).Remove(0, 5))
+                            Me.Search_Top = CInt(strArray(5).Remove(0, 4))
+                            Me.Search_Left = CInt(strArray(6).Remove(0, 4))
+                            Me.Search_Width = CInt(strArray(7).Remove(0, 4))
+                            Me.Search_High = CInt(strArray(8).Remove(0, 4))
+                            Me.Exposure = CDbl(strArray(9).Remove(0, 3))
+                            Me.Gamma = CDbl(strArray(10).Remove(0, 3))
+                            Me.Gain = CInt(strArray(11).Remove(0, 3))
                             ' Any non-zero integer becomes True.
-                            Me.ErEN = CInt(strArray(12).Remove(0, 5))
-                            Me.MorphologyEN = CInt(strArray(13).Remove(0, 6))
-                            Me.DefaultEN = CInt(strArray(14).Remove(0, 10))
+                            Me.ErEN = CInt(strArray(12).Remove(0, 7))
+                            Me.MorphologyEN = CInt(strArray(13).Remove(0, 8))
+                            Me.DefaultEN = CInt(strArray(14).Remove(0, 3))
                             Return True
                         Else
                             Return False
@@ -96,6 +96,8 @@ Partial Public Class NiCamera
             Dim XY(3) As Double
 
             Dim im As New VisionImage
+            Dim ErEN As Boolean = Camera.ErEN
+            Dim MorphologyEN As Boolean = Camera.MorphologyEN
             Try
                 If Camera.FillImageTemplate(Num) Then
                     Camera.FillImageTemplate(Num) = False
@@ -103,8 +105,6 @@ Partial Public Class NiCamera
                 End If
                 ' This tool's erosion and morphology flags apply only to the grab. The camera's
                 ' own values are put back afterwards.
-                Dim ErEN As Boolean = Camera.ErEN
-                Dim MorphologyEN As Boolean = Camera.MorphologyEN
                 Camera.ErEN = Me.ErEN
                 Camera.MorphologyEN = Me.MorphologyEN
                 ' Grabs up to five times and stops at the first complete image. Otherwise it goes
@@ -155,6 +155,8 @@ Partial Public Class NiCamera
                     Return NICamera_ERR.NG
                 End If
             Catch ex As Exception
+                Camera.ErEN = ErEN
+                Camera.MorphologyEN = MorphologyEN
                 ' The exception text is shown only to users at Equipment level or above. Every
                 ' failure returns ERR with an empty result list.
                 If PLC.User >= UserEnum.Equipment Then
@@ -177,6 +179,7 @@ Partial Public Class NiCamera
             Dim NewImage As New MemoryStream
             Dim O(7) As Integer
             Dim RoiGroup As New Roi
+            Dim Bmp As Bitmap = Nothing
             ' When the line is not running, this returns at once and leaves Report as the caller
             ' passed it.
             If PLC.PLCRun = False Then Return 0
@@ -191,7 +194,7 @@ Partial Public Class NiCamera
                 ' top-left corner and are shifted back below.
                 Analysis.Algorithms.Extract(image, TestImage, RoiGroup)
                 TestImage.WriteBmpFile(NewImage.ToString())
-                Dim Bmp As New Bitmap(NewImage.ToString())
+                Bmp = New Bitmap(NewImage.ToString())
                 Dim Rect As New System.Drawing.Rectangle(0, 0, Bmp.Width, Bmp.Height)
                 Dim Data As System.Drawing.Imaging.BitmapData = Bmp.LockBits(Rect, System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format8bppIndexed)
                 ' Cell is an exponent: the size passed is 2^(Cell+1), so Cell 3 gives 16.
@@ -221,6 +224,7 @@ Partial Public Class NiCamera
             Catch ex As Exception
                 Return 0
             Finally
+                If Bmp IsNot Nothing Then Bmp.Dispose()
                 RoiGroup.Dispose()
                 TestImage.Dispose()
                 NewImage.Dispose()
@@ -279,6 +283,15 @@ Partial Public Class NiCamera
             Return str
         End Function
 
+        Private Shared Sub TakeFirst(ByVal Camera As NiCamera, ByRef Max As Double, ByRef Res As Object, ByVal SF As Roi)
+            Max = Camera.CCD_Result(0).Score
+            Res = Camera.Results
+            SF.Clear()
+            If Camera.SearchFrame.Count > 0 Then
+                SF.Add(Camera.SearchFrame.Item(0).Shape)
+            End If
+        End Sub
+
         ''' <summary>
         ''' Runs up to six other tools in slot order and merges their results into one list sorted
         ''' by score.
@@ -313,6 +326,7 @@ Partial Public Class NiCamera
                 End If
                 If Not (T1 < 0 OrElse T1 = Num OrElse IsNothing(Camera.GetTemplateInfo(T1)) OrElse TypeOf (Camera.GetTemplateInfo(T1)) Is NiCamera.NI_Multi) Then
                     If Camera.Execute(T1, True) = NICamera_ERR.OK Then
+                        If T.Count = 0 Then TakeFirst(Camera, Max, Res, SF)
                         If T.Count > 0 Then
                             ' Keeps T sorted by score, highest first. i = T.Count means the new
                             ' score is below every existing entry, so it goes at the end. An equal
@@ -347,6 +361,7 @@ Partial Public Class NiCamera
                 End If
                 If Not (T2 < 0 OrElse T2 = Num OrElse IsNothing(Camera.GetTemplateInfo(T2)) OrElse TypeOf (Camera.GetTemplateInfo(T2)) Is NiCamera.NI_Multi) Then
                     If Camera.Execute(T2, True) = NICamera_ERR.OK Then
+                        If T.Count = 0 Then TakeFirst(Camera, Max, Res, SF)
                         If T.Count > 0 Then
                             For i = 0 To T.Count
                                 If i = T.Count Then
@@ -374,6 +389,7 @@ Partial Public Class NiCamera
                 End If
                 If Not (T3 < 0 OrElse T3 = Num OrElse IsNothing(Camera.GetTemplateInfo(T3)) OrElse TypeOf (Camera.GetTemplateInfo(T3)) Is NiCamera.NI_Multi) Then
                     If Camera.Execute(T3, True) = NICamera_ERR.OK Then
+                        If T.Count = 0 Then TakeFirst(Camera, Max, Res, SF)
                         If T.Count > 0 Then
                             For i = 0 To T.Count
                                 If i = T.Count Then
@@ -401,6 +417,7 @@ Partial Public Class NiCamera
                 End If
                 If Not (T4 < 0 OrElse T4 = Num OrElse IsNothing(Camera.GetTemplateInfo(T4)) OrElse TypeOf (Camera.GetTemplateInfo(T4)) Is NiCamera.NI_Multi) Then
                     If Camera.Execute(T4, True) = NICamera_ERR.OK Then
+                        If T.Count = 0 Then TakeFirst(Camera, Max, Res, SF)
                         If T.Count > 0 Then
                             For i = 0 To T.Count
                                 If i = T.Count Then
@@ -428,6 +445,7 @@ Partial Public Class NiCamera
                 End If
                 If Not (T5 < 0 OrElse T5 = Num OrElse IsNothing(Camera.GetTemplateInfo(T5)) OrElse TypeOf (Camera.GetTemplateInfo(T5)) Is NiCamera.NI_Multi) Then
                     If Camera.Execute(T5, True) = NICamera_ERR.OK Then
+                        If T.Count = 0 Then TakeFirst(Camera, Max, Res, SF)
                         If T.Count > 0 Then
                             For i = 0 To T.Count
                                 If i = T.Count Then
