@@ -475,8 +475,10 @@ Partial Public Class NiCamera
             If Not IsNothing(session) Then
                 ' After the session is released, the info getters fall back to their cached values
                 ' instead of querying hardware.
-                session.Acquisition.Unconfigure()
                 session.Acquisition.Stop()
+                session.Acquisition.Unconfigure()
+                session.Close()
+                session.Dispose()
                 session = Nothing
 
             End If
@@ -507,6 +509,7 @@ Partial Public Class NiCamera
             Try
                 session.Close()
                 session.Dispose()
+                session = Nothing
             Catch ex As Exception
                 ' If closing fails, the reference is dropped so the session is not reused.
                 session = Nothing
