@@ -14,11 +14,11 @@ Partial Public Class NiCamera
             Return InteriorValue.Gain
         End Get
         Set(value As Integer) 'RGain
-            ' Only the brands listed here get past this point. Inside, only MindVision, Hikvision
-            ' and CSRAY reach a write. HK_VM and Auto stop after the session check without
-            ' changing anything.
+            ' Only the brands listed here get past this point. Inside, only MindVision, Hikvision,
+            ' Daheng, Basler and CSRAY reach a write. HK_VM and Auto stop after the session check
+            ' without changing anything.
             Select Case CameraType
-                Case Type.HK_VM, Type.CSRAY, Type.MindVision, Type.Hikvision, Type.Auto
+                Case Type.HK_VM, Type.CSRAY, Type.MindVision, Type.Hikvision, Type.Auto, Type.Basler, Type.Daheng_Imavision
                     If IsNothing(session) Then Return
                     Select Case CameraType
                         Case Type.MindVision, Type.Hikvision, Type.Daheng_Imavision
@@ -251,6 +251,7 @@ Partial Public Class NiCamera
                         End If
                 End Select
             Catch ex As Exception
+                Throw
             Finally
                 If sl Then
                     ImageSL.Exit()

@@ -195,6 +195,9 @@ Public Class VisionTests
         ' A read-only attribute is shown but cannot be edited.
         Pick("DeviceID")
         Assert.True(B.stringControl.ReadOnly)
+        ' The gain box writes a Basler's raw gain.
+        B.Gain__.Value = 300
+        Assert.Equal(300, CInt(Attr("GainRaw")))
     End Sub
 
     <Fact>
