@@ -16,6 +16,7 @@ Partial Public Class NiCamera : Inherits UserControl
             Dim command As ImaqdxCommandAttribute
             ' The attribute name joins StrTrigger and StrSoftware.
             Dim index = session.Attributes.IndexOf(StrTrigger & StrSoftware)
+            If index < 0 Then Return False
             command = session.Attributes(index)
             Try
                 If command.Writable Then
