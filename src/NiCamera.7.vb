@@ -121,8 +121,10 @@ Partial Public Class NiCamera : Inherits UserControl
                     If InteriorValue.QueueEn Then
                         ' The mutex is named, so any holder of "LightControl", in this process or
                         ' another, blocks this inspection until it releases.
-                        If Not Mutex.TryOpenExisting("LightControl", Lock) Then
-                            Lock = New Mutex(False, "LightControl")
+                        If Lock Is Nothing Then
+                            If Not Mutex.TryOpenExisting("LightControl", Lock) Then
+                                Lock = New Mutex(False, "LightControl")
+                            End If
                         End If
                         ' Mutex ownership is per thread, so the ReleaseMutex in Finally has to run
                         ' on the same thread as this WaitOne.
