@@ -123,6 +123,7 @@ Partial Public Class NiCamera
 
                             Item0.SubItems.Add(Format(CCD_Result(i).X, 3))
                             Item0.SubItems.Add(Format(CCD_Result(i).Y, 3))
+                            Item0.SubItems.Add(Format(CCD_Result(i).Score, 3))
                             Item0.SubItems.Add(CCD_Result(i).Template.ToString)
                             Item0.SubItems.Add(CCD_Result(i).Type.ToString)
                             Item0.SubItems.Add(CCD_Result(i).Str)
