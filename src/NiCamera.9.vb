@@ -384,7 +384,7 @@ Partial Public Class NiCamera
                 If (Not Double_equals(Distance_sqr(p1, center2), r2 * r2)) Then p1.Y = center1.Y - r1 * m(0)
                 If (Not Double_equals(Distance_sqr(p2, center2), r2 * r2)) Then p2.Y = center1.Y - r1 * m(1)
                 If (Double_equals(p1.Y, p2.Y) And Double_equals(p1.X, p2.X)) Then
-                    If (p1.Y > 0) Then p2.Y = -p2.Y Else p1.Y = -p1.Y
+                    If (p1.Y > center1.Y) Then p2.Y = 2.0 * center1.Y - p2.Y Else p1.Y = 2.0 * center1.Y - p1.Y
                 End If
                 points.Add(p1)
                 points.Add(p2)
@@ -444,7 +444,7 @@ Partial Public Class NiCamera
             For i As Integer = 0 To pos.Count - 1 Step number
                 '求点
                 If pos.Count - 1 - i < 20 Then
-                    If (GetPoint(pos(i), pos(i + 20 - (pos.Count - 1 - i)), centerPos, distance, indentationPoint) = True) Then
+                    If (GetPoint(pos(i), pos(i + 19 - (pos.Count - 20)), centerPos, distance, indentationPoint) = True) Then
                         indentationList.Add(indentationPoint)
                     End If
                 Else
