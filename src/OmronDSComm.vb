@@ -45,7 +45,13 @@ Public Class OmronDSComm
             array(1) = CByte(ipdizi(1))
             array(2) = CByte(ipdizi(2))
             array(3) = CByte(ipdizi(3))
-            ' Every call creates a new SDK instance and assigns it to DSComm.
+            ' Every call closes any earlier SDK instance, then creates a new one and assigns it to DSComm.
+            If Not IsNothing(DSComm) Then
+                Try
+                    DSComm.Close()
+                Catch
+                End Try
+            End If
             DSComm = New Omron.Cxap.Modules.DisplacementSensorSDK.DSComm(Omron.Cxap.Modules.DisplacementSensorSDK.DSComm.Version.NX5_SERIES)
             Return CType(DSComm.Open(array, myDisConnectDelegate), Return_value)
         Catch ex As Exception
