@@ -47,37 +47,37 @@ Partial Public Class PLC
             Case Module1.Bit_Type.X
                 ' The extra 0.15 admits the bit part of an address written in hundredths, the
                 ' highest being .15 for a 16-bit word.
-                If Not AddrCheck(value) > WX.Length + 0.15 Then
+                If Not AddrCheck(value) > WX.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.Y
-                If Not AddrCheck(value) > WY.Length + 0.15 Then
+                If Not AddrCheck(value) > WY.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.R
-                If Not AddrCheck(value) > WR.Length + 0.15 Then
+                If Not AddrCheck(value) > WR.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.HR
-                If Not AddrCheck(value) > WHR.Length + 0.15 Then
+                If Not AddrCheck(value) > WHR.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.S
-                If Not AddrCheck(value) > WS.Length + 0.15 Then
+                If Not AddrCheck(value) > WS.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.DT
-                If Not AddrCheck(value) > DT.Length + 0.15 Then
+                If Not AddrCheck(value) > DT.Length - 1 + 0.15 Then
                     Return value
                 Else
                     Return 0
@@ -91,7 +91,7 @@ Partial Public Class PLC
                     Return 0
                 End If
             Case Module1.Bit_Type.TS, Module1.Bit_Type.TS1, Module1.Bit_Type.TE
-                If Not AddrCheck(value) > T.Length + 0.15 Then
+                If Not AddrCheck(value) > T.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
@@ -103,19 +103,19 @@ Partial Public Class PLC
                     Return 0
                 End If
             Case Module1.Bit_Type.CS, Module1.Bit_Type.CE
-                If Not AddrCheck(value) > C.Length + 0.15 Then
+                If Not AddrCheck(value) > C.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.L
-                If Not AddrCheck(value) > WL.Length + 0.15 Then
+                If Not AddrCheck(value) > WL.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
                 End If
             Case Module1.Bit_Type.LW
-                If Not AddrCheck(value) > LW.Length + 0.15 Then
+                If Not AddrCheck(value) > LW.Length - 1 + 0.15 Then
                     Return AddrCheck(value)
                 Else
                     Return 0
@@ -667,7 +667,7 @@ Partial Public Class PLC
                                 ' with Interval 3, Start 10.00 and End 10.03: 10.03 takes 10.02,
                                 ' 10.02 takes 10.01, 10.01 takes 10.00, then 10.00 takes State.
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    X(End_CH.Addr - i / 100) = X(End_CH.Addr - i / 100 - 0.01)
+                                    X(BaseStructure.CHData.Dec(End_CH.Addr, i)) = X(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 ' When End is below Start, the same walk runs upward from End,
                                 ' shifting bits toward End_Addr.
@@ -684,7 +684,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    Y(End_CH.Addr - i / 100) = Y(End_CH.Addr - i / 100 - 0.01)
+                                    Y(BaseStructure.CHData.Dec(End_CH.Addr, i)) = Y(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     Y(End_CH.Addr + i / 100) = Y(End_CH.Addr + i / 100 + 0.01)
@@ -701,7 +701,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    R(End_CH.Addr - i / 100) = R(End_CH.Addr - i / 100 - 0.01)
+                                    R(BaseStructure.CHData.Dec(End_CH.Addr, i)) = R(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     R(End_CH.Addr + i / 100) = R(End_CH.Addr + i / 100 + 0.01)
@@ -716,7 +716,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    HR(End_CH.Addr - i / 100) = HR(End_CH.Addr - i / 100 - 0.01)
+                                    HR(BaseStructure.CHData.Dec(End_CH.Addr, i)) = HR(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     HR(End_CH.Addr + i / 100) = HR(End_CH.Addr + i / 100 + 0.01)
@@ -732,7 +732,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    S(End_CH.Addr - i / 100) = S(End_CH.Addr - i / 100 - 0.01)
+                                    S(BaseStructure.CHData.Dec(End_CH.Addr, i)) = S(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     S(End_CH.Addr + i / 100) = S(End_CH.Addr + i / 100 + 0.01)
@@ -747,7 +747,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    DT_B(End_CH.Addr - i / 100) = DT_B(End_CH.Addr - i / 100 - 0.01)
+                                    DT_B(BaseStructure.CHData.Dec(End_CH.Addr, i)) = DT_B(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     DT_B(End_CH.Addr + i / 100) = DT_B(End_CH.Addr + i / 100 + 0.01)
@@ -791,7 +791,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    T_SV_Bit(End_CH.Addr - i / 100) = T_SV_Bit(End_CH.Addr - i / 100 - 0.01)
+                                    T_SV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i)) = T_SV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     T_SV_Bit(End_CH.Addr + i / 100) = T_SV_Bit(End_CH.Addr + i / 100 + 0.01)
@@ -806,7 +806,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    T_EV_Bit(End_CH.Addr - i / 100) = T_EV_Bit(End_CH.Addr - i / 100 - 0.01)
+                                    T_EV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i)) = T_EV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     T_EV_Bit(End_CH.Addr + i / 100) = T_EV_Bit(End_CH.Addr + i / 100 + 0.01)
@@ -845,7 +845,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    C_SV_Bit(End_CH.Addr - i / 100) = C_SV_Bit(End_CH.Addr - i / 100 - 0.01)
+                                    C_SV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i)) = C_SV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     C_SV_Bit(End_CH.Addr + i / 100) = C_SV_Bit(End_CH.Addr + i / 100 + 0.01)
@@ -860,7 +860,7 @@ Partial Public Class PLC
                         For i As Integer = 0 To Interval
                             If i < Interval Then
                                 If End_CH.Addr > Start_CH.Addr Then
-                                    C_EV_Bit(End_CH.Addr - i / 100) = C_EV_Bit(End_CH.Addr - i / 100 - 0.01)
+                                    C_EV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i)) = C_EV_Bit(BaseStructure.CHData.Dec(End_CH.Addr, i + 1))
                                 End If
                                 If End_CH.Addr < Start_CH.Addr Then
                                     C_EV_Bit(End_CH.Addr + i / 100) = C_EV_Bit(End_CH.Addr + i / 100 + 0.01)
