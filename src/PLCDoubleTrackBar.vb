@@ -1291,14 +1291,14 @@ Public Class PLCDoubleTrackBar
                                 ' explanation already in the row stay as they were.
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                ' The returned task is not waited on. The method can return before
-                                ' the row is stored, and a failure inside the update does not
-                                ' reach the Catch below.
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                ' The returned task is waited on, so the method returns after the
+                                ' row is stored, and a failure inside the update reaches the Catch
+                                ' below.
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
                                 ' With no matching row, a new one is added for this address,
                                 ' filled with the text of the current language.
-                                PLC.IO_db.Add(aa, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
@@ -1306,9 +1306,9 @@ Public Class PLCDoubleTrackBar
                                 ' stays as it was.
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1321,17 +1321,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1344,17 +1344,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1366,17 +1366,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1388,17 +1388,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WL
@@ -1409,17 +1409,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1433,17 +1433,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -1455,21 +1455,21 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
-                Case Data_Type.T_SV1, Data_Type.T_SV, Data_Type.C_SV
+                Case Data_Type.T_SV1, Data_Type.T_SV, Data_Type.T_EV
                     Dim aa = Int(Me.Addr)
                     Dim Value = (From s In PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = aa AndAlso s.Type = "T", 0, 50).Result.Item1 Order By s.Addr).ToList
                     Select Case Language.SysLanguage
@@ -1477,22 +1477,22 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
 
-                Case Data_Type.C_EV, Data_Type.Max, Data_Type.Min
+                Case Data_Type.C_EV, Data_Type.C_SV, Data_Type.Max, Data_Type.Min
                     Dim aa = Int(Me.Addr)
                     Dim Value = (From s In PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = aa AndAlso s.Type = "CT", 0, 50).Result.Item1 Order By s.Addr).ToList
                     Select Case Language.SysLanguage
@@ -1500,17 +1500,17 @@ Public Class PLCDoubleTrackBar
                             If Value.Count > 0 Then
                                 Value(0).R_EN = Remarks
                                 Value(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(aa, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If Value.Count > 0 Then
                                 Value(0).R_CN = Remarks
                                 Value(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Value(0))
+                                PLC.IO_db._repository.UpdateAsync(Value(0)).Wait()
                             Else
-                                PLC.IO_db.Add(aa, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(aa, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
