@@ -16,6 +16,7 @@ Public Class PLCForm
     Public Shared CurrentScreen As Screen
     Dim _logger As Microsoft.Extensions.Logging.ILogger
     Dim RuningNum As Integer = 100
+    Dim ShowingError As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -73,18 +74,26 @@ Public Class PLCForm
                     RuningNum = 0
                     ' The control walk holds MainSl, serialising it with other code locking that
                     ' object.
+                    Dim iterError As Exception = Nothing
                     SyncLock PLC.MainSl
                         Try
                             PLC.IterateThroughControls(Me)
                         Catch ex As Exception
                             Debug.WriteLine(ex.ToString)
                             Logger.LogError(ex, "IterateThroughControls")
-                            ' Only System level users or above see the exception dialog.
-                            If PLC.User >= UserMode.System Then
-                                MsgBox(ex.ToString)
-                            End If
+                            iterError = ex
                         End Try
                     End SyncLock
+                    ' Only System level users or above see the exception dialog, shown after the
+                    ' lock is released and only one at a time.
+                    If iterError IsNot Nothing AndAlso PLC.User >= UserMode.System AndAlso Not ShowingError Then
+                        ShowingError = True
+                        Try
+                            MsgBox(iterError.ToString)
+                        Finally
+                            ShowingError = False
+                        End Try
+                    End If
                 End If
             End If
         End If
