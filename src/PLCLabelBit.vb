@@ -264,19 +264,19 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks
                                 qry(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
                                 ' With no matching row, a new row is added for this type and
                                 ' rounded address.
-                                PLC.IO_db.Add(adr, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.Y
@@ -287,17 +287,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.R
@@ -308,17 +308,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks
                                 qry(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.HR
@@ -329,17 +329,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.S
@@ -350,17 +350,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.L
@@ -371,17 +371,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -395,17 +395,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.LW
@@ -416,17 +416,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 ' TS and TE share the T row: the address is cut to a whole number and the lookup
@@ -440,17 +440,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 ' CS and CE share the CT row the same way T does, so all three counter kinds at
@@ -463,17 +463,17 @@ Public Class PLCLabelBit
                             If qry.Count > 0 Then
                                 qry(0).R_EN = Remarks '替换输入的注释
                                 qry(0).E_EN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(adr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If qry.Count > 0 Then
                                 qry(0).R_CN = Remarks '替换输入的注释
                                 qry(0).E_CN = Explain '替换说明
-                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(qry(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(adr, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(adr, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
             End Select
