@@ -120,7 +120,7 @@ Partial Public Class Io_db
                     Return ""
                 ' A timer's set value and elapsed value share the one description stored under
                 ' type "T". Counters do the same with "CT" below.
-                Case Data_Type.T_SV, Data_Type.T_EV
+                Case Data_Type.T_SV, Data_Type.T_SV1, Data_Type.T_EV
                     Result = _repository.GetListAsync(Of Io_row)(Function(w As Io_row) w.Addr = Addr AndAlso w.Type = "T", 0, 50, False, Nothing).Result.Item1
                     Result = Result.OrderBy(Function(x) x.Pos).ToList
                     If Result.Count > 0 Then

@@ -192,7 +192,7 @@ Public Class PLCLabelData
                         RemarksUpdate(editForm.Remarks, editForm.Explain)
                         RaiseEvent UpdateRemarks(Me)
                     End If
-                Case Data_Type.T_SV
+                Case Data_Type.T_SV, Data_Type.T_SV1
                     editForm.Text = "T" & Format(Addr, "00") & "†数据"
                     If editForm.ShowDialog = Windows.Forms.DialogResult.OK Then
                         RemarksUpdate(editForm.Remarks, editForm.Explain)
@@ -263,20 +263,20 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
                                 ' A new row puts remarks and explain in the English slots and
                                 ' leaves the Chinese slots empty. The Chinese branch below does
                                 ' the reverse.
-                                PLC.IO_db.Add(rd, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WY
@@ -287,17 +287,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WR
@@ -308,17 +308,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WHR
@@ -329,17 +329,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WS
@@ -350,17 +350,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.WL
@@ -371,17 +371,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.DT
@@ -394,17 +394,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.LW
@@ -415,17 +415,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.T_SV, Data_Type.T_SV1, Data_Type.T_EV
@@ -438,17 +438,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Data_Type.C_SV, Data_Type.C_EV
@@ -461,17 +461,17 @@ Public Class PLCLabelData
                             If ios.Count > 0 Then
                                 ios(0).R_EN = Remarks
                                 ios(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(rd, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If ios.Count > 0 Then
                                 ios(0).R_CN = Remarks
                                 ios(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(ios(0), Nothing).Wait()
                             Else
-                                PLC.IO_db.Add(rd, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(rd, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
             End Select

@@ -549,7 +549,7 @@ Partial Class PLCLamp1
                                 ' When no row exists, a new one is added. The English branch and
                                 ' the default branch call Add with different argument lists: the
                                 ' English one passes an empty string ahead of the texts.
-                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -557,7 +557,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, Remarks, "", Explain)
                             End If
                     End Select
 
@@ -572,7 +572,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -580,7 +580,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, Remarks, "", Explain)
                             End If
                     End Select
 
@@ -596,7 +596,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -604,7 +604,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Bit_Type.HR
@@ -618,7 +618,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -626,7 +626,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Bit_Type.S
@@ -640,7 +640,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -648,7 +648,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Bit_Type.L
@@ -662,7 +662,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -670,7 +670,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Bit_Type.DT
@@ -687,7 +687,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -695,7 +695,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Bit_Type.LW
@@ -709,7 +709,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -717,7 +717,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 ' All four timer kinds edit the one row stored under Bit_Type.T. A comment saved
@@ -733,7 +733,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -741,7 +741,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 ' All three counter kinds edit the one row stored under Bit_Type.CT, so they share
@@ -757,7 +757,7 @@ Partial Class PLCLamp1
                                 rows(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If rows.Count > 0 Then
@@ -765,7 +765,7 @@ Partial Class PLCLamp1
                                 rows(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(rows(0))
                             Else
-                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, Remarks, Explain)
+                                PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, Remarks, "", Explain)
                             End If
                     End Select
             End Select

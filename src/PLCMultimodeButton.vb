@@ -742,7 +742,7 @@ Public Class PLCMultimodeButton
                             Else
                                 ' With no row yet, a new one is added that holds only this
                                 ' language's text; the other language's fields are left empty.
-                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -750,7 +750,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WY
@@ -763,7 +763,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -771,7 +771,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -785,7 +785,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -793,7 +793,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -807,7 +807,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -815,7 +815,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -829,7 +829,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -837,7 +837,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WL
@@ -850,7 +850,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -858,7 +858,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.DT
@@ -871,7 +871,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -879,7 +879,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -893,7 +893,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -901,7 +901,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -918,7 +918,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -926,7 +926,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -941,7 +941,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If TL.Count > 0 Then
@@ -949,7 +949,7 @@ Public Class PLCMultimodeButton
                                 TL(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
                             Else
-                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 

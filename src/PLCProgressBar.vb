@@ -893,7 +893,7 @@ Public Class PLCProgressBar
                             Else
                                 ' Only the current language's text is passed. The other language's
                                 ' slot is given an empty string.
-                                PLC.IO_db.Add(Addr, Bit_Type.X.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -901,7 +901,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.X.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.X.ToString, Remarks, "", Explain)
                             End If
                     End Select
 
@@ -916,7 +916,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -924,7 +924,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.WR
@@ -938,7 +938,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.R.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -946,7 +946,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.R.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.R.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.WHR
@@ -960,7 +960,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -968,7 +968,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.WS
@@ -982,7 +982,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.S.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -990,7 +990,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.S.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.S.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.WL
@@ -1005,7 +1005,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.L.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -1013,7 +1013,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.L.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.L.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.DT
@@ -1026,7 +1026,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -1034,7 +1034,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 Case Data_Type.LW
@@ -1047,7 +1047,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -1055,7 +1055,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 ' T_SV, T_SV1 and T_EV for the same address share one T row. Editing the remark
@@ -1070,7 +1070,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.T.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -1078,7 +1078,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.T.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.T.ToString, Remarks, "", Explain)
                             End If
                     End Select
                 ' C_SV and C_EV for the same address share one CT row, so the remark is common to
@@ -1093,7 +1093,7 @@ Public Class PLCProgressBar
                                 l(0).E_EN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, "", Remarks, Explain)
+                                PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If l.Count > 0 Then
@@ -1101,7 +1101,7 @@ Public Class PLCProgressBar
                                 l(0).E_CN = Explain
                                 PLC.IO_db._repository.UpdateAsync(l(0))
                             Else
-                                PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, Remarks, Explain, "")
+                                PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, Remarks, "", Explain)
                             End If
                     End Select
             End Select

@@ -42,6 +42,32 @@ Public Class ControlsTests
                                                         End Sub)
         Raise(Lamp, "OnMouseDown", MouseButtons.Middle)
         Assert.Equal("夹紧", PLC.IO_db.Remarks(Bit_Type.R, 30.05))
+        ' A lamp on a timer's SV1 bit shows that bit.
+        Dim Timer As New PLCLamp With {.Type = Bit_Type.TS1, .Addr = 12.03}
+        PLC.T_SV1_Bit(12.03) = True
+        Timer.Read()
+        PLC.T_SV1_Bit(12.03) = False
+        Assert.True(Timer.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub DataControlsStoreAFirstRemarkInTheirLanguageAndTheirOwnRow()
+        Dim Label As New PLCLabelData With {.Type = Data_Type.DT, .Addr = 570}
+        Try
+            MainForm.ChooseLanguage(Language.LanguageEnum.英文)
+            Label.RemarksUpdate("Speed", "Dispense speed")
+            Assert.Equal({"Speed", "Dispense speed"}, {PLC.IO_db.Remarks(Bit_Type.DT, 570), PLC.IO_db.Explain(Data_Type.DT, 570)})
+        Finally
+            MainForm.ChooseLanguage(Language.LanguageEnum.中文)
+        End Try
+        Label.Addr = 571
+        Label.RemarksUpdate("速度", "点胶速度")
+        Assert.Equal({"速度", "点胶速度"}, {PLC.IO_db.Remarks(Bit_Type.DT, 571), PLC.IO_db.Explain(Data_Type.DT, 571)})
+        ' A counter's set value keeps its remark apart from the timer of the same number.
+        PLC.IO_db.Update(Bit_Type.T, 17, "计时", "")
+        Dim Bar As New PLCDoubleTrackBar With {.Type = Data_Type.C_SV, .Addr = 17}
+        Bar.RemarksUpdate("计数", "")
+        Assert.Equal({"计时", "计数"}, {PLC.IO_db.Remarks(Bit_Type.T, 17), PLC.IO_db.Remarks(Bit_Type.CT, 17)})
     End Sub
 
     <Fact>
