@@ -97,7 +97,7 @@ Partial Public Class Io_db
                     Return ""
 
                 ' All three timer variants share the rows stored under type "T".
-                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TE
+                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE
                     list1 = _repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = "T", 0, 50, False).Result.Item1.OrderBy(Function(q) q.Id).ToList()
                     If list1.Count > 0 Then
                         If Language.SysLanguage = Language.LanguageEnum.英文 Then

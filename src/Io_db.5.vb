@@ -110,7 +110,7 @@ Partial Public Class Io_db
                     Return ""
                 ' Timer types TS and TE have no rows of their own and read the rows stored under
                 ' type "T". Counter types CS and CE read the "CT" rows in the same way.
-                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TE      ' T点 定时器
+                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE      ' T点 定时器
                     einfo = _repository.GetListAsync(Of Io_row)(Function(p) p.Addr = Addr AndAlso p.Type = "T", 0, 50, False, Nothing).Result.Item1.OrderBy(Function(p) p.Addr).ToList
 
                     If einfo.Count > 0 Then

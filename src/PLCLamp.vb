@@ -151,7 +151,7 @@ Public Class PLCLamp
         If PLCRun Then
             '控制是否可按
             Enabled = (PLC.Manual(MyManualNum) Or Not man) And MyEnabled And User >= MyUser
-            ' A type with no case here, TS1 for example, leaves val False, so the lamp shows
+            ' A type with no case here leaves val False, so the lamp shows
             ' unchecked. Every case XORs the bit with Reverse: bit True with Reverse True
             ' shows unchecked.
             Select Case MyType
@@ -206,6 +206,12 @@ Public Class PLCLamp
                     End If
                 Case Bit_Type.TS
                     If T_SV_Bit(addr) Xor MyReverse Then
+                        val = True
+                    Else
+                        val = False
+                    End If
+                Case Bit_Type.TS1
+                    If T_SV1_Bit(addr) Xor MyReverse Then
                         val = True
                     Else
                         val = False
@@ -497,18 +503,18 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
                                 ' A row is inserted only when no row matches the key.
-                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.Y
@@ -519,17 +525,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.R
@@ -540,17 +546,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.HR
@@ -561,17 +567,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.S
@@ -582,17 +588,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.L
@@ -603,17 +609,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -627,17 +633,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Bit_Type.LW
@@ -648,22 +654,22 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
-                ' T, TS and TE all read and write the single row stored under type T.
-                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TE
+                ' T, TS, TS1 and TE all read and write the single row stored under type T.
+                Case Bit_Type.T, Bit_Type.TS, Bit_Type.TS1, Bit_Type.TE
                     '触点
                     Dim keyAddr = Int(Addr)
                     Dim q As List(Of Io_row) = PLC.IO_db._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = keyAddr AndAlso s.Type = Bit_Type.T.ToString, 0, 50).Result.Item1.OrderBy(Function(s) s.Addr).ToList
@@ -672,17 +678,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -696,17 +702,17 @@ Public Class PLCLamp
                             If q.Count > 0 Then
                                 q(0).R_EN = Remarks
                                 q(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If q.Count > 0 Then
                                 q(0).R_CN = Remarks
                                 q(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(q(0))
+                                PLC.IO_db._repository.UpdateAsync(q(0)).Wait()
                             Else
-                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(keyAddr, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
             End Select

@@ -238,6 +238,13 @@ Partial Class PLCLamp1
             Enabled = (PLC.Manual(MyManualNum) Or (Not man)) And MyEnabled And User >= MyUser
             Select Case MyType
                 Case Bit_Type.TS1
+                    If T_SV1_Bit(Myaddr) Xor MyReverse Then
+                        If Text <> MyOnShowText Then Text = MyOnShowText
+                        If BackColor <> MyOnColor Then BackColor = MyOnColor
+                    Else
+                        If Text <> MyOffShowText Then Text = MyOffShowText
+                        If BackColor <> MyOffColor Then BackColor = MyOffColor
+                    End If
                 Case Bit_Type.X
                     ' Xor applies Reverse. With Reverse off, the bit maps straight to On. With
                     ' Reverse on, a False bit shows OnShowText and OnColor and a True bit shows
