@@ -32,22 +32,21 @@ Partial Public Class PLCNumInput
                                 temp(0).E_EN = Explain
                                 ' The whole fetched row is passed back, so fields not set above
                                 ' are written with the values just read.
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
                                 ' A new row gets text only in the two slots for the current
-                                ' language, and empty strings elsewhere. Comparing with the
-                                ' Chinese branch below, the English pair sits in the middle two
-                                ' slots and the Chinese pair in the first two.
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                ' language (R_EN and E_EN here; R_CN and E_CN in the Chinese
+                                ' branch below), and empty strings elsewhere.
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                ' Chinese text takes the first two text slots after the type name.
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                ' Chinese text takes the R_CN and E_CN slots.
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -59,17 +58,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -81,17 +80,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -103,17 +102,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -125,17 +124,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -147,17 +146,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -173,17 +172,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -196,17 +195,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -221,17 +220,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -245,17 +244,17 @@ Partial Public Class PLCNumInput
                             If temp.Count > 0 Then
                                 temp(0).R_EN = Remarks
                                 temp(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If temp.Count > 0 Then
                                 temp(0).R_CN = Remarks
                                 temp(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(temp(0))
+                                PLC.IO_db._repository.UpdateAsync(temp(0)).Wait()
                             Else
-                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(addrValue, Module1.Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
