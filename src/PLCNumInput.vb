@@ -210,7 +210,7 @@ Partial Public Class PLCNumInput
             ' MyMin is read live here, so while running the clamp uses the controller's minimum
             ' rather than the stored one.
             If value < MyMin Then value = MyMin
-            ' Only values above the type's maximum are replaced by that maximum. For example, U
+            ' Values outside the type's range are replaced by the nearest bound. For example, U
             ' with 70000 stores 65535. T_SV1, and any type or DT_Type not listed, leave the stored
             ' maximum unchanged.
             Select Case MyType
@@ -220,7 +220,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.U
                             If value < 0 Then
-                                MyMax = 0
+                                value = 0
                             Else
                                 MyMax = value
                             End If
@@ -232,7 +232,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.S
                             If value < Short.MinValue Then
-                                MyMax = Short.MinValue
+                                value = Short.MinValue
                             Else
                                 MyMax = value
                             End If
@@ -244,7 +244,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.D
                             If value < 0 Then
-                                MyMax = 0
+                                value = 0
                             Else
                                 MyMax = value
                             End If
@@ -256,7 +256,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.L
                             If value < Integer.MinValue Then
-                                MyMax = Integer.MinValue
+                                value = Integer.MinValue
                             Else
                                 MyMax = value
                             End If
@@ -268,7 +268,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.F
                             If value < Single.MinValue Then
-                                MyMax = Single.MinValue
+                                value = Single.MinValue
                             Else
                                 MyMax = value
                             End If
@@ -292,7 +292,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.ULng
                             If value < 0 Then
-                                MyMax = 0
+                                value = 0
                             Else
                                 MyMax = value
                             End If
@@ -304,7 +304,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.Lng
                             If value < Int64.MinValue Then
-                                MyMax = Int64.MinValue
+                                value = Int64.MinValue
                             Else
                                 MyMax = value
                             End If
@@ -318,7 +318,7 @@ Partial Public Class PLCNumInput
 
                 Case Data_Type.T_SV, Data_Type.T_EV, Data_Type.C_SV, Data_Type.C_EV
                     If value < 0 Then
-                        MyMax = 0
+                        value = 0
                     Else
                         MyMax = value
                     End If
@@ -403,8 +403,8 @@ Partial Public Class PLCNumInput
             ' The new minimum is first capped at the current maximum, which is read live while the
             ' controller runs.
             If value > MyMax Then value = MyMax
-            ' This uses the same per-type ranges as MaxNum. Only values above the type's maximum
-            ' are replaced by that maximum, and T_SV1 or unlisted types leave the stored minimum
+            ' This uses the same per-type ranges as MaxNum. Values outside the type's range are
+            ' replaced by the nearest bound, and T_SV1 or unlisted types leave the stored minimum
             ' unchanged.
             Select Case MyType
 
@@ -413,7 +413,7 @@ Partial Public Class PLCNumInput
                     Select Case MyDtType
                         Case DT_Type.U
                             If value < 0 Then
-                                MyMin = 0
+                                value = 0
                             Else
                                 MyMin = value
                             End If
@@ -425,7 +425,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.S
                             If value < Short.MinValue Then
-                                MyMin = Short.MinValue
+                                value = Short.MinValue
                             Else
                                 MyMin = value
                             End If
@@ -437,7 +437,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.D
                             If value < 0 Then
-                                MyMin = 0
+                                value = 0
                             Else
                                 MyMin = value
                             End If
@@ -449,7 +449,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.L
                             If value < Integer.MinValue Then
-                                MyMin = Integer.MinValue
+                                value = Integer.MinValue
                             Else
                                 MyMin = value
                             End If
@@ -461,7 +461,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.F
                             If value < Single.MinValue Then
-                                MyMin = Single.MinValue
+                                value = Single.MinValue
                             Else
                                 MyMin = value
                             End If
@@ -485,7 +485,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.ULng
                             If value < 0 Then
-                                MyMin = 0
+                                value = 0
                             Else
                                 MyMin = value
                             End If
@@ -497,7 +497,7 @@ Partial Public Class PLCNumInput
 
                         Case DT_Type.Lng
                             If value < Int64.MinValue Then
-                                MyMin = Int64.MinValue
+                                value = Int64.MinValue
                             Else
                                 MyMin = value
                             End If
@@ -511,7 +511,7 @@ Partial Public Class PLCNumInput
 
                 Case Data_Type.T_SV, Data_Type.T_EV, Data_Type.C_SV, Data_Type.C_EV
                     If value < 0 Then
-                        MyMin = 0
+                        value = 0
                     Else
                         MyMin = value
                     End If
