@@ -29,22 +29,22 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                ' UpdateAsync is not awaited, so this method returns before the
+                                ' UpdateAsync is waited on, so this method returns after the
                                 ' row is written. Only the current language's fields were changed;
                                 ' the other language's text on the row is kept.
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
                                 ' A new row is created only when the lookup found nothing. The
                                 ' slots not used by this call are passed as empty strings.
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
@@ -57,17 +57,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WR
@@ -79,17 +79,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WHR
@@ -101,17 +101,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WS
@@ -123,17 +123,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.WL
@@ -145,17 +145,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.DT
@@ -170,17 +170,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 Case Module1.Data_Type.LW
@@ -192,17 +192,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 ' All three timer data types map to the one "T" row for the timer number. Editing
@@ -217,17 +217,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
                 ' Both counter data types share the "CT" row for the counter number, just as the
@@ -241,17 +241,17 @@ Partial Public Class PLCNumInput1
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_EN = Remarks
                                 IOlist(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If IOlist.Count > 0 Then
                                 IOlist(0).R_CN = Remarks
                                 IOlist(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing)
+                                PLC.IO_db._repository.UpdateAsync(IOlist(0), Nothing).GetAwaiter().GetResult()
                             Else
-                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(IO_ADD, Module1.Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
                     End Select
 
