@@ -248,7 +248,7 @@ Public Property DTType() As DT_Type
                     Select Case Me.MyDtType
                         Case DT_Type.U
                             If Value < 0 Then
-                                MyMax = 0
+                                Value = 0
                             Else
                                 MyMax = Value
                             End If
@@ -261,7 +261,7 @@ Public Property DTType() As DT_Type
                             MyMax = Value
                         Case DT_Type.S
                             If Value < -32768 Then
-                                MyMax = -32768
+                                Value = -32768
                             Else
                                 MyMax = Value
                             End If
@@ -272,7 +272,7 @@ Public Property DTType() As DT_Type
                             MyMax = Value
                         Case DT_Type.D
                             If Value < 0 Then
-                                MyMax = 0
+                                Value = 0
                             Else
                                 MyMax = Value
                             End If
@@ -283,7 +283,7 @@ Public Property DTType() As DT_Type
                             MyMax = Value
                         Case DT_Type.L
                             If Value < -2147483648 Then
-                                MyMax = -2147483648
+                                Value = -2147483648
                             Else
                                 MyMax = Value
                             End If
@@ -296,7 +296,7 @@ Public Property DTType() As DT_Type
                         ' Double.
                         Case DT_Type.F
                             If Value < -3.4028234663852886E+38 Then
-                                MyMax = -3.4028234663852886E+38
+                                Value = -3.4028234663852886E+38
                             Else
                                 MyMax = Value
                             End If
@@ -320,7 +320,7 @@ Public Property DTType() As DT_Type
                         ' 2^64 - 1 exactly, so this is the nearest value.
                         Case DT_Type.ULng
                             If Value < 0 Then
-                                MyMax = 0
+                                Value = 0
                             Else
                                 MyMax = Value
                             End If
@@ -333,7 +333,7 @@ Public Property DTType() As DT_Type
                         ' Long.
                         Case DT_Type.Lng
                             If Value < -9.223372036854776E+18 Then
-                                MyMax = -9.223372036854776E+18
+                                Value = -9.223372036854776E+18
                             Else
                                 MyMax = Value
                             End If
@@ -346,7 +346,7 @@ Public Property DTType() As DT_Type
                 ' Counter and timer values are treated as 0 to 65535, whatever DTType is.
                 Case Data_Type.C_EV, Data_Type.C_SV, Data_Type.T_EV, Data_Type.T_SV
                     If Value < 0 Then
-                        MyMax = 0
+                        Value = 0
                     Else
                         MyMax = Value
                     End If
@@ -425,7 +425,7 @@ Public Property DTType() As DT_Type
                     Select Case Me.MyDtType
                         Case DT_Type.U
                             If Value < 0 Then
-                                MyMin = 0
+                                Value = 0
                             Else
                                 MyMin = Value
                             End If
@@ -436,7 +436,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.S
                             If Value < -32768 Then
-                                MyMin = -32768
+                                Value = -32768
                             Else
                                 MyMin = Value
                             End If
@@ -447,7 +447,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.D
                             If Value < 0 Then
-                                MyMin = 0
+                                Value = 0
                             Else
                                 MyMin = Value
                             End If
@@ -458,7 +458,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.L
                             If Value < -2147483648 Then
-                                MyMin = -2147483648
+                                Value = -2147483648
                             Else
                                 MyMin = Value
                             End If
@@ -469,7 +469,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.F
                             If Value < -3.4028234663852886E+38 Then
-                                MyMin = -3.4028234663852886E+38
+                                Value = -3.4028234663852886E+38
                             Else
                                 MyMin = Value
                             End If
@@ -491,7 +491,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.ULng
                             If Value < 0 Then
-                                MyMin = 0
+                                Value = 0
                             Else
                                 MyMin = Value
                             End If
@@ -502,7 +502,7 @@ Public Property DTType() As DT_Type
                             MyMin = Value
                         Case DT_Type.Lng
                             If Value < -9.223372036854776E+18 Then
-                                MyMin = -9.223372036854776E+18
+                                Value = -9.223372036854776E+18
                             Else
                                 MyMin = Value
                             End If
@@ -515,7 +515,7 @@ Public Property DTType() As DT_Type
                 ' Counter and timer minimums share the 0 to 65535 range used for Maximum.
                 Case Data_Type.C_EV, Data_Type.C_SV, Data_Type.T_EV, Data_Type.T_SV
                     If Value < 0 Then
-                        MyMin = 0
+                        Value = 0
                     Else
                         MyMin = Value
                     End If
