@@ -551,7 +551,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 ' When no row exists, a new one is added. The English branch and
                                 ' the default branch call Add with different argument lists: the
@@ -562,7 +562,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.X.ToString, Remarks, "", Explain)
                             End If
@@ -577,7 +577,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
@@ -585,7 +585,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.Y.ToString, Remarks, "", Explain)
                             End If
@@ -601,7 +601,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
@@ -609,7 +609,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.R.ToString, Remarks, "", Explain)
                             End If
@@ -623,7 +623,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
@@ -631,7 +631,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.HR.ToString, Remarks, "", Explain)
                             End If
@@ -645,7 +645,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
@@ -653,7 +653,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.S.ToString, Remarks, "", Explain)
                             End If
@@ -667,7 +667,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
@@ -675,7 +675,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.L.ToString, Remarks, "", Explain)
                             End If
@@ -692,7 +692,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
@@ -700,7 +700,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.DT.ToString, Remarks, "", Explain)
                             End If
@@ -714,7 +714,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
@@ -722,7 +722,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.LW.ToString, Remarks, "", Explain)
                             End If
@@ -738,7 +738,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
@@ -746,7 +746,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.T.ToString, Remarks, "", Explain)
                             End If
@@ -762,7 +762,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_EN = Remarks
                                 rows(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
@@ -770,7 +770,7 @@ Partial Class PLCLamp1
                             If rows.Count > 0 Then
                                 rows(0).R_CN = Remarks
                                 rows(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(rows(0))
+                                PLC.IO_db._repository.UpdateAsync(rows(0)).Wait()
                             Else
                                 PLC.IO_db.Add(rowAddr, Bit_Type.CT.ToString, Remarks, "", Explain)
                             End If

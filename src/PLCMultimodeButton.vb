@@ -738,7 +738,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 ' With no row yet, a new one is added that holds only this
                                 ' language's text; the other language's fields are left empty.
@@ -748,7 +748,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
@@ -761,7 +761,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
@@ -769,7 +769,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
@@ -783,7 +783,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
@@ -791,7 +791,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
@@ -805,7 +805,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
@@ -813,7 +813,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
@@ -827,7 +827,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
@@ -835,7 +835,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
@@ -848,7 +848,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
@@ -856,7 +856,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
@@ -869,7 +869,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
@@ -877,7 +877,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
@@ -891,7 +891,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
@@ -899,7 +899,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
@@ -916,7 +916,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
@@ -924,7 +924,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
@@ -939,7 +939,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_EN = Remarks
                                 TL(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
@@ -947,7 +947,7 @@ Public Class PLCMultimodeButton
                             If TL.Count > 0 Then
                                 TL(0).R_CN = Remarks
                                 TL(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0))
+                                PLC.IO_db._repository.UpdateAsync(Of Io_row)(TL(0)).Wait()
                             Else
                                 PLC.IO_db.Add(va, Module1.Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If

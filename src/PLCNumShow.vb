@@ -244,19 +244,19 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
                                 ' No row yet for this address and type, so a new one is created
                                 ' carrying the text just entered.
-                                PLC.IO_db.Add(X, Bit_Type.X.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.X.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.X.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.X.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -270,17 +270,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.Y.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.Y.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.Y.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -294,17 +294,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.R.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.R.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.R.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -318,17 +318,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.HR.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.HR.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.HR.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -342,17 +342,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.S.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.S.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.S.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -366,17 +366,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.L.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.L.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.L.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -390,17 +390,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.DT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.DT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.DT.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -414,17 +414,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.LW.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.LW.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.LW.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -440,17 +440,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.T.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.T.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.T.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select
@@ -466,17 +466,17 @@ Public Class PLCNumShow
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_EN = Remarks
                                 sortedList(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.CT.ToString, "", Remarks, Explain, "")
+                                PLC.IO_db.Add(X, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
                         Case Else
                             If sortedList.Count > 0 Then
                                 sortedList(0).R_CN = Remarks
                                 sortedList(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(sortedList(0))
+                                PLC.IO_db._repository.UpdateAsync(sortedList(0)).Wait()
                             Else
-                                PLC.IO_db.Add(X, Bit_Type.CT.ToString, Remarks, Explain, "", "")
+                                PLC.IO_db.Add(X, Bit_Type.CT.ToString, Remarks, "", Explain, "")
                             End If
 
                     End Select

@@ -889,7 +889,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 ' Only the current language's text is passed. The other language's
                                 ' slot is given an empty string.
@@ -899,7 +899,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.X.ToString, Remarks, "", Explain)
                             End If
@@ -914,7 +914,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, "", Remarks, "", Explain)
                             End If
@@ -922,7 +922,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.Y.ToString, Remarks, "", Explain)
                             End If
@@ -936,7 +936,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.R.ToString, "", Remarks, "", Explain)
                             End If
@@ -944,7 +944,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.R.ToString, Remarks, "", Explain)
                             End If
@@ -958,7 +958,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, "", Remarks, "", Explain)
                             End If
@@ -966,7 +966,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.HR.ToString, Remarks, "", Explain)
                             End If
@@ -980,7 +980,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.S.ToString, "", Remarks, "", Explain)
                             End If
@@ -988,7 +988,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.S.ToString, Remarks, "", Explain)
                             End If
@@ -1003,7 +1003,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.L.ToString, "", Remarks, "", Explain)
                             End If
@@ -1011,7 +1011,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.L.ToString, Remarks, "", Explain)
                             End If
@@ -1024,7 +1024,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, "", Remarks, "", Explain)
                             End If
@@ -1032,7 +1032,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.DT.ToString, Remarks, "", Explain)
                             End If
@@ -1045,7 +1045,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, "", Remarks, "", Explain)
                             End If
@@ -1053,7 +1053,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.LW.ToString, Remarks, "", Explain)
                             End If
@@ -1068,7 +1068,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.T.ToString, "", Remarks, "", Explain)
                             End If
@@ -1076,7 +1076,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.T.ToString, Remarks, "", Explain)
                             End If
@@ -1091,7 +1091,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_EN = Remarks
                                 l(0).E_EN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, "", Remarks, "", Explain)
                             End If
@@ -1099,7 +1099,7 @@ Public Class PLCProgressBar
                             If l.Count > 0 Then
                                 l(0).R_CN = Remarks
                                 l(0).E_CN = Explain
-                                PLC.IO_db._repository.UpdateAsync(l(0))
+                                PLC.IO_db._repository.UpdateAsync(l(0)).Wait()
                             Else
                                 PLC.IO_db.Add(Addr, Bit_Type.CT.ToString, Remarks, "", Explain)
                             End If
