@@ -27,11 +27,11 @@ Public Class PLC_Timer
         End Get
     End Property
     Public Sub Start()
-        T.Start()
         ' The timer fires once. Work2 rearms it after each cycle, so cycles never overlap.
         T.AutoReset = False
         st.Restart()
         Enabled = True
+        T.Start()
     End Sub
     Public Sub [Stop]()
         T.Stop()
