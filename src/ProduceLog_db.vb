@@ -49,14 +49,14 @@ Public Class ProduceLog_db
                 List_Temp(0).Data += Num '日志已存在，更新时间
                 ' The total for each hourly bucket is capped at 3600000.
                 If List_Temp(0).Data > 3600000 Then List_Temp(0).Data = 3600000
-                _repository.UpdateAsync(List_Temp(0))
+                _repository.UpdateAsync(List_Temp(0)).Wait()
             Else
                 List_Temp.Add(New ProduceLog_row With {
                     .Type = Type,
                     .Date = DateMinTemp,
                     .Data = Num
                 })
-                _repository.InsertAsync(List_Temp(0))
+                _repository.InsertAsync(List_Temp(0)).Wait()
             End If
             PLC.SaveBase.ProduceLogUpdata = True
         Catch ex As Exception
