@@ -129,6 +129,9 @@ Partial Public Class Product
                     If PrescriptionBindingSource.Position = DT(Addr).S Then
                         MessageBox.Show("产品正在生产中，不可进行删除操作！", "提示")
                         Return
+                    ElseIf Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)(2) = "" Then
+                        MessageBox.Show("列为空，请检查！", "提示")
+                        Return
                     Else
                         '确认是否删除
                         If MsgBox("确定是否要删除当前产品:" & Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("ProductID") & " ?", vbOKCancel, "提示") = vbOK Then
