@@ -117,8 +117,9 @@ Public Class ProportionalValve
     Private Sub MyDataReceived() Handles MyBase.DataReceived
         Try
             If Me.BytesToRead >= Ack_Byte.Length Then
-                ReDim Ack_Byte(BytesToRead - 1)
-                Me.Read(Ack_Byte, 0, BytesToRead)
+                Dim buf(BytesToRead - 1) As Byte
+                Me.Read(buf, 0, buf.Length)
+                Ack_Byte = buf
             End If
         Catch ex As Exception
         End Try
@@ -174,6 +175,7 @@ Public Class ProportionalValve
             ALM = False
             Return True
         Catch ex As Exception
+            ALM = True
             Return False
         Finally
             ' Runs on every exit from Try, including the early returns before the spin loop.
@@ -196,7 +198,7 @@ Public Class ProportionalValve
             ' The first byte is the frame length, giving {3, &HD, Num}.
             temp(0) = temp.Length()
             temp(2) = Num
-            ReDim Ack_Byte(3)
+            ReDim Ack_Byte(4)
             For i = 0 To RepeatCount
                 DiscardInBuffer()
                 DiscardOutBuffer()
