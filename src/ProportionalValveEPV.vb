@@ -27,12 +27,14 @@ Public Class ProportionalValveEPV
     Public Function ZeroSet(ByRef EPVID As UInt16) As Boolean
         Try
             If Not Master.IsOpen Then Return False
-            SetParameter()
-            ' Writes 1 to register 3 of slave EPVID. CByte throws for IDs above 255; that is
-            ' caught and returns False.
-            Dim write As Boolean = Master.WriteSingleRegister(CByte(EPVID), &H3, 1)
-            Threading.Thread.Sleep(1)
-            Return write
+            SyncLock Master.Lock
+                SetParameter()
+                ' Writes 1 to register 3 of slave EPVID. CByte throws for IDs above 255; that is
+                ' caught and returns False.
+                Dim write As Boolean = Master.WriteSingleRegister(CByte(EPVID), &H3, 1)
+                Threading.Thread.Sleep(1)
+                Return write
+            End SyncLock
         Catch ex As Exception
             Debug.WriteLine(ex.ToString(), "ZeroSet")
             Return False
@@ -41,11 +43,13 @@ Public Class ProportionalValveEPV
     Public Function PressureSet(ByRef EPVID As UInt16, ByRef PressureValue As UInt16) As Boolean
         Try
             If Not Master.IsOpen Then Return False
-            SetParameter()
-            ' &H1 - 1 = 0: register 1, counted from one, is sent as zero-based address 0.
-            Dim write As Boolean = Master.WriteSingleRegister(CByte(EPVID), &H1 - 1, PressureValue)
-            Threading.Thread.Sleep(1)
-            Return write
+            SyncLock Master.Lock
+                SetParameter()
+                ' &H1 - 1 = 0: register 1, counted from one, is sent as zero-based address 0.
+                Dim write As Boolean = Master.WriteSingleRegister(CByte(EPVID), &H1 - 1, PressureValue)
+                Threading.Thread.Sleep(1)
+                Return write
+            End SyncLock
         Catch ex As Exception
             Debug.WriteLine(ex.ToString(), "PressureSet")
             Return False
@@ -59,9 +63,11 @@ Public Class ProportionalValveEPV
         Try
             Dim Pressure As UInt16
             If Master.IsOpen Then
-                SetParameter()
-                Pressure = Master.ReadHoldingRegisters(CByte(EPVID), &H1 - 1, 1)(0)
-                Threading.Thread.Sleep(1)
+                SyncLock Master.Lock
+                    SetParameter()
+                    Pressure = Master.ReadHoldingRegisters(CByte(EPVID), &H1 - 1, 1)(0)
+                    Threading.Thread.Sleep(1)
+                End SyncLock
             End If
             Return Pressure
         Catch ex As Exception
