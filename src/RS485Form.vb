@@ -28,14 +28,17 @@ Public Class RS485Form
 
         If PLCRun = False Then
             Me.Close()
+            Exit Sub
         End If
         If PLC.RS485.IsOpen = False Then
             Me.Close()
+            Exit Sub
         End If
 
         ' With neither controllers nor scales there is nothing to show.
         If DTC_Count = 0 And ST03D_Count = 0 Then
             Me.Close()
+            Exit Sub
         End If
 
         PlcNumInput1.UserNum = User
@@ -455,14 +458,14 @@ Public Class RS485Form
                         Addr = Addr1 + 1
                         DTC_Panel = True
                         DTC_Panel_Addr = Addr
-                        Me.Text = "RS485监视画面 -" & Addr
+                        Me.Text = "RS485监视画面 -" & If(DTC_Str IsNot Nothing, DTC_Str(Addr1), Addr.ToString())
                     Case DTC_Count = 0 And ST03D_Count > 0
 
                         If 编号1.SelectedIndex < 0 Then 编号1.SelectedIndex = 0
                         Addr2 = 编号1.SelectedIndex
                         Addr = Addr2 + 1
                         DTC_Panel = False
-                        Me.Text = "电子秤#" & Addr
+                        Me.Text = "电子秤#" & If(ST03D_Str IsNot Nothing, ST03D_Str(Addr2), Addr.ToString())
 
                         PlcNumInput1.Addr = ST03D_Addr + 编号1.SelectedIndex * 4
                         PlcNumInput2.Addr = ST03D_Addr + 编号1.SelectedIndex * 4 + 1
@@ -476,14 +479,14 @@ Public Class RS485Form
                                 Addr = Addr1 + 1
                                 DTC_Panel = True
                                 DTC_Panel_Addr = Addr
-                                Me.Text = "RS485监视画面 -" & Addr
+                                Me.Text = "RS485监视画面 -" & If(DTC_Str IsNot Nothing, DTC_Str(Addr1), Addr.ToString())
 
                             Case 1
                                 If 编号1.SelectedIndex < 0 Then 编号1.SelectedIndex = 0
                                 Addr2 = 编号1.SelectedIndex
                                 Addr = Addr2 + 1
                                 DTC_Panel = False
-                                Me.Text = "电子秤#" & Addr
+                                Me.Text = "电子秤#" & If(ST03D_Str IsNot Nothing, ST03D_Str(Addr2), Addr.ToString())
 
                                 PlcNumInput1.Addr = ST03D_Addr + 编号1.SelectedIndex * 4
                                 PlcNumInput2.Addr = ST03D_Addr + 编号1.SelectedIndex * 4 + 1
