@@ -53,8 +53,8 @@ Public Class ST03DForm
 
             Select Case Language.SysLanguage
                 Case Language.LanguageEnum.英文
-                    Label2.Text = "运行时间: " & CStr(PLC.ST03D(站号.SelectedIndex).RunTime) & " Ms"
-                    Label3.Text = "描述: " & PLC.ST03D(站号.SelectedIndex).Remarks
+                    Label2.Text = "Run Time: " & CStr(PLC.ST03D(站号.SelectedIndex).RunTime) & " Ms"
+                    Label3.Text = "Description: " & PLC.ST03D(站号.SelectedIndex).Remarks
                 Case Else
                     Label2.Text = "运行时间: " & CStr(PLC.ST03D(站号.SelectedIndex).RunTime) & " Ms"
                     Label3.Text = "描述: " & PLC.ST03D(站号.SelectedIndex).Remarks
