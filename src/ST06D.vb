@@ -398,7 +398,7 @@ Public Class ST06D
             ' reply stays in the buffer for a later event. A reply of any other length is never
             ' copied, so the caller's wait runs out.
             If Me.BytesToRead = Ack_Byte.Length Then
-                Me.Read(Ack_Byte, 0, Me.BytesToRead)
+                Me.Read(Ack_Byte, 0, Ack_Byte.Length)
             End If
         Catch ex As Exception
 
@@ -562,7 +562,7 @@ Public Class ST06D
                 Do While Threading.Interlocked.Exchange(Busy, 1)
                     Threading.Thread.Sleep(1)
                 Loop
-                ReDim Ack_Byte(Count * 2 + 4)
+                ReDim Ack_Byte((Count + 7) \ 8 + 4)
                 BuffSend(0) = Addr + 1
                 BuffSend(1) = ST06D.FunctionCode.ReadBit
 
@@ -583,7 +583,13 @@ Public Class ST06D
                     MyBase.Write(BuffSend, 0, BuffSend.Length)
                     Threading.Thread.Sleep(Delay)
                     For i As Integer = 0 To ReturnDelay - 1
-                        If CRC_Return(Ack_Byte, ReturnData) = True Then CheckSucc = True : Exit For
+                        If CRC_Return(Ack_Byte) = True Then
+                            ReDim ReturnData(Count - 1)
+                            For b As Integer = 0 To Count - 1
+                                ReturnData(b).U = CUShort((Ack_Byte(3 + b \ 8) >> (b Mod 8)) And 1)
+                            Next
+                            CheckSucc = True : Exit For
+                        End If
                         Threading.Thread.Sleep(1)
                     Next
                     If CheckSucc = True Then Exit For
