@@ -6,6 +6,7 @@ Public Class ST06DForm
         If Me.DesignMode Then Exit Sub
         If PLC.PLCRun = False Then
             Me.Close()
+            Exit Sub
         End If
         ' Later code indexes ST06D(0), so the form closes when there are no stations.
         If ST06D.Count = 0 Then
@@ -38,7 +39,11 @@ Public Class ST06DForm
         Timer1.Start()
     End Sub
     Private Sub 站号_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 站号.SelectedIndexChanged
-        编号.SelectedIndex = 0
+        If 编号.SelectedIndex = 0 Then
+            编号1_SelectedIndexChanged(编号, EventArgs.Empty)
+        Else
+            编号.SelectedIndex = 0
+        End If
     End Sub
     Private Sub 编号1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 编号.SelectedIndexChanged
         ' Each station holds 24 words, six channels of four words each, starting at Show_Addr.
