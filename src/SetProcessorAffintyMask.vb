@@ -31,6 +31,11 @@ Public Class SetProcessorAffintyMask
             Next
         End If
 
+        If cpuId = 0 Then
+            If Environment.ProcessorCount >= 64 Then Return -1L
+            cpuId = (1UL << Environment.ProcessorCount) - 1UL
+        End If
+
         Return CLng(cpuId)
     End Function
 End Class
