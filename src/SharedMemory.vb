@@ -134,6 +134,18 @@ Public Class SharedMemory
             Mu.Dispose()  'ミューテックスの解放
         End If
 
+        If Environment.Is64BitProcess() = True Then
+            If FileHandle_x64 <> 0 Then
+                CloseHandle(FileHandle_x64) 'ファイルハンドルのクローズ
+                FileHandle_x64 = 0
+            End If
+        Else
+            If FileHandle_x86 <> 0 Then
+                CloseHandle(FileHandle_x86) 'ファイルハンドルのクローズ
+                FileHandle_x86 = 0
+            End If
+        End If
+
     End Sub
     ''' <summary>
     ''' 共有メモリの消去
@@ -142,7 +154,7 @@ Public Class SharedMemory
         If Environment.Is64BitProcess() = True Then
             ' A zero header is the state DataExists reports as no data. This write is made without
             ' taking Mu.
-            Marshal.WriteInt64(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
+            Marshal.WriteInt32(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
         Else
             Marshal.WriteInt32(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
         End If
