@@ -75,7 +75,7 @@ Public Class StrTextBox
     End Sub
 
     Private Sub Me_Click(sender As Object, e As EventArgs) Handles MyBase.Click
-        Dim num As New StrKeyPad
+        Using num As New StrKeyPad
         With num
             ' ZShowText becomes the keypad window caption.
             .Text = MyShowText
@@ -85,6 +85,7 @@ Public Class StrTextBox
                 Me.Text = .StrOutput
             End If
         End With
+        End Using
 
 
     End Sub
