@@ -35,6 +35,7 @@ Partial Public Class ToshibaRobot
         Dim Rdbyte_Bit16 As BaseStructure.Bit16_Base
         Dim Rdbyte_Bit32 As BaseStructure.Bit32_Base
         Dim K As Integer
+        Dim Busy_Owned As Boolean
 
 
         Try
@@ -52,6 +53,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             Loop
+            Busy_Owned = True
 
             Thread.Sleep(Delay)
             '////////////////////////////////////////////////////////////////
@@ -393,7 +395,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
             Ret_Bytes = Nothing
-            Interlocked.Exchange(Busy, 0)
+            If Busy_Owned Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -403,6 +405,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function EU(ByRef ERR As String) As ReturnType
         Dim i As Integer
+        Dim Busy_Owned As Boolean
         Dim ret_Info As String = ""             '返回信息
         Dim Send_Bytes() As Byte
         Dim Ret_Msg(0) As String                '返回值切离
@@ -419,6 +422,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             Loop
+            Busy_Owned = True
 
             '////////////////////////////////////////////////////////////////
             'Token
@@ -489,7 +493,7 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Busy_Owned Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -499,6 +503,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function IW(ByVal No As UShort, ByVal ONOFF As Boolean) As ReturnType
         Dim i As Integer
+        Dim Busy_Owned As Boolean
         Dim ret_Info As String = ""             '返回信息
         Dim Send_Bytes() As Byte
 
@@ -514,26 +519,28 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             Loop
+            Busy_Owned = True
 
             '////////////////////////////////////////////////////////////////
             'Token
-            ReDim Send_Bytes(8)
-            ' The frame is "IW," followed by one digit, a space, then '0' or '1'. Asc keeps only
-            ' the first character of CStr(No), so No must be 0 to 9 to be sent in full; 12 goes
-            ' out as "1". For the state, CInt(True) is -1, so Abs gives 1, and False gives 0.
+            ReDim Send_Bytes(7 + CStr(No).Length)
+            ' The frame is "IW," followed by the digits of No, a space, then '0' or '1'. For the
+            ' state, CInt(True) is -1, so Abs gives 1, and False gives 0.
             Send_Bytes(0) = &H2
             Send_Bytes(1) = &H49        'I
             Send_Bytes(2) = &H57        'W
             Send_Bytes(3) = &H2C        ','
             '信号号码
-            Send_Bytes(4) = Asc(CStr(No))
+            For K As Integer = 0 To CStr(No).Length - 1
+                Send_Bytes(4 + K) = CByte(Asc(CStr(No).Substring(K, 1)))
+            Next
             '空格
-            Send_Bytes(5) = &H20
+            Send_Bytes(Send_Bytes.Length - 4) = &H20
             '////////////////////////////////////////////////////////////////
             'ON:true OFF:false
-            Send_Bytes(6) = Asc(CStr(Math.Abs(CInt(ONOFF))))
-            Send_Bytes(7) = &HD
-            Send_Bytes(8) = &H3
+            Send_Bytes(Send_Bytes.Length - 3) = Asc(CStr(Math.Abs(CInt(ONOFF))))
+            Send_Bytes(Send_Bytes.Length - 2) = &HD
+            Send_Bytes(Send_Bytes.Length - 1) = &H3
 
             Enqueue("IW指令发送" & ONOFF.ToString)                       '写调试输出
 
@@ -587,7 +594,7 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Busy_Owned Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -597,6 +604,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function VR(ByRef VER As String) As ReturnType
         Dim i As Integer
+        Dim Busy_Owned As Boolean
         Dim ret_Info As String = ""             '返回信息
         Dim Send_Bytes() As Byte                '发送内容
         Dim Ret_Msg(0) As String                '返回值切离
@@ -613,6 +621,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             Loop
+            Busy_Owned = True
 
             '////////////////////////////////////////////////////////////////
             'Token
@@ -679,7 +688,7 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Busy_Owned Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -691,6 +700,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function DO_(ByRef Do_Command As String) As ReturnType
         Dim i As Integer
+        Dim Busy_Owned As Boolean
         Dim ret_Info As String = "" '返回信息
         Dim Send_Bytes() As Byte
 
@@ -707,6 +717,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             Loop
+            Busy_Owned = True
 
             ' The same shared Delay as in SF is waited here while Busy is held.
             Thread.Sleep(Delay)
@@ -787,7 +798,7 @@ Partial Public Class ToshibaRobot
 
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Busy_Owned Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 

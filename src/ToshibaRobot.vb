@@ -47,6 +47,7 @@ Partial Public Class ToshibaRobot
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             ' The pause is taken while Busy is held, so callers waiting for the link are delayed
             ' by it as well.
             Thread.Sleep(50)
@@ -98,7 +99,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -116,6 +117,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             Thread.Sleep(50)
             Dim Message1() As Byte = {&H2, &H52, &H53, &H2C, &H53, &H54, &H50, &HD, &H3}
             Enqueue(My.StrLan.Get(65))
@@ -154,7 +156,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -172,6 +174,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             Thread.Sleep(50)
             Dim Message1() As Byte = {&H2, &H52, &H53, &H2C, &H43, &H59, &H43, &HD, &H3}
             Enqueue(My.StrLan.Get(66))
@@ -210,7 +213,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -228,6 +231,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             ' No pause before sending, unlike start, stop and cycle.
             Dim Message1() As Byte = {&H2, &H52, &H53, &H2C, &H53, &H49, &H47, &HD, &H3}
             Enqueue(My.StrLan.Get(67))
@@ -266,7 +270,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -284,6 +288,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             Dim Message1() As Byte = {&H2, &H52, &H53, &H2C, &H53, &H45, &H4C, &HD, &H3}
             Enqueue(My.StrLan.Get(68))
             Buffer_Clear()
@@ -321,7 +326,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -339,6 +344,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             ' Unlike the other commands, this pause uses the shared Delay value instead of a fixed
             ' 50 ms.
             Thread.Sleep(Delay)
@@ -382,7 +388,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 
@@ -404,6 +410,7 @@ Lbl_Return_Fail:
                     Exit Function
                 End If
             Loop
+            WaitTime = -1
             ' The frame is File.Length + 6 bytes: four header bytes, the name, then two closing
             ' bytes. For a 3-character name the array has 9 bytes, with the name at indexes 4 to 6
             ' and the closing bytes at 7 and 8.
@@ -456,7 +463,7 @@ Lbl_Return_Fail:
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Me.Busy, 0)
+            If WaitTime = -1 Then Interlocked.Exchange(Me.Busy, 0)
         End Try
     End Function
 #End Region
