@@ -21,6 +21,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function MR(Var As String, Type As VarType, ByRef Data As String) As ReturnType
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Info As String = ""
         Dim Datas(0) As String
         Try
@@ -37,10 +38,11 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
-            ' The frame is Var.Length + 8 bytes: a 4-byte header, the name, one type byte, then CR
+            ' The frame is Var.Length + 7 bytes: a 4-byte header, the name, one type byte, then CR
             ' and the end byte in the last two positions.
-            Dim Write_Info As Byte() = New Byte(Var.Length + 7) {}
+            Dim Write_Info As Byte() = New Byte(Var.Length + 6) {}
             Write_Info(0) = &H2
             Write_Info(1) = &H4D
             Write_Info(2) = &H52
@@ -114,7 +116,7 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -128,6 +130,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function MW(Var() As String, Type() As VarType, Data() As String, Optional mark As MaskType = MaskType.不执行恢复程序文件) As ReturnType
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Write_Info As New RunnelList(Of Byte)(255)
         Dim Info As String = ""
         Dim Datas(0) As String
@@ -143,6 +146,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
             Write_Info.Add(&H2)
             Write_Info.Add(&H4D)
@@ -214,7 +218,7 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -224,6 +228,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function FD() As ReturnType
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Write_Info As Byte()
         Dim Info As String = ""
 
@@ -240,6 +245,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
             Write_Info = New Byte(4) {&H2, &H46, &H44, &HD, &H3}
 
@@ -286,7 +292,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
 
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -299,6 +305,7 @@ Partial Public Class ToshibaRobot
     ''' <returns></returns>
     Public Function EC(Instruct As EC_ModeType, Optional Data As String = "10") As ReturnType
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Write_Info As Byte()
         Dim Info As String = ""
 
@@ -315,6 +322,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
             Select Case Instruct
                 Case EC_ModeType.CONT
@@ -428,13 +436,14 @@ Partial Public Class ToshibaRobot
             FA_Info = -3
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
 
     Public Function AC() As ReturnType ' alarm
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Write_Info As Byte()
         Dim Read_Byte As Byte() = Nothing
         Dim Info As String = ""
@@ -453,6 +462,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
             ' This pause, Delay milliseconds shared by every instance, runs only before AC and PS,
             ' after the lock is taken.
@@ -487,9 +497,7 @@ Partial Public Class ToshibaRobot
                             Return ReturnType.NG
                         End If
                         ' The count is a single character, so at most nine alarm groups are read.
-                        ' The array is replaced before the entry count is checked, so on a
-                        ' mismatch 报警信息 is left holding k empty slots.
-                        System_State.报警信息 = New String(k - 1) {}
+                        ' The array is replaced only after the entry count is checked.
 
 
                         ' This drops the count digit and the comma after it. A count of 0 leaves
@@ -500,7 +508,8 @@ Partial Public Class ToshibaRobot
                         Datas = Split(Info, displaytext.CrossTab)
                         ' Each group is accepted only when the number of CrossTab-separated
                         ' entries equals the announced count.
-                        If Datas.Length = System_State.报警信息.Length Then
+                        If Datas.Length = k Then
+                            System_State.报警信息 = New String(k - 1) {}
 
                             For ii As Integer = 0 To System_State.报警信息.Length - 1
                                 ' Blanks inside each entry are replaced with displaytext.Info
@@ -538,7 +547,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
             Read_Byte = Nothing
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 
@@ -551,6 +560,7 @@ Partial Public Class ToshibaRobot
     ''' </summary>
     Public Function PS() As ReturnType
         Dim k As Integer
+        Dim Locked As Boolean
         Dim Write_Info As Byte()
         Dim Read_Value As Byte() = Nothing
         Dim Info As String = ""
@@ -567,6 +577,7 @@ Partial Public Class ToshibaRobot
                     Return ReturnType.FA
                 End If
             End While
+            Locked = True
 
             Thread.Sleep(Delay)
             Write_Info = New Byte(4) {&H2, &H50, &H53, &HD, &H3}
@@ -594,7 +605,7 @@ Partial Public Class ToshibaRobot
                         For ii As Integer = 0 To Datas.Length - 1
                             Datas(ii) = Datas(ii).Replace(displaytext.ThousandSeparator, "")
                         Next
-                        ' A reply without exactly 20 fields still returns OK, and the torques keep
+                        ' A reply without exactly 20 fields is counted as FA, and the torques keep
                         ' their previous values.
                         If Datas.Length = 20 Then
                             ' Fields 14 to 17 (zero-based) become joints 1 to 4. CLng rounds half
@@ -604,9 +615,8 @@ Partial Public Class ToshibaRobot
                             System_State.关节2扭矩 = CLng(Datas(15) * 1000) / 1000
                             System_State.关节3扭矩 = CLng(Datas(16) * 1000) / 1000
                             System_State.关节4扭矩 = CLng(Datas(17) * 1000) / 1000
+                            Return ReturnType.OK
                         End If
-
-                        Return ReturnType.OK
 
                     Case Info.Contains(displaytext.NG)
                         Tcp_Err = 0
@@ -637,7 +647,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
             Read_Value = Nothing
-            Interlocked.Exchange(Busy, 0)
+            If Locked Then Interlocked.Exchange(Busy, 0)
         End Try
     End Function
 #End Region
