@@ -34,6 +34,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
 
             Thread.Sleep(Delay)
@@ -121,7 +123,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
             ReceiveData = Nothing
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -152,6 +154,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
 
             Thread.Sleep(Delay)
@@ -337,7 +341,7 @@ Partial Public Class ToshibaRobot
             Return ReturnType.FA
         Finally
             ReceiveData = Nothing
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -366,6 +370,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
             ReDim SendData(6)
             SendData(0) = 2
@@ -435,7 +441,7 @@ Partial Public Class ToshibaRobot
             FA_Info = StateType.通讯出错
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -459,6 +465,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
             ReDim SendData(6)
             SendData(0) = 2
@@ -528,7 +536,7 @@ Partial Public Class ToshibaRobot
             FA_Info = StateType.通讯出错
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -552,6 +560,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
             ReDim SendData(6)
             SendData(0) = 2
@@ -626,7 +636,7 @@ Partial Public Class ToshibaRobot
             FA_Info = StateType.通讯出错
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -654,6 +664,8 @@ Partial Public Class ToshibaRobot
                 If temp > 1000 Then Return ReturnType.FA
 
             End While
+            ' -1 marks that this call holds Busy.
+            temp = -1
 
             ReDim SendData(8)
             SendData(0) = 2
@@ -728,7 +740,7 @@ Partial Public Class ToshibaRobot
             FA_Info = StateType.通讯出错
             Return ReturnType.FA
         Finally
-            Interlocked.Exchange(Busy, 0)
+            If temp = -1 Then Interlocked.Exchange(Busy, 0)
         End Try
 
 
@@ -749,7 +761,7 @@ Partial Public Class ToshibaRobot
 
         ' CLng followed by /1000 keeps three decimals, with CLng rounding halves to even. For
         ' example, Z_OffSet 100 and Pos 12.34567 give 87654.33, then 87654, then 87.654.
-        str = "PM" & ","c & 3 & "," & CLng((Z_OffSet - Pos) * 1000) / 1000 & "," & CLng(Vel * 1000) / 1000
+        str = "PM" & ","c & 3 & "," & (CLng((Z_OffSet - Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         Dim time As Int16 = DO_(str)
         ' Only a zero result from DO_ marks the move as running and sets RobotBusy. Any other
@@ -775,7 +787,7 @@ Partial Public Class ToshibaRobot
         If RobotBusy = True Then Return
 
 
-        str = "PM" & ","c & 4 & "," & CLng((PresetAngle - Pos) * 1000) / 1000 & "," & CLng(Vel * 1000) / 1000
+        str = "PM" & ","c & 4 & "," & (CLng((PresetAngle - Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         Dim time As Int16 = DO_(str)
         If time = 0 Then
