@@ -42,15 +42,15 @@ Partial Public Class ToshibaRobot
                 If XY_R Then
                     ' CLng(v * 1000) / 1000 rounds each value to three decimals, half to even. For
                     ' example, 12.34567 gives 12.346. A value whose thousandfold exceeds the Long
-                    ' range throws OverflowException. The & operator formats the Double with the
-                    ' current culture.
-                    MoveString = SL_Cmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_XYt & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    ' range throws OverflowException. Each Double is formatted with the invariant
+                    ' culture.
+                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_XYt & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -59,13 +59,13 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_XYt & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_XYt & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -73,9 +73,9 @@ Partial Public Class ToshibaRobot
                 End If
 
         End Select
-        ' A sent command shows only as RobotBusy = True and 执行状态 = Running. The return value is
-        ' False on every path.
-        Return False
+        ' A sent command shows as RobotBusy = True and 执行状态 = Running. The return value is
+        ' True only when the command was sent and accepted.
+        Return RobotBusy
     End Function
     '直线移动
     Public Function LineXYC(ByVal X_Pos As Double, ByVal Y_Pos As Double, ByVal C_Pos As Double, ByVal Vel As Double, ByVal LeftRight As LeftRightMode, Optional Mode As MoveType = MoveType.插补) As Boolean
@@ -96,15 +96,15 @@ Partial Public Class ToshibaRobot
                 If XY_R Then
                     ' C is sent as PresetAngle - C_Pos. For example, PresetAngle 90 with C_Pos 30
                     ' sends 60.
-                    MoveString = SL_Cmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_Yt _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_Yt _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -113,15 +113,15 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_Yt _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_Yt _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -129,7 +129,7 @@ Partial Public Class ToshibaRobot
                 End If
 
         End Select
-        Return False
+        Return RobotBusy
     End Function
     '直线移动
     Public Function LineXYZC(ByVal X_Pos As Double, ByVal Y_Pos As Double, ByVal Z_Pos As Double, ByVal C_Pos As Double, ByVal Vel As Double, ByVal LeftRight As LeftRightMode, Optional Mode As MoveType = MoveType.插补) As Boolean
@@ -150,17 +150,17 @@ Partial Public Class ToshibaRobot
                 If XY_R Then
                     ' Z is sent as Z_OffSet - Z_Pos, and C as PresetAngle - C_Pos. For example,
                     ' Z_OffSet 100 with Z_Pos 20 sends 80.
-                    MoveString = SL_Cmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_Comma _
-                        & CLng((Z_OffSet - Z_Pos) * 1000) / 1000 & SL_Comma _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_Comma _
-                        & CLng((Z_OffSet - Z_Pos) * 1000) / 1000 & SL_Comma _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -169,17 +169,17 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & CLng(Y_Pos * 1000) / 1000 & SL_Comma & CLng(X_Pos * 1000) / 1000 & SL_Comma _
-                        & CLng((Z_OffSet - Z_Pos) * 1000) / 1000 & SL_Comma _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & CLng(X_Pos * 1000) / 1000 & SL_Comma & CLng(Y_Pos * 1000) / 1000 & SL_Comma _
-                        & CLng((Z_OffSet - Z_Pos) * 1000) / 1000 & SL_Comma _
-                        & CLng((PresetAngle - C_Pos) * 1000) / 1000 & SL_Ct & LftRite & SL_Speed & CLng(Vel * 1000) / 1000
+                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
+                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -187,7 +187,7 @@ Partial Public Class ToshibaRobot
                 End If
 
         End Select
-        Return False
+        Return RobotBusy
     End Function
     '点动Z
     Public Sub DotMoveZ(ByVal EN As Boolean, ByVal Num As UShort)
@@ -292,6 +292,7 @@ Partial Public Class ToshibaRobot
         If Not PLC.Runing() Then Exit Sub
         ' Dropping EN resets this slot's three step bits and any pending Run request.
         If EN = 0 Then
+            If PLC.Dot_S(PLC.SNum, 0) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = 0
             PLC.Dot_S(PLC.SNum, 1) = 0
             PLC.Dot_S(PLC.SNum, 2) = 0
@@ -323,6 +324,7 @@ Partial Public Class ToshibaRobot
     Public Sub Dot_Run_C(ByVal RunNum As UShort, ByVal EN As Boolean, ByRef Run As Boolean)
         If Not PLC.Runing() Then Exit Sub
         If EN = 0 Then
+            If PLC.Dot_S(PLC.SNum, 0) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = 0
             PLC.Dot_S(PLC.SNum, 1) = 0
             PLC.Dot_S(PLC.SNum, 2) = 0
