@@ -26,6 +26,9 @@ Partial Public Class ToshibaRobot
             ' Disabling clears this call site's step bits and any pending request in the same
             ' scan.
             If EN = False Then
+                If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then
+                    PLC.DotBusy = False
+                End If
                 PLC.Dot_S(PLC.SNum, 0) = False
                 PLC.Dot_S(PLC.SNum, 1) = False
                 PLC.Dot_S(PLC.SNum, 2) = False
@@ -87,6 +90,9 @@ Partial Public Class ToshibaRobot
         Static Temp_Dot As New List(Of Move_ResultStructure)
         If PLC.Runing() Then
             If EN = False Then
+                If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then
+                    PLC.DotBusy = False
+                End If
                 PLC.Dot_S(PLC.SNum, 0) = False
                 PLC.Dot_S(PLC.SNum, 1) = False
                 PLC.Dot_S(PLC.SNum, 2) = False
@@ -146,6 +152,9 @@ Partial Public Class ToshibaRobot
         Static Temp_Dot As New List(Of Move_ResultStructure)
         If PLC.Runing() Then
             If EN = False Then
+                If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then
+                    PLC.DotBusy = False
+                End If
                 PLC.Dot_S(PLC.SNum, 0) = False
                 PLC.Dot_S(PLC.SNum, 1) = False
                 PLC.Dot_S(PLC.SNum, 2) = False
@@ -209,7 +218,7 @@ Partial Public Class ToshibaRobot
                         If TempAngle(i) >= Now And TempAngle(i) < NowREF Then
                             Dim TT As Move_ResultStructure
                             TT.Num = Range(i)
-                            TT.Mode = Move_Mode(i)
+                            TT.Mode = Move_Mode(Range(i))
                             Temp.Add(TT)
                             ' When two consecutive waypoints have different LeftRight_Mode, the
                             ' later one is forced to 同步. The appended RunNum entry is not checked
@@ -228,7 +237,7 @@ Partial Public Class ToshibaRobot
                         If TempAngle(TempAngle.Length - 1 - i) <= Now And TempAngle(TempAngle.Length - 1 - i) > NowREF Then
                             Dim TT As Move_ResultStructure
                             TT.Num = Range(TempAngle.Length - 1 - i)
-                            TT.Mode = Move_Mode(TempAngle.Length - 1 - i)
+                            TT.Mode = Move_Mode(Range(TempAngle.Length - 1 - i))
                             Temp.Add(TT)
                             If Temp.Count > 1 Then
                                 If LeftRight_Mode(Temp(Temp.Count - 2).Num) <> LeftRight_Mode(Temp(Temp.Count - 1).Num) Then
@@ -414,7 +423,7 @@ Partial Public Class ToshibaRobot
         End If
         ' Buttons 4/5 jog axis 3 and buttons 6/7 jog axis 4. Here the first bit of each pair runs
         ' 反转, the reverse of buttons 0 to 3.
-        If PLC.DFN(PLC.X(Bn_Addr + 0.04)) = True And System_State.Z轴 Then
+        If PLC.DFN(PLC.X(Bn_Addr + 0.04)) = True Then
             If Not CBool(MD(JOGMode.L)) Then
                 JG(3, DirMode.反转)
             End If

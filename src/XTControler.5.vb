@@ -596,6 +596,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional Link As Boolean = False)
         If PLCRun Then
             If EN = False Then '不使能
+                If Not Link And (Dot_S(SNum, 0) Or Dot_S(SNum, 1) Or Dot_S(SNum, 2)) Then DotBusy = False
                 ' Flags 1 and 2 are never set in this method. They are only cleared here and must
                 ' be False for a step to start.
                 Dot_S(SNum, 0) = False
@@ -629,8 +630,8 @@ Partial Public Class XTControler
                     DotMove(Axis, RunNum)
                     If Axis.DotFlag(RunNum) Then
                         Dot_S(SNum, 0) = False
-                        ' DotBusy is released only here, when the step completes. Clearing the row
-                        ' through EN does not release it.
+                        ' DotBusy is released here, when the step completes, or when EN clears the
+                        ' row.
                         DotBusy = False
                     End If
                 End If
@@ -645,6 +646,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional Link As Boolean = False)
         If PLCRun Then
             If EN = False Then '不使能
+                If Not Link And (Dot_S(SNum, 0) Or Dot_S(SNum, 1) Or Dot_S(SNum, 2)) Then DotBusy = False
                 Dot_S(SNum, 0) = False
                 Dot_S(SNum, 1) = False
                 Dot_S(SNum, 2) = False
@@ -687,6 +689,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional Link As Boolean = False)
         If PLCRun Then
             If EN = False Then '不使能
+                If Not Link And (Dot_S(SNum, 0) Or Dot_S(SNum, 1) Or Dot_S(SNum, 2)) Then DotBusy = False
                 Dot_S(SNum, 0) = False
                 Dot_S(SNum, 1) = False
                 Dot_S(SNum, 2) = False

@@ -14,8 +14,9 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByRef Axis4 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional ByVal Link As Boolean = False)
         ' While PLCRun is false nothing runs and SNum is not advanced.
         If Not PLC.PLCRun Then Exit Sub
-        ' Dropping EN clears only this row's step flags; DotBusy keeps whatever value it had.
+        ' Dropping EN clears this row's step flags and frees DotBusy if an unlinked step held it.
         If Not EN Then
+            If Not Link And (PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2)) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -70,6 +71,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByRef Axis4 As XT_Axis, ByRef Axis5 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional ByVal Link As Boolean = False)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If Not Link And (PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2)) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -116,6 +118,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByRef Axis4 As XT_Axis, ByRef Axis5 As XT_Axis, ByRef Axis6 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional ByVal Link As Boolean = False)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If Not Link And (PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2)) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -164,6 +167,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByRef Axis4 As XT_Axis, ByRef Axis5 As XT_Axis, ByRef Axis6 As XT_Axis, ByRef Axis7 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional ByVal Link As Boolean = False)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If Not Link And (PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2)) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -214,6 +218,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_PRun(ByRef Axis1 As XT_Axis, ByRef Axis2 As XT_Axis, ByRef Axis3 As XT_Axis, ByRef Axis4 As XT_Axis, ByRef Axis5 As XT_Axis, ByRef Axis6 As XT_Axis, ByRef Axis7 As XT_Axis, ByRef Axis8 As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, Optional ByVal Link As Boolean = False)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If Not Link And (PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2)) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -269,6 +274,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_Run(ByRef Axis As XT_Axis, ByRef AxisZ As Cylinder, ByVal Drop As Boolean, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -322,6 +328,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_Run(ByRef Axis As XT_Axis, ByRef AxisZ1 As Cylinder, ByRef AxisZ2 As Cylinder, ByVal DropNum As Integer, ByVal Drop As Boolean, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -384,6 +391,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_Run(ByRef Axis As XT_Axis, ByRef AxisZ1 As Cylinder, ByRef AxisZ2 As Cylinder, ByRef AxisZ3 As Cylinder, ByVal DropNum As Integer, ByVal Drop As Boolean, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -462,6 +470,7 @@ Partial Public Class XTControler
         ' the same point index RunNum.
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -515,6 +524,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_Run(ByRef AxisX As XT_Axis, ByRef AxisY As XT_Axis, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, ByVal iDMC As Integer, Optional ByVal VectorEN As Boolean = True)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -547,6 +557,7 @@ Partial Public Class XTControler
     Public Shared Sub Dot_Run(ByRef AxisX As XT_Axis, ByRef AxisY As XT_Axis, ByRef AxisZ As XT_Axis, ByVal AxisZ_WaitPos As UShort, ByVal Drop As Boolean, ByVal RunNum As UShort, ByVal EN As Boolean, ByVal Run As Boolean, ByVal iDMC As Integer, Optional ByVal VectorEN As Boolean = True)
         If Not PLC.PLCRun Then Exit Sub
         If Not EN Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False

@@ -15,6 +15,7 @@ Partial Public Class XTControler
         ' Disabling a step clears all of its stage flags at once, whatever stage it was in. It
         ' starts again from stage 0 the next time Run is seen with EN true.
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -91,6 +92,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -144,6 +146,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -205,6 +208,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -266,6 +270,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -348,6 +353,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -431,6 +437,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -497,6 +504,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -560,6 +568,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False

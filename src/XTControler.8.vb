@@ -19,6 +19,7 @@ Partial Public Class XTControler
         ' EN false clears only this row's phases. A sequence cut off this way does not resume when
         ' EN returns; it needs Run again.
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -27,8 +28,8 @@ Partial Public Class XTControler
         ' sequence starts again on the next scan, beginning with the Z raise.
         If Run And Not (PLC.Dot_S(PLC.SNum, 0)) And Not (PLC.Dot_S(PLC.SNum, 1)) And Not (PLC.Dot_S(PLC.SNum, 2)) And PLC.DotBusy = False And EN Then
             ' PLC.DotBusy is shared by every sequence, so a Run request is ignored while any other
-            ' sequence holds it. It is released only by the completion branches below, not when EN
-            ' goes false.
+            ' sequence holds it. It is released by the completion branches below, or when EN goes
+            ' false mid-sequence.
             PLC.DotBusy = True
             PLC.Dot_S(PLC.SNum, 0) = True
         End If
@@ -102,6 +103,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -170,6 +172,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -212,6 +215,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -273,6 +277,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False
@@ -335,6 +340,7 @@ Partial Public Class XTControler
         End If
 
         If EN = False Then
+            If PLC.Dot_S(PLC.SNum, 0) Or PLC.Dot_S(PLC.SNum, 1) Or PLC.Dot_S(PLC.SNum, 2) Then PLC.DotBusy = False
             PLC.Dot_S(PLC.SNum, 0) = False
             PLC.Dot_S(PLC.SNum, 1) = False
             PLC.Dot_S(PLC.SNum, 2) = False

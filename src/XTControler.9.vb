@@ -70,9 +70,10 @@ Partial Public Class XTControler
         Static SStep(3, 5) As Boolean
         Static SCount(3) As Integer
         If PLCRun = False Then Exit Sub
-        ' Dropping EN or Run aborts at whatever step is active and clears Run. The valve, UV and
-        ' DotBusy are left as they are.
+        ' Dropping EN or Run aborts at whatever step is active, frees DotBusy and clears Run. The
+        ' valve and UV are left as they are.
         If EN = False Or Run = False Then
+            If SStep(Num, 0) Or SStep(Num, 1) Or SStep(Num, 2) Or SStep(Num, 3) Or SStep(Num, 4) Or SStep(Num, 5) Then DotBusy = False
             SStep(Num, 0) = False
             SStep(Num, 1) = False
             SStep(Num, 2) = False
@@ -168,6 +169,7 @@ Partial Public Class XTControler
         Static SCount(3) As Integer
         If PLCRun = False Then Exit Sub
         If EN = False Or Run = False Then
+            If SStep(Num, 0) Or SStep(Num, 1) Or SStep(Num, 2) Or SStep(Num, 3) Or SStep(Num, 4) Or SStep(Num, 5) Then DotBusy = False
             SStep(Num, 0) = False
             SStep(Num, 1) = False
             SStep(Num, 2) = False
@@ -246,6 +248,7 @@ Partial Public Class XTControler
         Static SCount(3) As Integer
         If PLCRun = False Then Exit Sub
         If EN = False Or Run = False Then
+            If SStep(Num, 0) Or SStep(Num, 1) Or SStep(Num, 2) Then DotBusy = False
             SStep(Num, 0) = False
             SStep(Num, 1) = False
             SStep(Num, 2) = False
@@ -298,6 +301,7 @@ Partial Public Class XTControler
         Static SCount(3) As Integer
         If PLCRun = False Then Exit Sub
         If EN = False Or Run = False Then
+            If SStep(Num, 0) Or SStep(Num, 1) Or SStep(Num, 2) Then DotBusy = False
             SStep(Num, 0) = False
             SStep(Num, 1) = False
             SStep(Num, 2) = False
