@@ -47,7 +47,8 @@ Public Class DJFormTests
 
     Private Sub Reopen()
         F = New DJForm With {.Dis = D, .EditStr = Enumerable.Range(9, 19).Select(Function(i) CType(i, DJ_Type).ToString).ToList,
-                             .CopyStr = New List(Of UInteger) From {5}, .MaxSpeed = 500, .UserDJ = _User.来宾, .L = 100, .ImageBuffer = New Vision.VisionImage}
+                             .CopyStr = New List(Of UInteger) From {5}, .MaxSpeed = 500, .UserDJ = _User.来宾, .L = 100, .ImageBuffer = New Vision.VisionImage,
+                             .OperationAddr = 1000, .Go_Addr = 230} ' the main window's words for head 0, past the recipe's panel size
         F.Show()
     End Sub
 
