@@ -795,7 +795,8 @@ Public Class EFD_PulseValve
                 Ack_Str = ""
                 ' The value is sent as three integer digits and one fractional digit. For example,
                 ' 45.5 goes out as "045.5(td ".
-                Command = Value.ToString("000.0", System.Globalization.CultureInfo.InvariantCulture) & "(td "
+                Dim Text As String = Value.ToString("000.0", System.Globalization.CultureInfo.InvariantCulture)
+                Command = Text & "(td "
                 For RC = 0 To RepeatCount
                     Me.DiscardInBuffer() : Me.DiscardOutBuffer()
                     Ack_Str = ""
@@ -803,7 +804,7 @@ Public Class EFD_PulseValve
                     Thread.Sleep(Delay)
                     For I = 0 To ReturnDelay - 1
                         If (CRC_Return(Data1)) Then
-                            If (Right <> Data1.Contains(Value.ToString("000.0", System.Globalization.CultureInfo.InvariantCulture))) Then Exit For
+                            If (Right <> Data1.Contains(Text)) Then Exit For
 
                             TemperatureSV = Value
                             Ready = True

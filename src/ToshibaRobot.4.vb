@@ -761,7 +761,7 @@ Partial Public Class ToshibaRobot
 
         ' CLng followed by /1000 keeps three decimals, with CLng rounding halves to even. For
         ' example, Z_OffSet 100 and Pos 12.34567 give 87654.33, then 87654, then 87.654.
-        str = "PM" & ","c & 3 & "," & (CLng((Z_OffSet - Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+        str = "PM" & ","c & 3 & "," & CommandNumber(Z_OffSet - Pos) & "," & CommandNumber(Vel)
 
         Dim time As Int16 = DO_(str)
         ' Only a zero result from DO_ marks the move as running and sets RobotBusy. Any other
@@ -787,7 +787,7 @@ Partial Public Class ToshibaRobot
         If RobotBusy = True Then Return
 
 
-        str = "PM" & ","c & 4 & "," & (CLng((PresetAngle - Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+        str = "PM" & ","c & 4 & "," & CommandNumber(PresetAngle - Pos) & "," & CommandNumber(Vel)
 
         Dim time As Int16 = DO_(str)
         If time = 0 Then

@@ -16,6 +16,16 @@ Partial Public Class ToshibaRobot
     Public Z_DotFlag() As Boolean
     Public C_DotFlag() As Boolean
 
+    ''' <summary>
+    ''' CLng(v * 1000) / 1000 rounds the value to three decimals, half to even. For example,
+    ''' 12.34567 gives "12.346". A value whose thousandfold exceeds the Long range throws
+    ''' OverflowException. The text is written with the invariant culture, so the decimal
+    ''' separator is always a point.
+    ''' </summary>
+    Private Shared Function CommandNumber(Value As Double) As String
+        Return (CLng(Value * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     '直线移动
     Public Function LineXY(ByVal X_Pos As Double, ByVal Y_Pos As Double, ByVal Vel As Double, ByVal LeftRight As LeftRightMode, Optional Mode As MoveType = MoveType.插补) As Boolean
         Dim MoveString As String
@@ -40,17 +50,13 @@ Partial Public Class ToshibaRobot
         Select Case Mode
             Case MoveType.插补
                 If XY_R Then
-                    ' CLng(v * 1000) / 1000 rounds each value to three decimals, half to even. For
-                    ' example, 12.34567 gives 12.346. A value whose thousandfold exceeds the Long
-                    ' range throws OverflowException. Each Double is formatted with the invariant
-                    ' culture.
-                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_XYt & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_XYt & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -59,13 +65,13 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_XYt & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_XYt & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_XYt & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -96,15 +102,15 @@ Partial Public Class ToshibaRobot
                 If XY_R Then
                     ' C is sent as PresetAngle - C_Pos. For example, PresetAngle 90 with C_Pos 30
                     ' sends 60.
-                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_Yt _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_Yt _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -113,15 +119,15 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_Yt _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Yt _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_Yt _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -150,17 +156,17 @@ Partial Public Class ToshibaRobot
                 If XY_R Then
                     ' Z is sent as Z_OffSet - Z_Pos, and C as PresetAngle - C_Pos. For example,
                     ' Z_OffSet 100 with Z_Pos 20 sends 80.
-                    MoveString = SL_Cmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_Comma _
+                        & CommandNumber(Z_OffSet - Z_Pos) & SL_Comma _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Cmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Cmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_Comma _
+                        & CommandNumber(Z_OffSet - Z_Pos) & SL_Comma _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
@@ -169,17 +175,17 @@ Partial Public Class ToshibaRobot
 
             Case MoveType.同步
                 If XY_R Then
-                    MoveString = SL_Pmove & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(Y_Pos) & SL_Comma & CommandNumber(X_Pos) & SL_Comma _
+                        & CommandNumber(Z_OffSet - Z_Pos) & SL_Comma _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
                     End If
                 Else
-                    MoveString = SL_Pmove & (CLng(X_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma & (CLng(Y_Pos * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((Z_OffSet - Z_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Comma _
-                        & (CLng((PresetAngle - C_Pos) * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture) & SL_Ct & LftRite & SL_Speed & (CLng(Vel * 1000) / 1000).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    MoveString = SL_Pmove & CommandNumber(X_Pos) & SL_Comma & CommandNumber(Y_Pos) & SL_Comma _
+                        & CommandNumber(Z_OffSet - Z_Pos) & SL_Comma _
+                        & CommandNumber(PresetAngle - C_Pos) & SL_Ct & LftRite & SL_Speed & CommandNumber(Vel)
                     If DO_(MoveString) = ReturnState.OK Then
                         System_State.执行状态 = StateType.Running
                         RobotBusy = True
