@@ -60,7 +60,7 @@ Public Class TreeLoadXml
     End Sub
 
     Private Function GetRSSText(ByVal node As TreeNode) As String
-        Return "<key ID=" + """" + node.Name + """" + " Name=" + """" + node.Text + """" + ">"
+        Return "<key ID=" + """" + System.Security.SecurityElement.Escape(node.Name) + """" + " Name=" + """" + System.Security.SecurityElement.Escape(node.Text) + """" + ">"
     End Function
 
     Public Function SaveXml(ByVal File As String) As Boolean
