@@ -84,7 +84,7 @@ Public Class XML_Configuration
                 If ReadWrite_Condition = True Then strName = XmlNodeY
             Else
                 ' When both nodes exist, a read returns the stored text and a write replaces it.
-                ' On the write path strName stays Nothing.
+                ' On the write path strName is set to the written value just before saving.
                 If ReadWrite_Condition = True Then
                     If status = True Then
                         strName = XmlNodeY
@@ -95,6 +95,7 @@ Public Class XML_Configuration
                     RootNode.SelectSingleNode(XmlNodeF).SelectSingleNode(XmlNodeZ).InnerText = XmlNodeN
                 End If
             End If
+            If ReadWrite_Condition = False Then strName = If(XmlNodeN, String.Empty)
             ' The file is saved on every call, reads included, so any defaults added above
             ' persist.
             doc.Save(XmlPath)
@@ -136,8 +137,7 @@ Public Class XML_Configuration
         Try
             ' A missing group or item is created holding XmlNodeN, and an existing item is
             ' overwritten.
-            Call XML_ReadWrite_Common(False, XmlNodeF, XmlNodeZ, XmlNodeN, Nothing, XmlPath)
-            Return True
+            Return XML_ReadWrite_Common(False, XmlNodeF, XmlNodeZ, XmlNodeN, Nothing, XmlPath) IsNot Nothing
         Catch Ex As Exception
             MsgBox(Err.Description)
             Return False
