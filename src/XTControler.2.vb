@@ -20,7 +20,7 @@ Partial Public Class XTControler
         ' 关闭所有输出
         For i = 0 To Card.NodeCount - 1
             Select Case Card.GetNodeMode(i)
-                Case Node_Type.X8Y8, Node_Type.X32Y32
+                Case Node_Type.X6Y4, Node_Type.X8Y8, Node_Type.X32Y32
                     For j As Integer = 0 To Card.IoNode(i).Y.Length - 1
                         If Card.IoNode(i).Y(j).Y_KeepEN = False Then
                             Card.IoNode(i).Y(j).Out = False
@@ -509,6 +509,7 @@ Partial Public Class XTControler
                 End If
             Else
                 If Axis.JOG_N OrElse Axis.JOG_Nx Then
+                    Axis.JOG_Nx = False
                     If XT_Axis.JOG_Fast_Flag Then
                         Axis.Vel = Axis.JOG_Fast
                     Else
