@@ -171,9 +171,9 @@ Partial Public Class XTControler
         Dim Inscnt As Int32
         Dim BufferipdatCnt As Int32
         ' The move is queued only when BufferipdatCnt is exactly 1 and Inscnt is 0. Any other
-        ' buffer state returns False and sends nothing. This check always reads Axis.Thread, even
-        ' when a Thread argument is passed for the move.
-        XT_MotionControler_Client_Lib.XT_Controler.GetThreadInsBufferRemainCount(Axis.Thread, Inscnt, BufferipdatCnt) '中间状态
+        ' buffer state returns False and sends nothing. This check reads the thread the commands
+        ' are sent on: the Thread argument when it is 0 or more, otherwise Axis.Thread.
+        XT_MotionControler_Client_Lib.XT_Controler.GetThreadInsBufferRemainCount(If(Thread >= 0, Thread, Axis.Thread), Inscnt, BufferipdatCnt) '中间状态
         If (BufferipdatCnt <> 1) Or (Inscnt <> 0) Then
             Return False
         End If
