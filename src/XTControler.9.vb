@@ -116,7 +116,7 @@ Partial Public Class XTControler
             ' The last dot slot of each axis is reused as the target for every point, overwriting
             ' whatever it held.
             AxisX.DotPosition(AxisX.DotCount - 1) = DataTable(SCount(Num)).X + AxisX.DotPosition(0)
-            AxisY.DotPosition(AxisY.DotCount - 1) = DataTable(SCount(Num)).Y + AxisX.DotPosition(0)
+            AxisY.DotPosition(AxisY.DotCount - 1) = DataTable(SCount(Num)).Y + AxisY.DotPosition(0)
             DotMove(AxisX, AxisX.DotCount - 1)
             DotMove(AxisY, AxisY.DotCount - 1)
             If AxisX.DotFlag(AxisX.DotCount - 1) And AxisY.DotFlag(AxisY.DotCount - 1) Then
@@ -136,7 +136,7 @@ Partial Public Class XTControler
         End If
         ' The dwell timer runs only while step 4 is active and UV is on; Wait does not pause it.
         ' This line is evaluated on every scan, so SCount must always index inside DataTable.
-        Tim(SStep(Num, 4) And UV, InternalTimAddr, DataTable(SCount(Num)).Tim, TIM_Type._10ms, Dir._Sub)
+        Tim(SStep(Num, 4) And UV, InternalTimAddr, If(DataTable.Length > 0, DataTable(SCount(Num)).Tim, Nothing), TIM_Type._10ms, Dir._Sub)
         If T(InternalTimAddr).Out And EN = True Then
             SCount(Num) += 1
             SStep(Num, 4) = False
@@ -219,7 +219,7 @@ Partial Public Class XTControler
                 SStep(Num, 4) = True
             End If
         End If
-        Tim(SStep(Num, 4) And UV, InternalTimAddr, DataTable(SCount(Num)).Tim, TIM_Type._10ms, Dir._Sub)
+        Tim(SStep(Num, 4) And UV, InternalTimAddr, If(DataTable.Length > 0, DataTable(SCount(Num)).Tim, Nothing), TIM_Type._10ms, Dir._Sub)
         If T(InternalTimAddr).Out And EN = True Then
             SCount(Num) += 1
             SStep(Num, 4) = False
@@ -285,7 +285,7 @@ Partial Public Class XTControler
                 SStep(Num, 2) = True
             End If
         End If
-        Tim(SStep(Num, 2) And UV, InternalTimAddr, DataTable(SCount(Num)).Tim, TIM_Type._10ms, Dir._Sub)
+        Tim(SStep(Num, 2) And UV, InternalTimAddr, If(DataTable.Length > 0, DataTable(SCount(Num)).Tim, Nothing), TIM_Type._10ms, Dir._Sub)
         If T(InternalTimAddr).Out And EN = True Then
             SCount(Num) += 1
             SStep(Num, 2) = False
@@ -333,7 +333,7 @@ Partial Public Class XTControler
                 SStep(Num, 2) = True
             End If
         End If
-        Tim(SStep(Num, 2) And UV, InternalTimAddr, DataTable(SCount(Num)).Tim, TIM_Type._10ms, Dir._Sub)
+        Tim(SStep(Num, 2) And UV, InternalTimAddr, If(DataTable.Length > 0, DataTable(SCount(Num)).Tim, Nothing), TIM_Type._10ms, Dir._Sub)
         If T(InternalTimAddr).Out And EN = True Then
             SCount(Num) += 1
             SStep(Num, 2) = False
@@ -403,6 +403,7 @@ Public Class XT_AIAO_Node
                 ' Up to 10 buffered samples are fetched; R is how many came back, and the last of
                 ' them is returned.
                 XT_MotionControler_Client_Lib.XT_Controler.GetInputChannelData(NodeNum * 10 + CH, 10, R, DataA, T)
+                If R = 0 Then Return 0
                 Return DataA(R - 1)
             Else
                 Return 0
@@ -418,6 +419,7 @@ Public Class XT_AIAO_Node
                 ReDim DataA(9)
                 ReDim T(9)
                 XT_MotionControler_Client_Lib.XT_Controler.GetInputChannelData(NodeNum * 10 + CH, 10, R, DataA, T)
+                If R = 0 Then Return 0
                 Return DataA(R - 1)
             Else
                 Return 0
