@@ -27,7 +27,8 @@ Partial Public Class XTControler
 
         Try
             ' The handler is attached before communication starts so that errors raised while
-            ' starting reach ErrorMsg. Each call to Init attaches it once more.
+            ' starting reach ErrorMsg. Any earlier attachment is removed first, so it is attached once.
+            RemoveHandler XT_Controler.OnError, AddressOf ErrorMsg
             AddHandler XT_Controler.OnError, AddressOf ErrorMsg
             ' A failed start is thrown and caught at the end of Init, so the user sees a message
             ' box and Init returns False.
@@ -55,6 +56,7 @@ Partial Public Class XTControler
                 Catch ex As Exception
                     SetINI("TOOLS", "NODE#" & i, "NULL", PLC.ConfigPath)
                     Card.Add(New XT_Null_Node(i))
+                    Continue For
                 End Try
 
                 ' Only the exact strings below are recognised. Any other value calls no Card.Add,
@@ -275,6 +277,8 @@ Partial Public Class XTControler
 
             '创建IO信号索引
             Dim pgnio_port As Integer
+            pgnIoInID.Clear()
+            pgnIoIOutID.Clear()
 
             ' The input ID table is built in node order. Encoder-only, handwheel, AIAO and null
             ' nodes add nothing.
