@@ -152,7 +152,7 @@ Public Class XT_Encoder
     ''' </summary>
     Friend Sub SaveEncoderPosition()
         SyncLock EncoderLock
-            Call PLC.SaveBase.Write(Num, 15, MyEncoderPos <> 0)
+            Call PLC.SaveBase.Write(SaveBase.Encoder_No + Num * 8, MyEncoderPos)
         End SyncLock
     End Sub
     Public Sub New(Num As Integer, NodeNum As Integer)

@@ -221,6 +221,9 @@ SCREW=5"
                 Assert.Equal(10.0, Card.Axis(4).EncoderPos, 6)
                 Card.Encoder(1).CodeType = XT_Encoder.EnCode.AB1
                 Assert.Equal(2.5, Card.Axis(4).EncoderPos, 6)
+                ' The scan keeps an encoder's position in its own slot of the saved memory.
+                Card.Encoder(1).SaveEncoderPosition()
+                Assert.Equal(2.5, PLC.SaveBase.ReadDouble(SaveBase.Encoder_No + 8))
                 ' A bound hand wheel moves its axis by pulses x ratio.
                 Dim Wheel = Card.HandleNode(2)
                 Dim P = Card.Axis(5).Position(True)
