@@ -418,6 +418,7 @@ End Sub
                     If Mu(Unit.Num) Is Nothing Then Mu(Unit.Num) = New Threading.Mutex(False, "Panel" & Unit.Num)
                     Try
                         Mu(Unit.Num).WaitOne()
+                        [WriteUpdate](Unit.Num) = False
                         Dim bytes As Byte() = Serialize(Unit)
                         Dim arr As New List(Of Byte)
                         If bytes IsNot Nothing Then
@@ -429,8 +430,8 @@ End Sub
                             arr.AddRange(bytes)
                             ' This check runs after the header is built but before
                             ' SaveBase.Write, so an oversized unit leaves the previous image
-                            ' in place. The exception is only logged.
-                            If bytes.Length > 20000 Then
+                            ' in place. The exception is logged and the update flag stays set.
+                            If bytes.Length > 20000 - 4 Then
                                 Throw New ArgumentException("[UnitWrite]:长度超过最大限制")
                             End If
 
@@ -444,7 +445,7 @@ End Sub
                         PLC.SaveBase.Write(1625090 + Unit.Num * 20000, arr.ToArray())
                         arr.Clear()
                     Catch ex As Exception
-
+                        [WriteUpdate](Unit.Num) = True
                         Debug.WriteLine(ex.ToString())
                     Finally
                         Mu(Unit.Num).ReleaseMutex()
@@ -455,9 +456,6 @@ End Sub
 
             End If
         End If
-        ' The flag is cleared even when nothing was written, for example when Control is off
-        ' for this unit.
-        [WriteUpdate](Unit.Num) = False
     End Sub
     ''' <summary>
     ''' 为指定目标对象分配内容。
