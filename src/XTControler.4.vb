@@ -368,10 +368,8 @@ Partial Public Class XTControler
 
                 XT_MotionControler_Client_Lib.XT_Controler.TILL_INTERPOLATION_S(iDMC, AryPosi, AryAxisID, AryAxisID.Length, 1, AryVel, AryAcc, AryDec, AryState, AryVel(0), AryAcc(0), AryDec(0), 0)
 
-                ' The stored TargetPos is offset from Position(False), not from the
-                ' Target_Position used for the sent command.
-                Axis1.TargetPos = Axis1.Position(False) + TargetPos1
-                Axis2.TargetPos = Axis2.Position(False) + TargetPos2
+                Axis1.TargetPos = AryPosi(0)
+                Axis2.TargetPos = AryPosi(1)
         End Select
         ' The busy flags and tick stamps are set only after the command is sent. An early return
         ' leaves them untouched.
@@ -557,8 +555,7 @@ Partial Public Class XTControler
                 AryPosi(0) = TargetPos1
                 AryPosi(1) = TargetPos2
                 AryPosi(2) = TargetPos3
-                ' Relative targets are offset from Target_Position. The stored TargetPos below
-                ' uses Position(False).
+                ' Relative targets are offset from Target_Position.
                 AryPosi(0) += Axis1.Target_Position
                 AryPosi(1) += Axis2.Target_Position
                 AryPosi(2) += Axis3.Target_Position
@@ -569,9 +566,9 @@ Partial Public Class XTControler
 
                 XT_MotionControler_Client_Lib.XT_Controler.TILL_INTERPOLATION_S(iDMC, AryPosi, AryAxisID, AryAxisID.Length, 1, AryVel, AryAcc, AryDec, AryState, AryVel(0), AryAcc(0), AryDec(0), 0)
 
-                Axis1.TargetPos = Axis1.Position(False) + TargetPos1
-                Axis2.TargetPos = Axis2.Position(False) + TargetPos2
-                Axis3.TargetPos = Axis3.Position(False) + TargetPos3
+                Axis1.TargetPos = AryPosi(0)
+                Axis2.TargetPos = AryPosi(1)
+                Axis3.TargetPos = AryPosi(2)
         End Select
 
         Axis1.MyBusyTemp = True
@@ -697,8 +694,7 @@ Partial Public Class XTControler
                 AryPosi(1) = TargetPos2
                 AryPosi(2) = TargetPos3
                 AryPosi(3) = TargetPos4
-                ' Relative targets are offset from Target_Position. The stored TargetPos below
-                ' uses Position(False).
+                ' Relative targets are offset from Target_Position.
                 AryPosi(0) += Axis1.Target_Position
                 AryPosi(1) += Axis2.Target_Position
                 AryPosi(2) += Axis3.Target_Position
@@ -711,10 +707,10 @@ Partial Public Class XTControler
 
                 XT_MotionControler_Client_Lib.XT_Controler.TILL_INTERPOLATION_S(iDMC, AryPosi, AryAxisID, AryAxisID.Length, 1, AryVel, AryAcc, AryDec, AryState, AryVel(0), AryAcc(0), AryDec(0), 0)
 
-                Axis1.TargetPos = Axis1.Position(False) + TargetPos1
-                Axis2.TargetPos = Axis2.Position(False) + TargetPos2
-                Axis3.TargetPos = Axis3.Position(False) + TargetPos3
-                Axis4.TargetPos = Axis4.Position(False) + TargetPos4
+                Axis1.TargetPos = AryPosi(0)
+                Axis2.TargetPos = AryPosi(1)
+                Axis3.TargetPos = AryPosi(2)
+                Axis4.TargetPos = AryPosi(3)
         End Select
 
         Axis1.MyBusyTemp = True

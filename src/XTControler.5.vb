@@ -149,14 +149,13 @@ Partial Public Class XTControler
                 XT_Controler.TILLSTOP(iDMC, Axis4.ID)
                 XT_Controler.TILLSTOP(iDMC, Axis5.ID)
                 XT_Controler.TILL_INTERPOLATION_S(iDMC, TargetPos, Axis, Axis.Length, 1, Vel1, Acc, Dec, Mode, Vel1(0), Acc(0), Dec(0), 0)
-                ' The stored TargetPos is built from Position, not from the Target_Position used
-                ' for the command above. The two agree only when the axis stands at its commanded
-                ' target.
-                Axis1.TargetPos = Axis1.Position + TargetPos1
-                Axis2.TargetPos = Axis2.Position + TargetPos2
-                Axis3.TargetPos = Axis3.Position + TargetPos3
-                Axis4.TargetPos = Axis4.Position + TargetPos4
-                Axis5.TargetPos = Axis5.Position + TargetPos5
+                ' The stored TargetPos is the same target that was commanded above, built from
+                ' Target_Position.
+                Axis1.TargetPos = TargetPos(0)
+                Axis2.TargetPos = TargetPos(1)
+                Axis3.TargetPos = TargetPos(2)
+                Axis4.TargetPos = TargetPos(3)
+                Axis5.TargetPos = TargetPos(4)
 
         End Select
 
