@@ -19,30 +19,12 @@ Partial Class NiCamera
             Dim Model As New VisionImage '定义一个VisionImage对象
             Dim re1 As Collections.ObjectModel.Collection(Of PatternMatchReport)
             Dim err As NICamera_ERR
-            Dim ErEN1 As Boolean, MorphologyEN1 As Boolean
             Dim ModelID As New HTuple()
             Try
                 Re = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 Camera.SearchFrame.Add(Re)
                 SearchRect.Add(Re)
-                ErEN1 = Camera.ErEN
-                MorphologyEN1 = Camera.MorphologyEN
-                Camera.ErEN = Me.ErEN
-                Camera.MorphologyEN = Me.MorphologyEN
-                ' The pattern's own ErEN and MorphologyEN are applied to the camera only for this
-                ' grab and put back after it. Up to five grabs are tried until ImageComplete is
-                ' set.
-                Try
-                    For i As Integer = 0 To 4
-                        Algorithms.Copy(Camera.GetImage(-1), Model)
-                        If Camera.ImageComplete Then
-                            Exit For
-                        End If
-                    Next
-                Finally
-                    Camera.ErEN = ErEN1
-                    Camera.MorphologyEN = MorphologyEN1
-                End Try
+                Camera.GrabWith(Me.ErEN, Me.MorphologyEN, Model)
                 Val.TemplateFile = PLC.AppDataPath & "" & PLC.DT(PLC.Product1.Addr).S & "\" & Camera.CameraNum & "\" & Num & If(Algorithm = CType(0, MatchingAlgorithm), ".bmp", ".vis")
                 ' The template image is cached on the camera and read from disk only when flagged
                 ' for refill or not yet loaded.

@@ -56,24 +56,7 @@ Partial Public Class NiCamera
                     End If
                 End If
 
-                ' This step's erosion and morphology switches are put on the camera only while
-                ' grabbing, and the camera's own values are put back afterwards, also when the
-                ' grab throws.
-                Dim OldErEN As Boolean = Camera.ErEN ' 腐蚀
-                Dim OldMorphologyEN As Boolean = Camera.MorphologyEN
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                ' Grabs up to 5 times and stops at the first complete image. After 5 incomplete
-                ' grabs the last copy is used anyway.
-                Try
-                    For i = 0 To 4
-                        Algorithms.Copy(Camera.GetImage(-1), Image)
-                        If Camera.ImageComplete = True Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = OldErEN '腐蚀
-                    Camera.MorphologyEN = OldMorphologyEN
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, Image)
                 Select Case Shape
                     Case ShapeType.圆
                         Dim 旋转角度(2) As Double

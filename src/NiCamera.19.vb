@@ -34,26 +34,7 @@ Partial Public Class NiCamera
                     If Not Camera.ImageTemplate(Num) Is Nothing Then Camera.ImageTemplate(Num).Dispose()
                 End If
 
-                ' The camera's ErEN and MorphologyEN are replaced by this search's own settings
-                ' only around the grab. They are restored right after, so later grabs see the
-                ' camera's values again.
-                Dim TempErEN, TempMorphologyEN As Boolean
-                TempErEN = Camera.ErEN
-                TempMorphologyEN = Camera.MorphologyEN
-
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                ' This tries up to five grabs and stops at the first one where ImageComplete is
-                ' True. If none completes, the fifth copy is used.
-                Try
-                    For i = 0 To 4
-                        Algorithms.Copy(Camera.GetImage, Image1)
-                        If Camera.ImageComplete Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = TempErEN
-                    Camera.MorphologyEN = TempMorphologyEN
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, Image1)
 
                 vaContourFrame.Center.X = X
                 vaContourFrame.Center.Y = Y
@@ -216,21 +197,7 @@ Partial Public Class NiCamera
                     If Not Camera.ImageTemplate(Num) Is Nothing Then Camera.ImageTemplate(Num).Dispose()
                 End If
 
-                Dim TempErEN, TempMorphologyEN As Boolean
-                TempErEN = Camera.ErEN
-                TempMorphologyEN = Camera.MorphologyEN
-
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                Try
-                    For i = 0 To 4
-                        Algorithms.Copy(Camera.GetImage, Image1)
-                        If Camera.ImageComplete Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = TempErEN
-                    Camera.MorphologyEN = TempMorphologyEN
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, Image1)
 
                 vaContourFrame.Center.X = X
                 vaContourFrame.Center.Y = Y

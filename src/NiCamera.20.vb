@@ -102,24 +102,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                Dim ErEN As Boolean = Camera.ErEN
-                Dim MorphologyEN As Boolean = Camera.MorphologyEN
-                ' The locals ErEN and MorphologyEN hold the camera's own settings. Me. is what
-                ' picks the job's values here. The camera's values are put back right after the
-                ' grab.
-                Camera.ErEN = Me.ErEN
-                Camera.MorphologyEN = Me.MorphologyEN
-                ' Tries up to 5 frames and stops at the first one where ImageComplete is set. If
-                ' none completes, the last frame copied is still processed.
-                Try
-                    For I = 0 To 4              '取图
-                        Algorithms.Copy(Camera.GetImage(-1), image)
-                        If Camera.ImageComplete Then Exit For '返回下一张图                     
-                    Next
-                Finally
-                    Camera.ErEN = ErEN
-                    Camera.MorphologyEN = MorphologyEN
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, image)
                 '匹配''''''''''''''''''''''''''''
                 Dim Min_Rot(2) As Double
                 Dim Max_Rot(2) As Double
@@ -297,19 +280,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                Dim ErEN As Boolean = Camera.ErEN
-                Dim MorphologyEN As Boolean = Camera.MorphologyEN
-                Camera.ErEN = Me.ErEN
-                Camera.MorphologyEN = Me.MorphologyEN
-                Try
-                    For I = 0 To 4              '取图
-                        Algorithms.Copy(Camera.GetImage(-1), image)
-                        If Camera.ImageComplete Then Exit For '返回下一张图
-                    Next
-                Finally
-                    Camera.ErEN = ErEN
-                    Camera.MorphologyEN = MorphologyEN
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, image)
 
                 '第一定位'''''''''''''''''''''''''''''''
                 X = Camera.GetTemplateInfo(Num1)

@@ -94,7 +94,6 @@ Partial Public Class NiCamera
             Dim Result(3) As Double
 
             Dim i As Integer
-            Dim Per As Integer
 
             Dim SearchFrameROI As RectangleContour
             Dim Buf As NationalInstruments.Vision.VisionImage = New NationalInstruments.Vision.VisionImage
@@ -109,30 +108,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                ' The camera's own flags are saved so that only this capture uses the session
-                ' values. They are put back right after the loop.
-                Dim TempEN As Boolean
-                Dim TempMor As Boolean
-                TempEN = Camera.ErEN
-                TempMor = Camera.MorphologyEN
-
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-
-                ' Up to 5 captures are tried until one is complete. If none completes, Buf holds
-                ' the fifth frame.
-                Try
-                    For Per = 0 To 4
-                        NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
-                        If Camera.ImageComplete Then
-                            Exit For
-                        End If
-                    Next
-
-                Finally
-                    Camera.ErEN = TempEN
-                    Camera.MorphologyEN = TempMor
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, Buf)
 
                 SearchFrameROI = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
 
@@ -284,7 +260,6 @@ Partial Public Class NiCamera
 
             Dim Result(3) As Double
 
-            Dim Per As Integer
             Dim SearchFrameROI As RectangleContour
             Dim Buf As NationalInstruments.Vision.VisionImage = New NationalInstruments.Vision.VisionImage
 
@@ -296,26 +271,7 @@ Partial Public Class NiCamera
                     End If
                 End If
 
-                Dim TempEN As Boolean
-                Dim TempMor As Boolean
-                TempEN = Camera.ErEN
-                TempMor = Camera.MorphologyEN
-
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-
-                Try
-                    For Per = 0 To 4
-                        NationalInstruments.Vision.Analysis.Algorithms.Copy(Camera.GetImage(-1), Buf)
-                        If Camera.ImageComplete Then
-                            Exit For
-                        End If
-                    Next
-
-                Finally
-                    Camera.ErEN = TempEN
-                    Camera.MorphologyEN = TempMor
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, Buf)
 
                 SearchFrameROI = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
 

@@ -15,9 +15,6 @@ Partial Public Class NiCamera
             Dim matrixResults(3) As Double
             Dim searchRoi As RectangleContour
             Dim image As New VisionImage
-            Dim I As Integer
-            Dim ErEN_0 As Boolean
-            Dim MorphologyEN_0 As Boolean
             Try
                 If Camera.FillImageTemplate(Num) Then
                     Camera.FillImageTemplate(Num) = False
@@ -25,24 +22,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                ' The camera's ErEN and MorphologyEN are switched to this reader's values only
-                ' while the image is grabbed, then put back, so other readers keep the camera's
-                ' own settings.
-                ErEN_0 = Camera.ErEN
-                MorphologyEN_0 = Camera.MorphologyEN
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                ' Up to five grabs are made, stopping at the first one that reports ImageComplete.
-                ' If none does, the fifth copy is still decoded.
-                Try
-                    For I = 0 To 4
-                        Algorithms.Copy(Camera.GetImage(-1), image)
-                        If Camera.ImageComplete Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = ErEN_0
-                    Camera.MorphologyEN = MorphologyEN_0
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, image)
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 ' The region is added to SearchFrame before decoding, so it is recorded whether or
                 ' not a code is found.
@@ -222,9 +202,6 @@ Partial Public Class NiCamera
             Dim qrResults(3) As Double
             Dim searchRoi As RectangleContour
             Dim image As New VisionImage
-            Dim I As Integer
-            Dim ErEN_0 As Boolean
-            Dim MorphologyEN_0 As Boolean
             Try
                 If Camera.FillImageTemplate(Num) Then
                     Camera.FillImageTemplate(Num) = False
@@ -232,19 +209,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                ErEN_0 = Camera.ErEN
-                MorphologyEN_0 = Camera.MorphologyEN
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                Try
-                    For I = 0 To 4
-                        Algorithms.Copy(Camera.GetImage(-1), image)
-                        If Camera.ImageComplete Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = ErEN_0
-                    Camera.MorphologyEN = MorphologyEN_0
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, image)
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 Camera.SearchFrame.Add(searchRoi)
 
@@ -355,8 +320,6 @@ Partial Public Class NiCamera
             Dim searchRoi As RectangleContour
             Dim image As New VisionImage
             Dim I As Integer
-            Dim ErEN_0 As Boolean
-            Dim MorphologyEN_0 As Boolean
             Try
                 If Camera.FillImageTemplate(Num) Then
                     Camera.FillImageTemplate(Num) = False
@@ -364,19 +327,7 @@ Partial Public Class NiCamera
                         Camera.ImageTemplate(Num).Dispose()
                     End If
                 End If
-                ErEN_0 = Camera.ErEN
-                MorphologyEN_0 = Camera.MorphologyEN
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
-                Try
-                    For I = 0 To 4
-                        Algorithms.Copy(Camera.GetImage(-1), image)
-                        If Camera.ImageComplete Then Exit For
-                    Next
-                Finally
-                    Camera.ErEN = ErEN_0
-                    Camera.MorphologyEN = MorphologyEN_0
-                End Try
+                Camera.GrabWith(ErEN, MorphologyEN, image)
                 searchRoi = New RectangleContour(Search_Left, Search_Top, Search_Width, Search_High)
                 Camera.SearchFrame.Add(searchRoi)
 

@@ -96,25 +96,12 @@ Partial Public Class NiCamera
             Dim XY(3) As Double
 
             Dim im As New VisionImage
-            Dim ErEN As Boolean = Camera.ErEN
-            Dim MorphologyEN As Boolean = Camera.MorphologyEN
             Try
                 If Camera.FillImageTemplate(Num) Then
                     Camera.FillImageTemplate(Num) = False
                     If Camera.ImageTemplate(Num) IsNot Nothing Then Camera.ImageTemplate(Num).Dispose()
                 End If
-                ' This tool's erosion and morphology flags apply only to the grab. The camera's
-                ' own values are put back afterwards.
-                Camera.ErEN = Me.ErEN
-                Camera.MorphologyEN = Me.MorphologyEN
-                ' Grabs up to five times and stops at the first complete image. Otherwise it goes
-                ' on with the last copy.
-                For i = 0 To 4
-                    Analysis.Algorithms.Copy(Camera.GetImage(-1), im)
-                    If Camera.ImageComplete = True Then Exit For
-                Next
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
+                Camera.GrabWith(ErEN, MorphologyEN, im)
                 NewSearchFrame = New RectangleContour(Me.Search_Left, CDbl(Me.Search_Top), CDbl(Me.Search_Width), CDbl(Me.Search_High))
                 ' Recorded on the camera, where a multi-tool reads the first search frame after
                 ' running this tool.
@@ -155,8 +142,6 @@ Partial Public Class NiCamera
                     Return NICamera_ERR.NG
                 End If
             Catch ex As Exception
-                Camera.ErEN = ErEN
-                Camera.MorphologyEN = MorphologyEN
                 ' The exception text is shown only to users at Equipment level or above. Every
                 ' failure returns ERR with an empty result list.
                 If PLC.User >= UserEnum.Equipment Then

@@ -13,6 +13,27 @@ Partial Public Class NiCamera
     Inherits UserControl
 
     ''' <summary>
+    ''' Grabs into Target with a tool's own erosion and morphology switches. Up to five grabs are
+    ''' tried, stopping at the first complete image; otherwise the fifth copy is kept. The camera's
+    ''' own switches are put back afterwards, also when a grab throws.
+    ''' </summary>
+    Friend Sub GrabWith(ByVal ErEN As Boolean, ByVal MorphologyEN As Boolean, ByVal Target As VisionImage)
+        Dim OldErEN As Boolean = Me.ErEN
+        Dim OldMorphologyEN As Boolean = Me.MorphologyEN
+        Me.ErEN = ErEN
+        Me.MorphologyEN = MorphologyEN
+        Try
+            For i = 0 To 4
+                Algorithms.Copy(GetImage(), Target)
+                If ImageComplete Then Exit For
+            Next
+        Finally
+            Me.ErEN = OldErEN
+            Me.MorphologyEN = OldMorphologyEN
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Grabs or reads one frame, runs the configured preprocessing and copies the result into
     ''' ImageViewer1.Image, which is returned. Callers therefore get the viewer's own image object.
     ''' ImageAt is used only in line-trigger mode: 0 or more selects that buffer index, and the
