@@ -89,23 +89,26 @@ Public Class PLCCoreTests
 
     <Fact>
     Public Sub InstructionLibrary()
-        ' A timer's output comes once its set value has run down in scans.
-        PLC.T(1).Tim(True, 5, TIM_Type._10ms, Module1.Dir._Sub)
-        For i = 1 To 5
-            Assert.False(PLC.T(1).Out)
+        ' The scan ticks every timer and restarts the edge slots, so it is held off meanwhile.
+        SyncLock PLC.MainSl
+            ' A timer's output comes once its set value has run down in scans.
+            PLC.T(1).Tim(True, 5, TIM_Type._10ms, Module1.Dir._Sub)
+            For i = 1 To 5
+                Assert.False(PLC.T(1).Out)
+                PLC.T(1).Ex(10)
+            Next
             PLC.T(1).Ex(10)
-        Next
-        PLC.T(1).Ex(10)
-        Assert.True(PLC.T(1).Out)
-        PLC.T(1).Tim(False, 5)
-        Assert.False(PLC.T(1).Out)
-        ' A counter counts rising edges to its set value.
-        PLC.C(2).EV = 0
-        For i = 1 To 3
-            PLC.CT(False, False, 2, 3, Module1.Dir._Add)
-            PLC.CT(True, False, 2, 3, Module1.Dir._Add)
-        Next
-        Assert.True(PLC.C(2).Out)
+            Assert.True(PLC.T(1).Out)
+            PLC.T(1).Tim(False, 5)
+            Assert.False(PLC.T(1).Out)
+            ' A counter counts rising edges to its set value.
+            PLC.C(2).EV = 0
+            For i = 1 To 3
+                PLC.CT(False, False, 2, 3, Module1.Dir._Add)
+                PLC.CT(True, False, 2, 3, Module1.Dir._Add)
+            Next
+            Assert.True(PLC.C(2).Out)
+        End SyncLock
         ' A rising edge is seen once.
         Dim temp As Boolean
         Assert.True(PLC.DF(True, temp))
