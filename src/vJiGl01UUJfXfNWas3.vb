@@ -1,6 +1,6 @@
 Namespace Global.vJiGl01UUJfXfNWas3
     ''' <summary>
-    ''' Lookup of the hidden strings left by the obfuscator (Io_db.6.vb, XTControler.5.vb). Their texts
+    ''' Lookup of the hidden strings left by the obfuscator (Io_db.DataRemarks.vb, XTControler.ArcMove.vb). Their texts
     ''' are not in this tree, so every lookup gives an empty string.
     ''' </summary>
     Public Class DyyVDbaRvM1YfIq9il
