@@ -1,5 +1,5 @@
 ''' <summary>
-''' Lookup of the hidden strings left by the obfuscator (NiCamera.6.vb). Their texts are not in
+''' Lookup of the hidden strings left by the obfuscator (NiCamera.ImageGrab.vb). Their texts are not in
 ''' this tree, so every lookup gives an empty string.
 ''' </summary>
 Friend NotInheritable Class LNG

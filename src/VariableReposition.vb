@@ -1,5 +1,5 @@
 ''' <summary>
-''' Lookup of the hidden strings left by the obfuscator (NiCamera.3.vb): it took an encoded text.
+''' Lookup of the hidden strings left by the obfuscator (NiCamera.DeviceInfo.vb): it took an encoded text.
 ''' Nothing is decoded, so every lookup gives an empty string.
 ''' </summary>
 Friend NotInheritable Class VariableReposition
