@@ -1,4 +1,4 @@
-' Stand-in for the string table cpp.CsCnCHhpp (exception messages used by XTControler.4.vb);
+' Stand-in for the string table cpp.CsCnCHhpp (exception messages used by XTControler.LineMove.vb);
 ' the texts are those given in the comments at the call sites.
 Namespace cpp
     Public Class CsCnCHhpp
