@@ -23,7 +23,7 @@ Partial Public Class Io_db
                     ' Blocks on the async query with .Result. Only the first page of 50 rows
                     ' matching Addr and the type key is fetched, and list(0) decides the label
                     ' when several rows match.
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(6060), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(6060), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         ' Only the English setting reads R_EN. Every other language value falls
                         ' back to R_CN.
@@ -38,9 +38,9 @@ Partial Public Class Io_db
                     ' tell a missing label from a blank one.
                     Return ""
                 ' Each branch below repeats the WX lookup and differs only in the type key passed
-                ' to KX0HrYNeb.
+                ' to Lookup.
                 Case Data_Type.WY
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(6098), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(6098), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -51,7 +51,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WR
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(13518), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(13518), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -62,7 +62,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WHR
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23020), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23020), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -73,7 +73,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WS
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23034), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23034), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -84,7 +84,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.WL
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23040), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23040), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -95,7 +95,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.DT
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23012), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23012), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -106,7 +106,7 @@ Partial Public Class Io_db
                     End If
                     Return ""
                 Case Data_Type.LW
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23046), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23046), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -118,7 +118,7 @@ Partial Public Class Io_db
                     Return ""
                 ' T_EV and T_SV share one type key, so both get the same label for a given Addr.
                 Case Data_Type.T_EV, Data_Type.T_SV
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23028), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23028), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -130,7 +130,7 @@ Partial Public Class Io_db
                     Return ""
                 ' C_EV and C_SV likewise share one type key.
                 Case Data_Type.C_EV, Data_Type.C_SV
-                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(23004), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
+                    Dim list As List(Of Io_row) = Me._repository.GetListAsync(Of Io_row)(Function(s) s.Addr = Addr AndAlso s.Type = HiddenStrings.StringTable.Lookup(23004), 0, 50, False, New Threading.CancellationToken).Result.Item1.OrderBy(Function(s) s.Addr).ToList
                     If list.Count > 0 Then
                         Select Case Language.SysLanguage
                             Case Language.LanguageEnum.英文
@@ -144,7 +144,7 @@ Partial Public Class Io_db
                     ' Axis labels come from the configuration file, not the database. The key is
                     ' the prefix followed by Addr, so Addr 3 reads the key ending in "3", with ""
                     ' as the default.
-                    Return GetINI(vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(102532) & Int(Addr), vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(20164), "", PLC.ConfigPath)
+                    Return GetINI(HiddenStrings.StringTable.Lookup(102532) & Int(Addr), HiddenStrings.StringTable.Lookup(20164), "", PLC.ConfigPath)
                 ' Types without a mapping get no label rather than an error.
                 Case Else
                     Return ""

@@ -3,7 +3,7 @@
 ''' this tree, so every lookup gives an empty string.
 ''' </summary>
 Friend NotInheritable Class LNG
-    Friend Shared Function KX0HrYNeb(Id As Integer) As String
+    Friend Shared Function Lookup(Id As Integer) As String
         Return String.Empty
     End Function
 End Class

@@ -489,7 +489,7 @@ Partial Public Class NiCamera
         Catch ex As Exception
             ' Only messages with this content mark a camera error and close the session. Any other
             ' failure is only reported.
-            If ex.Message.Contains(VariableReposition.I0i0II0ii("^0^QZsZZH")) Then
+            If ex.Message.Contains(VariableReposition.Decode("^0^QZsZZH")) Then
                 DisplayError(ex.Message, True)
             Else
                 DisplayError(ex.Message)
@@ -503,7 +503,7 @@ Partial Public Class NiCamera
     ''' </summary>
     Private Sub DisplayError(errorMessage As String, Optional ErrEn As Boolean = False)
 
-        ErrMsg = VariableReposition.I0i0II0ii("S`ecfacezc") & errorMessage
+        ErrMsg = VariableReposition.Decode("S`ecfacezc") & errorMessage
         CameraERR = ErrEn
         If Not IsNothing(session) And ErrEn Then
             Try

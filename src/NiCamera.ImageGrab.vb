@@ -459,9 +459,9 @@ nextSW:
                 ' The second DisplayError argument is 1 only when the message equals the second
                 ' listed text. Every other message, including the first listed one, gets 0.
                 Select Case ex.Message
-                    Case LNG.KX0HrYNeb(10768)
+                    Case LNG.Lookup(10768)
                         Me.DisplayError(ex.Message, 0)
-                    Case LNG.KX0HrYNeb(10791)
+                    Case LNG.Lookup(10791)
                         Me.DisplayError(ex.Message, 1)
                     Case Else
                         Me.DisplayError(ex.Message, 0)

@@ -3,7 +3,7 @@
 ''' Nothing is decoded, so every lookup gives an empty string.
 ''' </summary>
 Friend NotInheritable Class VariableReposition
-    Friend Shared Function I0i0II0ii(Encoded As String) As String
+    Friend Shared Function Decode(Encoded As String) As String
         Return String.Empty
     End Function
 End Class

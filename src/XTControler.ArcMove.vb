@@ -2,7 +2,7 @@ Imports CSharp_DotNet
 Imports System.Runtime.InteropServices
 Imports XT_MotionControler_Client_Lib
 Imports System.Threading.Thread
-Imports vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il
+Imports HiddenStrings.StringTable
 
 Partial Public Class XTControler
     ''' <summary>
@@ -30,7 +30,7 @@ Partial Public Class XTControler
         End If
 
         ' Here Vel <= 0 throws even under Simulation, unlike in the arc methods.
-        If Vel <= 0 Then Throw New ArgumentException(KX0HrYNeb(118986))
+        If Vel <= 0 Then Throw New ArgumentException(Lookup(118986))
 
 
         ' The move is issued only when this call reports Value1 = 0 and Value2 = 1. Any other pair
@@ -208,7 +208,7 @@ Partial Public Class XTControler
 
         ' With Simulation set, a non-positive Vel is not rejected and reaches Append_Arc_Center.
         If Vel <= 0 And Simulation = False Then
-            Throw New ArgumentException(KX0HrYNeb(119032))
+            Throw New ArgumentException(Lookup(119032))
         End If
         XT_Controler.GetThreadInsBufferRemainCount(iDMC, Value1, Value2)
         If Value2 <> 1 Or Value1 <> 0 Then
@@ -309,7 +309,7 @@ Partial Public Class XTControler
         End If
 
         If Vel <= 0 And Simulation = False Then
-            Throw New ArgumentException(KX0HrYNeb(119032))
+            Throw New ArgumentException(Lookup(119032))
         End If
         XT_Controler.GetThreadInsBufferRemainCount(iDMC, Value1, Value2)
         If Value2 <> 1 Or Value1 <> 0 Then
@@ -414,7 +414,7 @@ Partial Public Class XTControler
         End If
 
         If Vel <= 0 And Simulation = False Then
-            Throw New ArgumentException(KX0HrYNeb(119084))
+            Throw New ArgumentException(Lookup(119084))
         End If
         XT_Controler.GetThreadInsBufferRemainCount(iDMC, Value1, Value2)
         If Value2 <> 1 Or Value1 <> 0 Then
@@ -506,7 +506,7 @@ Partial Public Class XTControler
         End If
 
         If Vel <= 0 And Simulation = False Then
-            Throw New ArgumentException(KX0HrYNeb(119084))
+            Throw New ArgumentException(Lookup(119084))
         End If
         XT_Controler.GetThreadInsBufferRemainCount(iDMC, Value1, Value2)
         If Value2 <> 1 Or Value1 <> 0 Then
