@@ -151,13 +151,9 @@ Public Class SharedMemory
     ''' 共有メモリの消去
     ''' </summary>
     Public Sub ResetMemory()
-        If Environment.Is64BitProcess() = True Then
-            ' A zero header is the state DataExists reports as no data. This write is made without
-            ' taking Mu.
-            Marshal.WriteInt32(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
-        Else
-            Marshal.WriteInt32(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
-        End If
+        ' A zero header is the state DataExists reports as no data, on 64-bit and 32-bit alike.
+        ' This write is made without taking Mu.
+        Marshal.WriteInt32(SharePoint, 0) '初期状態を示す書込み完了フラグのセット
     End Sub
     ''' <summary>
     ''' 共有メモリ書込み完了の確認
