@@ -275,12 +275,13 @@ Public Class PLCLamp
 
     ''' <summary>
     ''' Handles MouseClick. User level and manual mode are enforced only through Enabled from
-    ''' Read, because a disabled control receives no mouse clicks.
+    ''' Read, because a disabled control receives no mouse clicks. Only the left button toggles;
+    ''' the right click that opens the editor leaves the bit as it is.
     ''' </summary>
-    Private Sub PLCLamp_Click(sender As Object, e As EventArgs) Handles Me.MouseClick
+    Private Sub PLCLamp_Click(sender As Object, e As MouseEventArgs) Handles Me.MouseClick
         ' EEnabled is checked again here. A click can arrive before the next Read has
         ' recomputed Enabled.
-        If EEnabled Then
+        If EEnabled AndAlso e.Button = MouseButtons.Left Then
             ' Axis_JOG_P, Axis_JOG_N and any type without a case are display only: clicking
             ' them neither changes nor logs anything.
             Select Case MyType

@@ -156,12 +156,12 @@ Partial Class PLCLamp1
         End Set
     End Property
     ''' <summary>
-    ''' MouseClick is raised for the left, right and middle buttons alike. Any click on an enabled
-    ''' lamp with EEnabled set therefore inverts the bit, including the middle click that opens the
-    ''' editor.
+    ''' MouseClick is raised for the left, right and middle buttons alike. Only a left click on an
+    ''' enabled lamp with EEnabled set inverts the bit, so the middle click that opens the editor
+    ''' leaves it as it is.
     ''' </summary>
-    Private Sub PLCLamp1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseClick
-        If EEnabled = True Then
+    Private Sub PLCLamp1_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
+        If EEnabled = True AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
             Select Case MyType
                 Case Bit_Type.X
                     ' The log text is built before the toggle, so it reads the current value and

@@ -234,24 +234,24 @@ Public Class PLCMultimodeButton
             Case _MulitiSetType.写入常数
                 ' The log line is built before the write, so it records the old register value
                 ' next to the new one.
-                AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyData1 * DecimalPlaces, ProgramNum)
-                ' DecimalPlaces works as a scale factor, not a count of digits. The register holds
-                ' the value times DecimalPlaces, so Data1 50 with DecimalPlaces 10 writes 500.
+                AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyData1 * 10 ^ DecimalPlaces, ProgramNum)
+                ' DecimalPlaces is a count of digits. The register holds the value times
+                ' 10 ^ DecimalPlaces, so Data1 50 with DecimalPlaces 1 writes 500.
                 ' This mode does not change Myvalue; the next Read picks up the new register
                 ' value.
-                DT(Addr).U = MyData1 * DecimalPlaces
+                DT(Addr).U = MyData1 * 10 ^ DecimalPlaces
             Case _MulitiSetType.递加
                 ' The comparison is strict, so a step that would reach or pass MaxNum writes
                 ' MaxNum instead. Example: value 95, Data1 10, MaxNum 100 gives 100, not 105.
                 If MyMax > (Myvalue + MyData1) Then
-                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue + MyData1) * DecimalPlaces, ProgramNum)
+                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue + MyData1) * 10 ^ DecimalPlaces, ProgramNum)
                     ' Myvalue is updated after the write so the next press steps from the value
                     ' just written.
-                    DT(Addr).U = (Myvalue + MyData1) * DecimalPlaces
+                    DT(Addr).U = (Myvalue + MyData1) * 10 ^ DecimalPlaces
                     Myvalue = Myvalue + MyData1
                 Else
-                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMax * DecimalPlaces, ProgramNum)
-                    DT(Addr).U = MyMax * DecimalPlaces
+                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMax * 10 ^ DecimalPlaces, ProgramNum)
+                    DT(Addr).U = MyMax * 10 ^ DecimalPlaces
                     Myvalue = MyMax
                 End If
             Case _MulitiSetType.递减
@@ -259,12 +259,12 @@ Public Class PLCMultimodeButton
                 ' evaluated below zero. Because the comparison is strict, a step landing exactly
                 ' on MinNum goes to the clamp branch, which writes the same value.
                 If Myvalue >= MyData1 AndAlso MyMin < (Myvalue - MyData1) Then
-                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue - MyData1) * DecimalPlaces, ProgramNum)
-                    DT(Addr).U = (Myvalue - MyData1) * DecimalPlaces
+                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue - MyData1) * 10 ^ DecimalPlaces, ProgramNum)
+                    DT(Addr).U = (Myvalue - MyData1) * 10 ^ DecimalPlaces
                     Myvalue = Myvalue - MyData1
                 Else
-                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMin * DecimalPlaces, ProgramNum)
-                    DT(Addr).U = MyMin * DecimalPlaces
+                    AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMin * 10 ^ DecimalPlaces, ProgramNum)
+                    DT(Addr).U = MyMin * 10 ^ DecimalPlaces
                     Myvalue = MyMin
                 End If
         End Select
@@ -287,12 +287,12 @@ Public Class PLCMultimodeButton
                     ' One step is written at once. Timer1 then waits Lag seconds before Timer2
                     ' starts repeating.
                     If MyMax > (Myvalue + MyData1) Then
-                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue + MyData1) * DecimalPlaces, ProgramNum)
-                        DT(Addr).U = (Myvalue + MyData1) * DecimalPlaces
+                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue + MyData1) * 10 ^ DecimalPlaces, ProgramNum)
+                        DT(Addr).U = (Myvalue + MyData1) * 10 ^ DecimalPlaces
                         Myvalue = Myvalue + MyData1
                     Else
-                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMax * DecimalPlaces, ProgramNum)
-                        DT(Addr).U = MyMax * DecimalPlaces
+                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMax * 10 ^ DecimalPlaces, ProgramNum)
+                        DT(Addr).U = MyMax * 10 ^ DecimalPlaces
                         Myvalue = MyMax
                     End If
 
@@ -303,12 +303,12 @@ Public Class PLCMultimodeButton
                     Timer1.Start()
                 Case _MulitiSetType.按住时递减
                     If Myvalue >= MyData1 AndAlso MyMin < (Myvalue - MyData1) Then
-                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue - MyData1) * DecimalPlaces, ProgramNum)
-                        DT(Addr).U = (Myvalue - MyData1) * DecimalPlaces
+                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & (Myvalue - MyData1) * 10 ^ DecimalPlaces, ProgramNum)
+                        DT(Addr).U = (Myvalue - MyData1) * 10 ^ DecimalPlaces
                         Myvalue = Myvalue - MyData1
                     Else
-                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMin * DecimalPlaces, ProgramNum)
-                        DT(Addr).U = MyMin * DecimalPlaces
+                        AddLog(LoginName & "将地址[" & LogName & "]" & Addr & "的值由" & DT(Addr).U & "设置为" & MyMin * 10 ^ DecimalPlaces, ProgramNum)
+                        DT(Addr).U = MyMin * 10 ^ DecimalPlaces
                         Myvalue = MyMin
                     End If
 
@@ -389,23 +389,23 @@ Public Class PLCMultimodeButton
         Select Case MySetType
             Case _MulitiSetType.按住时递加
                 If MyMax > (Myvalue + MyData1) Then
-                    DT(Addr).U = (Myvalue + MyData1) * DecimalPlaces
+                    DT(Addr).U = (Myvalue + MyData1) * 10 ^ DecimalPlaces
                     Myvalue = Myvalue + MyData1
                     Timer2.Start()
                 Else
                     ' At the limit the hold keeps rewriting MaxNum on every interval.
-                    DT(Addr).U = MyMax * DecimalPlaces
+                    DT(Addr).U = MyMax * 10 ^ DecimalPlaces
                     Myvalue = MyMax
                     Timer2.Start()
                 End If
 
             Case _MulitiSetType.按住时递减
                 If Myvalue >= MyData1 AndAlso MyMin < (Myvalue - MyData1) Then
-                    DT(Addr).U = (Myvalue - MyData1) * DecimalPlaces
+                    DT(Addr).U = (Myvalue - MyData1) * 10 ^ DecimalPlaces
                     Myvalue = Myvalue - MyData1
                     Timer2.Start()
                 Else
-                    DT(Addr).U = MyMin * DecimalPlaces
+                    DT(Addr).U = MyMin * 10 ^ DecimalPlaces
                     Myvalue = MyMin
                     Timer2.Start()
                 End If
@@ -416,22 +416,22 @@ Public Class PLCMultimodeButton
                 ' starting at 0 gives 4, 8, 10, 6, 2, 0, 4 and so on.
                 If temp = False Then
                     If MyMax > (Myvalue + MyData1) Then
-                        DT(Addr).U = (Myvalue + MyData1) * DecimalPlaces
+                        DT(Addr).U = (Myvalue + MyData1) * 10 ^ DecimalPlaces
                         Myvalue = Myvalue + MyData1
                         Timer2.Start()
                     Else
-                        DT(Addr).U = MyMax * DecimalPlaces
+                        DT(Addr).U = MyMax * 10 ^ DecimalPlaces
                         Myvalue = MyMax
                         temp = True
                         Timer2.Start()
                     End If
                 Else
                     If Myvalue >= MyData1 AndAlso MyMin < (Myvalue - MyData1) Then
-                        DT(Addr).U = (Myvalue - MyData1) * DecimalPlaces
+                        DT(Addr).U = (Myvalue - MyData1) * 10 ^ DecimalPlaces
                         Myvalue = Myvalue - MyData1
                         Timer2.Start()
                     Else
-                        DT(Addr).U = MyMin * DecimalPlaces
+                        DT(Addr).U = MyMin * 10 ^ DecimalPlaces
                         Myvalue = MyMin
                         temp = False
                         Timer2.Start()
@@ -451,17 +451,17 @@ Public Class PLCMultimodeButton
             ' Nothing here changes while PLCRun is False.
             Me.Enabled = (PLC.Manual(MyManualNum) Or man = False) And MyEnabled And (User >= MyUser)
             ' Read also writes back to the register. A register value outside MinNum..MaxNum after
-            ' scaling is pulled to the nearest limit in the PLC itself. Example: DecimalPlaces 10,
+            ' scaling is pulled to the nearest limit in the PLC itself. Example: DecimalPlaces 1,
             ' MaxNum 100, register 1230 reads as 123 and is rewritten to 1000.
-            If DT(Myaddr).U / DecimalPlaces > MyMax Then
-                DT(Myaddr).U = MyMax * DecimalPlaces
+            If DT(Myaddr).U / 10 ^ DecimalPlaces > MyMax Then
+                DT(Myaddr).U = MyMax * 10 ^ DecimalPlaces
             End If
-            If DT(Myaddr).U / DecimalPlaces < MyMin Then
-                DT(Myaddr).U = MyMin * DecimalPlaces
+            If DT(Myaddr).U / 10 ^ DecimalPlaces < MyMin Then
+                DT(Myaddr).U = MyMin * 10 ^ DecimalPlaces
             End If
             ' Myvalue is the base for every step in every mode. Steps made between two Read calls
             ' build on this cached value, not on the live register.
-            Myvalue = DT(Myaddr).U / DecimalPlaces
+            Myvalue = DT(Myaddr).U / 10 ^ DecimalPlaces
         End If
     End Sub
 

@@ -35,6 +35,11 @@ Public Class ControlsTests
         Assert.True(Logged(Log_db.LogType.PLC, "LampT"))
         Raise(Lamp, "OnMouseClick")
         Assert.False(PLC.R(30.05))
+        ' Only the left button toggles: the editors' middle and right clicks do not.
+        Raise(Lamp, "OnMouseClick", MouseButtons.Middle)
+        Assert.False(PLC.R(30.05))
+        Raise(New PLCLamp With {.Type = Bit_Type.R, .Addr = 30.05}, "OnMouseClick", MouseButtons.Right)
+        Assert.False(PLC.R(30.05))
         Answer(Function(f) TypeOf f Is RemarksEditForm, Sub(f)
                                                             With CType(f, RemarksEditForm)
                                                                 .Remarks = "夹紧" : .Explain = "夹紧气缸" : .DialogResult = DialogResult.OK
@@ -44,10 +49,13 @@ Public Class ControlsTests
         Assert.Equal("夹紧", PLC.IO_db.Remarks(Bit_Type.R, 30.05))
         ' A lamp on a timer's SV1 bit shows that bit.
         Dim Timer As New PLCLamp With {.Type = Bit_Type.TS1, .Addr = 12.03}
+        Dim Timer1 As New PLCLamp1 With {.Type = Bit_Type.TS1, .Addr = 12.03, .OnShowText = "SV1"}
         PLC.T_SV1_Bit(12.03) = True
         Timer.Read()
+        Timer1.Read()
         PLC.T_SV1_Bit(12.03) = False
         Assert.True(Timer.Checked)
+        Assert.Equal("SV1", Timer1.Text)
     End Sub
 
     <Fact>
@@ -119,9 +127,14 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub MultimodeButtonWritesItsConstantStepsAndRepeatsWhileHeld()
-        Dim Btn As New PLCMultimodeButton With {.Addr = 63, .DecimalPlaces = 1, .SetType = _MulitiSetType.写入常数, .Data1 = 42}
+        Dim Btn As New PLCMultimodeButton With {.Addr = 63, .SetType = _MulitiSetType.写入常数, .Data1 = 42}
         Raise(Btn, "OnClick")
         Assert.Equal(42US, PLC.DT(63).U)
+        ' One decimal place: the register holds ten times the value.
+        Btn.DecimalPlaces = 1
+        Raise(Btn, "OnClick")
+        Assert.Equal(420US, PLC.DT(63).U)
+        Btn.DecimalPlaces = 0
         PLC.DT(63).U = 95
         Btn.SetType = _MulitiSetType.递加
         Btn.Data1 = 10
@@ -196,7 +209,7 @@ Public Class ControlsTests
         Assert.Equal(100US, PLC.T(41).SV)
         Assert.Equal(10D, Spin.Value)
         ' A step down stops at MinNum.
-        Dim Btn As New PLCMultimodeButton With {.Addr = 63, .DecimalPlaces = 1, .SetType = _MulitiSetType.递减, .Data1 = 10, .MinNum = 5}
+        Dim Btn As New PLCMultimodeButton With {.Addr = 63, .SetType = _MulitiSetType.递减, .Data1 = 10, .MinNum = 5}
         PLC.DT(63).U = 12
         Btn.Read()
         Raise(Btn, "OnClick")
