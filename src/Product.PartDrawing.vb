@@ -133,7 +133,7 @@ Partial Public Class Product
         ' binding source lists rows in table order.
         If PrescriptionBindingSource.Position >= 0 Then
             Checked(PrescriptionBindingSource.Position)
-            If (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") Is DBNull.Value) Or (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") = "False") Then
+            If (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") Is DBNull.Value) OrElse (Me.ProductDataSet.prescription.Rows(PrescriptionBindingSource.Position)("Name") = "False") Then
                 加载.EEnabled = False
                 删除.EEnabled = False
             Else

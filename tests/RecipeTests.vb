@@ -104,6 +104,11 @@ Public Class RecipeTests
         Assert.Equal({"确定是否要删除当前产品:40 ?"}, Dialogs.Run(AddressOf P.删除.PerformClick))
         PLC.DT(P.Addr).S = Current
         Assert.Equal({Product.EmptyName, ""}, {P.GetName(40), P.GetProductID(40)})
+        ' A slot whose name is null is selected with load and delete off.
+        P.ProductDataSet.prescription.Rows(42)("Name") = DBNull.Value
+        P.PrescriptionBindingSource.Position = 42
+        Assert.False(P.加载.EEnabled OrElse P.删除.EEnabled)
+        P.ProductDataSet.prescription.Rows(42)("Name") = Product.EmptyName
     End Sub
 
     <Fact>
