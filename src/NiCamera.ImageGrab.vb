@@ -75,8 +75,8 @@ Partial Public Class NiCamera
                                     StopAcquisition()
                                 Case TriggerMode And TriggerSource = TriggerSourceType.Software
 ' Software trigger gets at most three attempts, 1 ms apart. A failed trigger and a failed
-' GetNextImage each count as one attempt. After the third failure the case ends with ImageBuffer
-' unchanged, so the previous frame goes through the processing below.
+' GetNextImage each count as one attempt. After the third failure the viewer's image is returned
+' as it is, with ImageComplete left False.
 nextSW:
                                     If (ExecuteTrigger()) Then
                                         Try
@@ -97,6 +97,7 @@ nextSW:
                                         Thread.Sleep(1)
                                         GoTo nextSW
                                     End If
+                                    Return ImageViewer1.Image
                                 ' BufferCount records the requested buffer index here. The other
                                 ' acquisition modes reset it to 0.
                                 Case ImageAt >= 0 And TriggerMode And TriggerSource = TriggerSourceType.Line

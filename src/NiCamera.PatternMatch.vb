@@ -208,8 +208,11 @@ Partial Class NiCamera
         Public Shared Function NiImage2HObject(Image As VisionImage) As HObject
             Dim xxx1 As New HObject
             Dim _HImage As New HObject
+            ' The pixel array is pinned until Finally, so it stays in place while GenImage1 reads it.
+            Dim Pinned As GCHandle
             Try
-                Dim val2 As IntPtr = Marshal.UnsafeAddrOfPinnedArrayElement(Image.ImageToArray.U8, 0)
+                Pinned = GCHandle.Alloc(Image.ImageToArray.U8, GCHandleType.Pinned)
+                Dim val2 As IntPtr = Pinned.AddrOfPinnedObject
                 ' The "byte" pixel type expects an 8-bit image.
                 HOperatorSet.GenImage1(xxx1, "byte", CType(Image.Width, HTuple), CType(Image.Height, HTuple), val2)
                 _HImage = New HImage(xxx1)
@@ -219,6 +222,7 @@ Partial Class NiCamera
             Catch ex As Exception
                 Return _HImage.Clone
             Finally
+                If Pinned.IsAllocated Then Pinned.Free()
                 If Not IsNothing(xxx1) Then
                     xxx1.Dispose()
                 End If
@@ -271,39 +275,40 @@ Partial Class NiCamera
         Public MorphologyEN As Boolean
         Public DefaultEN As Boolean
         Public Function GetString() As String
-            ' Each field is written as a label followed by its value, separated by spaces.
+            ' Each field is written as its "Label:" followed by its value, after the tool's name
+            ' and separated by tabs, in the order that SetObj reads them by position.
             ' Booleans are written as 0 or 1, because CInt(True) is -1.
-            Return "X偏移 " & X_Offset &
-                " Y偏移 " & Y_Offset &
-                " 分数 " & MinScore &
-                " 旋转角度 " & RotationAngleRange &
-                " 比例范围 " & ScaleRange &
-                " sNum " & SearchNum &
-                " Thresh " & Threshold &
-                " Contrast " & Size &
-                " MinLength " & MinLength &
-                " Contrast " & Contrast &
-                " Strategy " & Strategy &
-                " SubPixel " & Math.Abs(CInt(SubPixelAccuracy)) &
-                " Search_Top " & Search_Top &
-                " Search_Left " & Search_Left &
-                " Search_Width " & Search_Width &
-                " Search_High " & Search_High &
-                " Exposure " & Exposure &
-                " Gamma " & Gamma &
-                " Gain " & Gain &
-                " ErEN " & Math.Abs(CInt(ErEN)) &
-                " MorphologyEN " & Math.Abs(CInt(MorphologyEN)) &
-                " DefaultEN " & Math.Abs(CInt(DefaultEN))
+            Return "几何匹配" & vbTab & "X_Offset:" & X_Offset &
+                vbTab & "Y_Offset:" & Y_Offset &
+                vbTab & "MinScore:" & MinScore &
+                vbTab & "RotationAngleRange:" & RotationAngleRange &
+                vbTab & "ScaleRange:" & ScaleRange &
+                vbTab & "SearchNum:" & SearchNum &
+                vbTab & "Threshold:" & Threshold &
+                vbTab & "Size:" & Size &
+                vbTab & "MinLength:" & MinLength &
+                vbTab & "Contrast:" & Contrast &
+                vbTab & "Strategy:" & Strategy &
+                vbTab & "SubPixelAccuracy:" & Math.Abs(CInt(SubPixelAccuracy)) &
+                vbTab & "Search_Top:" & Search_Top &
+                vbTab & "Search_Left:" & Search_Left &
+                vbTab & "Search_Width:" & Search_Width &
+                vbTab & "Search_High:" & Search_High &
+                vbTab & "Exposure:" & Exposure &
+                vbTab & "Gamma:" & Gamma &
+                vbTab & "Gain:" & Gain &
+                vbTab & "ErEN:" & Math.Abs(CInt(ErEN)) &
+                vbTab & "MorphologyEN:" & Math.Abs(CInt(MorphologyEN)) &
+                vbTab & "DefaultEN:" & Math.Abs(CInt(DefaultEN))
         End Function
         ''' <returns>返回是否成功</returns>
         Public Function SetObj(Str As String) As Boolean
-            ' The text is split on single spaces, so a doubled space adds an empty token and
-            ' changes the count.
-            Dim Datas() As String = Split(Str, " ")
+            ' The text is split on tabs, so a doubled tab adds an empty token and changes the
+            ' count.
+            Dim Datas() As String = Split(Str, vbTab)
             If Datas.Count > 0 Then
                 Select Case Datas(0)
-                    Case "X偏移"
+                    Case "几何匹配"
                         ' Anything other than exactly 23 tokens returns False with no field
                         ' changed. Text that does not convert throws, leaving the fields before it
                         ' already set.
@@ -328,7 +333,7 @@ Partial Class NiCamera
                             Gamma = CDbl(Datas(18).Remove(0, 6))
                             Gain = CInt(Datas(19).Remove(0, 5))
                             ErEN = CInt(Datas(20).Remove(0, 5))
-                            MorphologyEN = CInt(Datas(21).Remove(0, 6))
+                            MorphologyEN = CInt(Datas(21).Remove(0, 13))
                             DefaultEN = CInt(Datas(22).Remove(0, 10))
                             Return True
                         End If

@@ -408,7 +408,7 @@ Partial Public Class NiCamera
             Dim strs() As String = Split(Str, vbTab)
             If strs.Count > 0 Then
                 Select Case strs(0)
-                    Case NiCamera.NI_Type.查找直线.ToString
+                    Case "寻找直线"
                         ' 19 fields are the type name plus the 18 values that GetString writes.
                         If strs.Count = 19 Then
                             ' Each field drops a fixed number of leading characters before its
@@ -451,13 +451,12 @@ Partial Public Class NiCamera
             End If
         End Function
         ''' <summary>
-        ''' The text starts with a tab, so field 0 is empty unless the type name is put in front.
-        ''' SetObj needs that name in field 0.
+        ''' The text starts with the tool's name, which SetObj needs in field 0.
         ''' </summary>
         Public Function GetString() As String
             ' CInt(True) is -1 in VB, so Math.Abs writes switches as 1 or 0. CStr writes each enum
             ' as its number.
-            Return vbTab & "X:" & CStr(Me.X) & vbTab & "Y:" & CStr(Me.Y) & vbTab &
+            Return "寻找直线" & vbTab & "X:" & CStr(Me.X) & vbTab & "Y:" & CStr(Me.Y) & vbTab &
                 "宽:" & CStr(Me.Width) & vbTab & "高:" & CStr(Me.Height) & vbTab &
                 "角度:" & CStr(Me.Angle) & vbTab & "极性:" & CStr(Me.Polarity) & vbTab &
                 "阀值:" & CStr(Me.Threshold) & vbTab & "核大小:" & CStr(Me.KernelSize) & vbTab &

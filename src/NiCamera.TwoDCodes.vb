@@ -164,7 +164,7 @@ Partial Public Class NiCamera
                             ' CInt of any non-zero number becomes True when assigned to a Boolean,
                             ' so "1" and "-1" both enable the flag.
                             ErEN = CInt(TMP(12).Remove(0, 5))
-                            MorphologyEN = CInt(TMP(13).Remove(0, 6))
+                            MorphologyEN = CInt(TMP(13).Remove(0, 13))
                             DefaultEN = CInt(TMP(14).Remove(0, 10))
                             Return True
                         Else
@@ -178,24 +178,24 @@ Partial Public Class NiCamera
             End If
         End Function
         ''' <summary>
-        ''' The output has no type tag and uses short labels such as "PI:", so SetObj's tag check
-        ''' and label lengths do not match this layout.
+        ''' Writes the tag and the labels that SetObj cuts off, in the order it reads them.
         ''' </summary>
         Public Function GetString() As String
-            Return "PI:" & Dimensions & vbTab &
-            "Po:" & Polarity & vbTab &
-            "Mo:" & ModelType & vbTab &
-            "Ed:" & EdgeThreshold & vbTab &
-            "ST:" & Search_Top & vbTab &
-            "SL:" & Search_Left & vbTab &
-            "SW:" & Search_Width & vbTab &
-            "SH:" & Search_High & vbTab &
-            "Ex:" & Exposure & vbTab &
-            "G:" & Gamma & vbTab &
-            "Ga:" & Gain & vbTab &
-            "ER:" & Math.Abs(CInt(ErEN)) & vbTab &
-            "MP:" & Math.Abs(CInt(MorphologyEN)) & vbTab &
-            "DE:" & Math.Abs(CInt(DefaultEN))
+            Return "NI_QRCode" & vbTab &
+            "Dimensions:" & Dimensions & vbTab &
+            "Polarity:" & Polarity & vbTab &
+            "ModelType:" & ModelType & vbTab &
+            "EdgeThreshold:" & EdgeThreshold & vbTab &
+            "Search_Top:" & Search_Top & vbTab &
+            "Search_Left:" & Search_Left & vbTab &
+            "Search_Width:" & Search_Width & vbTab &
+            "Search_High:" & Search_High & vbTab &
+            "Exposure:" & Exposure & vbTab &
+            "Gamma:" & Gamma & vbTab &
+            "Gain:" & Gain & vbTab &
+            "ErEN:" & Math.Abs(CInt(ErEN)) & vbTab &
+            "MorphologyEN:" & Math.Abs(CInt(MorphologyEN)) & vbTab &
+            "DefaultEN:" & Math.Abs(CInt(DefaultEN))
         End Function
         Friend Function Run(ByVal Num As Integer, ByRef Camera As NiCamera) As NICamera_ERR
             Dim qrReport As New QRReport()
@@ -286,7 +286,7 @@ Partial Public Class NiCamera
                             Gamma = CDbl(TMP(6).Remove(0, 6))
                             Gain = CInt(TMP(7).Remove(0, 5))
                             ErEN = CInt(TMP(8).Remove(0, 5))
-                            MorphologyEN = CInt(TMP(9).Remove(0, 6))
+                            MorphologyEN = CInt(TMP(9).Remove(0, 13))
                             DefaultEN = CInt(TMP(10).Remove(0, 10))
                             Return True
                         Else
@@ -300,19 +300,20 @@ Partial Public Class NiCamera
             End If
         End Function
         ''' <summary>
-        ''' Like the QR version, this output has no "NI_PDF417" tag in front of the fields.
+        ''' Like the QR version, this writes the tag and the labels that SetObj cuts off.
         ''' </summary>
         Public Function GetString() As String
-            Return "ST:" & Search_Top & vbTab &
-            "SL:" & Search_Left & vbTab &
-            "SW:" & Search_Width & vbTab &
-            "SH:" & Search_High & vbTab &
-            "Ex:" & Exposure & vbTab &
-            "G:" & Gamma & vbTab &
-            "Ga:" & Gain & vbTab &
-            "ER:" & Math.Abs(CInt(ErEN)) & vbTab &
-            "MP:" & Math.Abs(CInt(MorphologyEN)) & vbTab &
-            "DE:" & Math.Abs(CInt(DefaultEN))
+            Return "NI_PDF417" & vbTab &
+            "Search_Top:" & Search_Top & vbTab &
+            "Search_Left:" & Search_Left & vbTab &
+            "Search_Width:" & Search_Width & vbTab &
+            "Search_High:" & Search_High & vbTab &
+            "Exposure:" & Exposure & vbTab &
+            "Gamma:" & Gamma & vbTab &
+            "Gain:" & Gain & vbTab &
+            "ErEN:" & Math.Abs(CInt(ErEN)) & vbTab &
+            "MorphologyEN:" & Math.Abs(CInt(MorphologyEN)) & vbTab &
+            "DefaultEN:" & Math.Abs(CInt(DefaultEN))
         End Function
         Friend Function Run(ByVal Num As Integer, ByRef Camera As NiCamera) As NICamera_ERR
             Dim brReport As New Collection(Of Pdf417Report)

@@ -201,6 +201,24 @@ Public Class VisionTests
     End Sub
 
     <Fact>
+    Public Sub SoftwareTriggerThatFailsThreeTimesGivesNoCompleteImage()
+        ImaqdxSystem.AddCamera("CAM2", C.TestImage.ToArray)
+        Dim B As New NiCamera(2)
+        B.Open(NiCamera.Type.CSRAY, "CAM2")
+        Dim Host As New Form
+        Host.Controls.Add(B)
+        Forms.Add(Host)
+        B.TriggerMode = True
+        B.TriggerSource = NiCamera.TriggerSourceType.Software
+        Dim Complete = Function() CBool(GetType(NiCamera).GetProperty("ImageComplete", BF).GetValue(B))
+        B.GetImage()
+        Assert.True(Complete())
+        B.session.Attributes(B.session.Attributes.IndexOf("TriggerSoftware")).Writable = False
+        B.GetImage()
+        Assert.False(Complete())
+    End Sub
+
+    <Fact>
     Public Sub NIFormLearnsATemplateFromAnROISavesItAndReopensWithItAndTriggers()
         C.TestImageID = 2
         C.GetImage(-1)
@@ -253,6 +271,15 @@ Public Class VisionTests
         Dim Tool = NiCamera.NI_GetStr(GetType(NIForm).GetField("NI_EdgeTool", BF).GetValue(f))
         Assert.StartsWith("边缘定位" & vbTab & "X_Start:10" & vbTab & "Y_Start:20" & vbTab & "X_End:110" & vbTab & "Y_End:25" & vbTab & "MinimumThreshold:35", Tool)
         Assert.Contains("ErEN:1", Tool)
+        ' A geometric, straight-edge, QR or PDF417 tool's text reads back as the same tool.
+        Dim Geometric As New NiCamera.NI_Geometric With {.MinScore = 70, .Search_High = 40, .MorphologyEN = True}
+        Assert.Equal(Geometric, NiCamera.NI_SetStr(NiCamera.NI_GetStr(Geometric)))
+        Dim Edge As New NiCamera.NI_FindStraightEdge With {.Threshold = 30, .MorphologyEN = True}
+        Assert.Equal(Edge, NiCamera.NI_SetStr(NiCamera.NI_GetStr(Edge)))
+        Dim QR As New NiCamera.NI_QRCode With {.EdgeThreshold = 30, .MorphologyEN = True}, QRBack As NiCamera.NI_QRCode
+        Assert.True(QRBack.SetObj(QR.GetString) AndAlso QRBack.Equals(QR))
+        Dim Pdf As New NiCamera.NI_PDF417Barcode With {.Search_High = 40, .MorphologyEN = True}, PdfBack As NiCamera.NI_PDF417Barcode
+        Assert.True(PdfBack.SetObj(Pdf.GetString) AndAlso PdfBack.Equals(Pdf))
     End Sub
 
     ''' <summary>A manual entry request as the camera's timer serves it: CCDForm, answered by Reply.</summary>
