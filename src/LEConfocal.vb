@@ -246,13 +246,21 @@ Public Class LEConfocal
                 If mRstData.Length < AverageCount Then
                     ReDim mRstData(AverageCount - 1)
                 End If
-                LEConfocalDLL.LE_StartGetValues(mRstData, rAverageCount, m_hDevice, TempChannel)
+                If LEConfocalDLL.LE_StartGetValues(mRstData, rAverageCount, m_hDevice, TempChannel) <> 1 Then
+                    Value = 0
+                    Return False
+                End If
                 Dim rt As Integer = 0
-                ' The loop ends only when the device reports at least the requested number of
-                ' captured points.
+                Dim Waited As Stopwatch = Stopwatch.StartNew
+                ' The loop ends when the device reports at least the requested number of captured
+                ' points. A failed count read, or no full capture within one second plus one
+                ' millisecond per point, gives False.
                 Do While rt < rAverageCount
                     Threading.Thread.Sleep(1)
-                    LEConfocalDLL.LE_GetCapturedPoints(rt, m_hDevice, TempChannel)
+                    If LEConfocalDLL.LE_GetCapturedPoints(rt, m_hDevice, TempChannel) <> 1 OrElse Waited.ElapsedMilliseconds > 1000 + rAverageCount Then
+                        Value = 0
+                        Return False
+                    End If
                 Loop
                 '求平均得到最终值
                 For i As Integer = 0 To rAverageCount - 1

@@ -159,7 +159,7 @@ Public Class ModbusRTU
     ''' <summary>
     ''' Compares only the station address and the function code. A Modbus exception reply carries
     ''' the function code with its high bit set, so it fails here. A reply shorter than two bytes
-    ''' throws, and the callers' Catch turns that into an alarm.
+    ''' would throw, so every caller waits for at least two.
     ''' </summary>
     Private Function Check(request As Byte(), response As Byte()) As Boolean
         Dim [return] As Boolean
@@ -413,7 +413,7 @@ Public Class ModbusRTU
                 Call SendDataMethod(msg)
 
                 For i As Integer = 0 To 999
-                    If BytesToRead > 0 Then
+                    If BytesToRead > 1 Then
                         Dim outRead(BytesToRead - 1) As Byte
 
                         Read(outRead, 0, outRead.Length)
@@ -453,7 +453,7 @@ Public Class ModbusRTU
                 Call SendDataMethod(msg)
 
                 For i As Integer = 0 To 999
-                    If BytesToRead > 0 Then
+                    If BytesToRead > 1 Then
                         Dim outRead(BytesToRead - 1) As Byte
 
                         Read(outRead, 0, outRead.Length)
@@ -492,7 +492,7 @@ Public Class ModbusRTU
                 Call SendDataMethod(msg)
 
                 For i As Integer = 0 To 999
-                    If BytesToRead > 0 Then
+                    If BytesToRead > 1 Then
                         Dim outRead(BytesToRead - 1) As Byte
 
                         Read(outRead, 0, outRead.Length)

@@ -125,7 +125,7 @@ Public Class RS485
     ''' <summary>
     ''' 0 means free, 1 means held by an exchange.
     ''' </summary>
-    Public Shared Property Busy As Integer
+    Public Shared Busy As Integer
 
     '是否报警
     Public Shared Property ALM As Boolean
@@ -366,9 +366,9 @@ Public Class RS485
     End Function
 
     ''' <summary>
-    ''' After the first 7 characters, Type True takes 4 hex digits and Type False takes 8. Remove
-    ''' throws on a reply that is too short; the caller's Catch turns that into ALM = True and
-    ''' False.
+    ''' After the first 7 characters of a two-word reply, Type True takes 4 hex digits and Type
+    ''' False takes 8. Remove throws on a reply that is too short; the caller's Catch turns that
+    ''' into ALM = True and False.
     ''' </summary>
     Private Shared Function CRC_IN(Str As String, ByRef Data As Integer, Type As Boolean) As Boolean
 
@@ -452,10 +452,10 @@ Public Class RS485
             If Command_Str(2).Length < 2 Then Command_Str(2) = "0" & Command_Str(2)
             Command_Str(3) = Hex(Command Mod &H100S)
             If Command_Str(3).Length < 2 Then Command_Str(3) = "0" & Command_Str(3)
-            ' Two one-digit fields. They add 0 and 1 to the checksum, the same as a single byte
-            ' 01, and they join to "01" in the frame.
+            ' Two one-digit fields. They add 0 and 2 to the checksum, the same as a single byte
+            ' 02, and they join to "02" in the frame: two words, which both Types parse.
             Command_Str(4) = "0"
-            Command_Str(5) = "1"
+            Command_Str(5) = "2"
 
             CRC_Str = CRC(Command_Str)
 
@@ -521,8 +521,7 @@ Public Class RS485
             Command_Str(3) = Hex(Command Mod &H100S)
             If Command_Str(3).Length < 2 Then Command_Str(3) = "0" & Command_Str(3)
             Command_Str(4) = "0"
-            ' Same frame as the other overload but ending in "02". The reply is parsed with Type
-            ' True.
+            ' Same frame as the other overload. The reply is parsed with Type True.
             Command_Str(5) = "2"
 
             CRC_Str = CRC(Command_Str)

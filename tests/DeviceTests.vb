@@ -129,6 +129,16 @@ Public Class DeviceTests
             m.Alarm = False
             Assert.Empty(m.ReadHoldingRegisters(1, 0, 1))
             Assert.False(m.Alarm)
+            ' A write's echo that arrives in two pieces is still a success.
+            s.DiscardInBuffer()
+            Dim Echo = Task.Run(Sub()
+                                    Dim n = 0
+                                    Do While n < 8 : n += s.Read(Sent, n, 8 - n) : Loop
+                                    s.Write(Sent, 0, 1) : Threading.Thread.Sleep(100) : s.Write(Sent, 1, 7)
+                                End Sub)
+            Assert.True(m.WriteSingleRegister(1, 0, 5))
+            Echo.Wait()
+            Assert.False(m.Alarm)
             m.Close()
         End Using
     End Sub
@@ -205,6 +215,10 @@ Public Class DeviceTests
     Public Sub RS485ScreenShowsAndSetsTheTemperatureControllers()
         Dim r = PLC.RS485, Dtc = Rig.Bus.Controllers(1)
         Assert.True(Until(Function() r.PV(0) = 253 AndAlso r.SV(0) = 300 AndAlso r.PV(1) = 180 AndAlso r.SV(1) = 200))
+        ' A word, and two words with the second first.
+        Dim v As Integer
+        Assert.True(r.Read_Data(1, &H1000, v, True) AndAlso v = 253)
+        Assert.True(r.Read_Data(1, &H1000, v, False) AndAlso v = (300 << 16 Or 253))
         Dim f As New RS485Form
         f.Show()
         Try
@@ -411,6 +425,10 @@ Public Class DeviceTests
         LightEConfocal.LEConfocalDLL.SimulatedValues = {1500.0, 2500.0}
         Dim v As Double
         Assert.True(PLC.Confocal.OpenState AndAlso PLC.Confocal.GetValue(2, v) AndAlso v = 2)
+        ' A capture the device refuses is no value, not the last one.
+        LightEConfocal.LEConfocalDLL.LE_EnableChannel(PLC.Confocal.SpecHandle, 1, False)
+        Assert.False(PLC.Confocal.GetValue(2, v))
+        LightEConfocal.LEConfocalDLL.LE_EnableChannel(PLC.Confocal.SpecHandle, 1, True)
         Dim a As Double() = Nothing
         Assert.True(PLC.Confocal.GetValue(a, 0, 1) AndAlso a.Length = 1 AndAlso a(0) = 2.5)
         Assert.True(PLC.Confocal.Close())
