@@ -545,9 +545,21 @@ Public Class SharedMemory
             imagedata = ReadBytes(startIndex + 8, X * Y) '幅と高さ分を除いたデータを取得
             imOutput = New MemoryStream(imagedata)
             Dim Wkdata As Bitmap
-            ' Image.FromStream decodes the bytes as an image file format. Any exception here,
-            ' including the one raised when ReadBytes returned Nothing, gives Nothing.
-            Wkdata = Image.FromStream(imOutput)
+            ' The bytes are the raw 8-bit pixels that the image write stores, row after row, so
+            ' they are copied into a grey bitmap of X by Y whose rows are Stride bytes apart. Any
+            ' exception here, including the one raised when ReadBytes returned Nothing, gives
+            ' Nothing.
+            Wkdata = New Bitmap(X, Y, PixelFormat.Format8bppIndexed)
+            Dim Grey As ColorPalette = Wkdata.Palette
+            For i = 0 To 255
+                Grey.Entries(i) = Color.FromArgb(i, i, i)
+            Next
+            Wkdata.Palette = Grey
+            Dim Bits As BitmapData = Wkdata.LockBits(New Rectangle(0, 0, X, Y), ImageLockMode.WriteOnly, Wkdata.PixelFormat)
+            For Row = 0 To Y - 1
+                Marshal.Copy(imagedata, Row * X, New IntPtr(Bits.Scan0.ToInt64 + Row * Bits.Stride), X)
+            Next
+            Wkdata.UnlockBits(Bits)
             Return Wkdata
         Catch ex As Exception
             Debug.WriteLine(ex.ToString)

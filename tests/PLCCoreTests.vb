@@ -88,6 +88,20 @@ Public Class PLCCoreTests
     End Sub
 
     <Fact>
+    Public Sub SharedMemoryImageReadsBackAsItsPixels()
+        Dim m As New SharedMemory
+        m.Open("ImageTest", 64)
+        Try
+            Assert.True(m.Write(0, New Byte(,) {{0, 10, 20}, {30, 40, 255}}))
+            Dim b = m.ReadBitmap(0)
+            Assert.Equal({3, 2}, {b.Width, b.Height})
+            Assert.Equal(40, b.GetPixel(1, 1).R)
+        Finally
+            m.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub InstructionLibrary()
         ' The scan ticks every timer and restarts the edge slots, so it is held off meanwhile.
         SyncLock PLC.MainSl
