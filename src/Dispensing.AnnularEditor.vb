@@ -66,9 +66,9 @@ Partial Public Class Dispensing
                 Form.Label4.Visible = True
                 Form.Label4.Text = "速度"
                 Form.Label5.Visible = True
-                Form.Label5.Text = "阀值"
+                Form.Label5.Text = "跑边类型"
                 Form.Label6.Visible = True
-                Form.Label6.Text = "跑边类型"
+                Form.Label6.Text = "阀值"
                 Form.Label7.Visible = True
                 Form.Label7.Text = "点数"
                 Form.Label8.Visible = True
@@ -115,9 +115,9 @@ Partial Public Class Dispensing
                 Form.Label4.Visible = True
                 Form.Label4.Text = "Speed"
                 Form.Label5.Visible = True
-                Form.Label5.Text = "Threshold" '阀值
+                Form.Label5.Text = "Ran Edge Type"
                 Form.Label6.Visible = True
-                Form.Label6.Text = "Ran Edge Type"
+                Form.Label6.Text = "Threshold" '阀值
                 Form.Label7.Visible = True
                 Form.Label7.Text = "Count"
                 Form.Label8.Visible = True

@@ -160,6 +160,12 @@ Public Class PanelTests
             Assert.Equal("银胶", f.银胶.Text)
             Delay.Data_Update(Edit, True)
             Assert.Equal("延时时间", Edit.Label1.Text)
+            ' The ring step's type row is labelled as the type, its threshold row as the threshold.
+            Edit.Dis = PLC.Dis(0)
+            Dim Ring As New Dispensing.DJ_Annular
+            Ring.Data_Update(Edit, True)
+            Assert.Contains(Edit.MyNumericUpDown5.ZShowText, {"跑边类型", "Ran Edge Type"})
+            Assert.Contains(Edit.MyNumericUpDown6.ZShowText, {"阀值", "Threshold"})
         Finally
             MainForm.ChooseLanguage(Language.LanguageEnum.中文)
             f.Close()
