@@ -86,6 +86,18 @@ Public Class VisionTests
         Return v.ImageToArray.U8.Cast(Of Byte).ToArray
     End Function
 
+    ''' <summary>Camera Num of brand Type on the shipped images (CAM&lt;Num&gt;), shown on a form that Dispose closes.</summary>
+    Private Function Camera(Num As Integer, Type As NiCamera.Type) As NiCamera
+        ImaqdxSystem.AddCamera("CAM" & Num, C.TestImage.ToArray)
+        Dim B As New NiCamera(Num)
+        B.Open(Type, "CAM" & Num)
+        Dim Host As New Form
+        Host.Controls.Add(B)
+        Forms.Add(Host)
+        Host.Show()
+        Return B
+    End Function
+
     ''' <summary>Opens NIForm on template Num as NiCamera's 编辑N does.</summary>
     Private Function Edit(Num As Integer) As NIForm
         Dim f As New NIForm
@@ -175,13 +187,7 @@ Public Class VisionTests
 
     <Fact>
     Public Sub AttributeEditorWritesTheChosenAttributeToTheSession()
-        ImaqdxSystem.AddCamera("CAM1", C.TestImage.ToArray)
-        Dim B As New NiCamera(1)
-        B.Open(NiCamera.Type.Basler, "CAM1")
-        Dim Host As New Form
-        Host.Controls.Add(B)
-        Forms.Add(Host)
-        Host.Show()
+        Dim B = Camera(1, NiCamera.Type.Basler)
         B.TabControl100.SelectedTab = B.相机
         Dim Tree = CType(GetType(NiCamera).GetProperty("tree", BF).GetValue(B), TreeView)
         Dim Attr = Function(Name As String) B.session.Attributes(B.session.Attributes.IndexOf(Name)).GetValue
@@ -202,12 +208,7 @@ Public Class VisionTests
 
     <Fact>
     Public Sub SoftwareTriggerThatFailsThreeTimesGivesNoCompleteImage()
-        ImaqdxSystem.AddCamera("CAM2", C.TestImage.ToArray)
-        Dim B As New NiCamera(2)
-        B.Open(NiCamera.Type.CSRAY, "CAM2")
-        Dim Host As New Form
-        Host.Controls.Add(B)
-        Forms.Add(Host)
+        Dim B = Camera(2, NiCamera.Type.CSRAY)
         B.TriggerMode = True
         B.TriggerSource = NiCamera.TriggerSourceType.Software
         Dim Complete = Function() CBool(GetType(NiCamera).GetProperty("ImageComplete", BF).GetValue(B))
