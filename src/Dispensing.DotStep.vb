@@ -165,13 +165,13 @@ Partial Public Class Dispensing
             ' target at Speed, then down to the dispense height. Changing the order would drag the
             ' needle across the part.
             Dis.EndDot.Z = WaitPos
-            Vel = Dis.AxisZ(0).DotMaxVel(0)
+            Vel = Dis.TravelVel()
             A.Z = WaitPos
             ' The start point is reached at WaitPos, not at the previous dot's Z.
             Dis.XT_Conti_Lines(A, Vel, 0, i)
             Vel = Speed
             Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
-            Vel = Dis.AxisZ(0).DotMaxVel(0)
+            Vel = Dis.TravelVel()
             ' Dispense height is the step's Z plus the global ZRevision and DisPos_Z corrections.
             Dis.EndDot.Z = Z + Dis.ZRevision + Dis.DisPos_Z
             Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
@@ -204,11 +204,11 @@ Partial Public Class Dispensing
                     Dis.EndDot.Z = WaitPos
                     Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
                 Else
-                    Vel = Dis.AxisZ(0).DotMaxVel(0)
+                    Vel = Dis.TravelVel()
                     Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
                 End If
             Else
-                Vel = Dis.AxisZ(0).DotMaxVel(0)
+                Vel = Dis.TravelVel()
                 Dis.EndDot.Z = WaitPos
                 Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
             End If

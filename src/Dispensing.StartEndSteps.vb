@@ -451,13 +451,13 @@ Partial Public Class Dispensing
                     Vel = Dis.AxisZ(0).DotMaxVel(0)
                     Dis.XT_Conti_Lines(Dis.EndDot, Vel, Vel, i)
                 Else
-                    Vel = Dis.AxisZ(0).DotMaxVel(0)
+                    Vel = Dis.TravelVel()
                     Dis.XT_Conti_Lines(Dis.EndDot, Vel, Vel, i)
                 End If
             Else
                 ' With Slow_L of 0 the head goes straight to WaitPos and ends at speed 0.
                 Dis.EndDot.Z = WaitPos
-                Vel = Dis.AxisZ(0).DotMaxVel(0)
+                Vel = Dis.TravelVel()
                 Dis.XT_Conti_Lines(Dis.EndDot, Vel, 0, i)
             End If
             Dis.XT_Run()

@@ -150,6 +150,25 @@ Public Class DispensingTests
     End Sub
 
     <Fact>
+    Public Sub StationWithoutZAxisEndsItsStepsInXY()
+        Dim Z = D.AxisZ.ToList
+        D.AxisZ.Clear()
+        D.Mode = TableMode.XY
+        Try
+            ' One stop with a stop distance, one without, then a dot.
+            Assert.True(Start(New DJ_Init With {.Vel = 200}, New DJ_Start With {.X = 1, .Y = 1, .Speed = 200}, New DJ_Line With {.X = 3, .Y = 1, .Speed = 100},
+                              New DJ_End With {.Slow = 10, .Slow_L = 0.5}, New DJ_Start With {.X = 4, .Y = 2, .Speed = 200}, New DJ_Line With {.X = 5, .Y = 2, .Speed = 100},
+                              New DJ_End With {.Slow = 10}, New DJ_Dot With {.X = 6, .Y = 3, .Speed = 200, .Time = 10}))
+            Assert.True(WaitFor(Function() Not D.Busy))
+            Assert.Equal(DJ_ALM.正常, D.ALM_Code)
+            Assert.Equal(6, Card.Axis(0).Position(True), 3)
+        Finally
+            D.AxisZ.AddRange(Z)
+            D.Mode = TableMode.XYZ
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PauseHoldsTheProgramAndResumeFinishesIt()
         Dim X = Card.Axis(0)
         Assert.True(Start(New DJ_Init With {.Vel = 20}, New DJ_Start With {.X = 1, .Y = 1, .Speed = 200},
