@@ -22,7 +22,7 @@ Partial Public Class Dispensing
         ''' Each call appends to Form.Text again.
         ''' </summary>
         Friend Sub Data_Update(ByRef Form As DJ_Edit_Form, init As Boolean)
-            If Language.SysLanguage = Language.LanguageEnum.英文 Then
+            If Language.SysLanguage <> Language.LanguageEnum.英文 Then
                 Form.Text += "  圆半径："
             Else
                 Form.Text += "  Circle Radius:"
@@ -56,7 +56,7 @@ Partial Public Class Dispensing
             End If
             ' Labels must be set before the spinners, because each spinner copies its label's text
             ' into ZShowText.
-            If Language.SysLanguage = Language.LanguageEnum.英文 Then
+            If Language.SysLanguage <> Language.LanguageEnum.英文 Then
                 Form.Label1.Visible = True
                 Form.Label1.Text = "图像角度"
                 Form.Label2.Visible = True

@@ -164,8 +164,9 @@ Public Class PanelTests
             Edit.Dis = PLC.Dis(0)
             Dim Ring As New Dispensing.DJ_Annular
             Ring.Data_Update(Edit, True)
-            Assert.Contains(Edit.MyNumericUpDown5.ZShowText, {"跑边类型", "Ran Edge Type"})
-            Assert.Contains(Edit.MyNumericUpDown6.ZShowText, {"阀值", "Threshold"})
+            Assert.EndsWith("圆半径：", Edit.Text)
+            Assert.Equal("跑边类型", Edit.MyNumericUpDown5.ZShowText)
+            Assert.Equal("阀值", Edit.MyNumericUpDown6.ZShowText)
         Finally
             MainForm.ChooseLanguage(Language.LanguageEnum.中文)
             f.Close()
