@@ -2,9 +2,10 @@ Imports Kintai.Repositories
 Imports System.ComponentModel
 
 ''' <summary>
-''' A ProgressBar that shows one PLC register chosen by Type, Addr and DTType. Read clamps that
-''' register to Minimum..Maximum and then displays it. Users at or above PLC.UserEnum.工程师 can
-''' middle-click the bar to edit the register's remark and explanation.
+''' A ProgressBar that shows one PLC register chosen by Type, Addr and DTType. Read shows that
+''' register's value clamped to Minimum..Maximum, and leaves the register as it is. Users at or
+''' above PLC.UserEnum.工程师 can middle-click the bar to edit the register's remark and
+''' explanation.
 ''' </summary>
 Public Class PLCProgressBar
     Inherits ProgressBar
@@ -27,14 +28,17 @@ Public Class PLCProgressBar
         End Set
     End Property
     Private MyDtType As DT_Type = DT_Type.U
+    ' The DTType last set, which a Type that forces none takes back.
+    Private SetDtType As DT_Type = DT_Type.U
     <Browsable(True), Category("PLC"), Description("数据类型")> Public Property DTType As DT_Type
         Get
             Return MyDtType
         End Get
         Set(value As DT_Type)
             ' The result depends on the current Type. For the listed register kinds the incoming
-            ' value is ignored and a fixed DT_Type is stored, so setting DTType before Type can be
-            ' overridden.
+            ' value is ignored and a fixed DT_Type is stored. SetDtType keeps the value, so a Type
+            ' set afterwards that forces none still gets it.
+            SetDtType = value
             Select Case MyType
                 Case Data_Type.WS, Data_Type.LW
                     MyDtType = DT_Type.U
@@ -64,10 +68,9 @@ Public Class PLCProgressBar
                     MyDtType = DT_Type.U
                 Case Data_Type.DT, Data_Type.L, Data_Type.M, Data_Type.R, Data_Type.HR
                     MyDtType = DT_Type.DF
-                ' Other kinds keep whatever DTType was set before. Switching Type to WX, for
-                ' example, leaves DTType unchanged.
+                ' Other kinds take the DTType that was set, also when it was set before Type.
                 Case Else
-
+                    MyDtType = SetDtType
             End Select
         End Set
     End Property
@@ -91,86 +94,86 @@ Public Class PLCProgressBar
                 Select Case MyDtType
                     Case DT_Type.U
 
-                        ' Each branch clamps before assigning Value because ProgressBar.Value only
-                        ' accepts values within Minimum..Maximum. The clamped value is also
-                        ' assigned back to the register entry, not only to V. With Minimum 0 and
-                        ' Maximum 100, a U of 150 becomes 100 and a negative S becomes 0.
+                        ' Each branch clamps V before assigning Value because ProgressBar.Value
+                        ' only accepts values within Minimum..Maximum. The register itself is left
+                        ' as it is. With Minimum 0 and Maximum 100, a U of 150 shows as 100 and a
+                        ' negative S as 0.
                         If WX(Me.Myaddr).U > Me.Maximum Then
-                            WX(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).U < Me.Minimum Then
-                            WX(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        ' Minimum and Maximum are Integer, so after the clamp every data type,
-                        ' including ULng, Lng, F and DF, fits into the Integer V without
+                        ' Minimum and Maximum are Integer, so a value within them of every data
+                        ' type, including ULng, Lng, F and DF, fits into the Integer V without
                         ' overflowing.
-                        V = WX(Me.Myaddr).U
+                        If WX(Me.Myaddr).U >= Me.Minimum AndAlso WX(Me.Myaddr).U <= Me.Maximum Then V = WX(Me.Myaddr).U
                     Case DT_Type.S
                         If WX(Me.Myaddr).S > Me.Maximum Then
-                            WX(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).S < Me.Minimum Then
-                            WX(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).S
+                        If WX(Me.Myaddr).S >= Me.Minimum AndAlso WX(Me.Myaddr).S <= Me.Maximum Then V = WX(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WX(Me.Myaddr).D > Me.Maximum Then
-                            WX(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).D < Me.Minimum Then
-                            WX(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).D
+                        If WX(Me.Myaddr).D >= Me.Minimum AndAlso WX(Me.Myaddr).D <= Me.Maximum Then V = WX(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WX(Me.Myaddr).L > Me.Maximum Then
-                            WX(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).L < Me.Minimum Then
-                            WX(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).L
+                        If WX(Me.Myaddr).L >= Me.Minimum AndAlso WX(Me.Myaddr).L <= Me.Maximum Then V = WX(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WX(Me.Myaddr).F > Me.Maximum Then
-                            WX(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).F < Me.Minimum Then
-                            WX(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
                         ' For F and DF the implicit conversion to Integer rounds to the nearest
-                        ' integer, with halves going to the even one. A clamped 42.5 shows as 42,
-                        ' and 43.5 shows as 44.
-                        V = WX(Me.Myaddr).F
+                        ' integer, with halves going to the even one. 42.5 shows as 42, and 43.5
+                        ' shows as 44.
+                        If WX(Me.Myaddr).F >= Me.Minimum AndAlso WX(Me.Myaddr).F <= Me.Maximum Then V = WX(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WX(Me.Myaddr).DF > Me.Maximum Then
-                            WX(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).DF < Me.Minimum Then
-                            WX(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).DF
+                        If WX(Me.Myaddr).DF >= Me.Minimum AndAlso WX(Me.Myaddr).DF <= Me.Maximum Then V = WX(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WX(Me.Myaddr).ULng > Me.Maximum Then
-                            WX(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).ULng < Me.Minimum Then
-                            WX(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).ULng
+                        If WX(Me.Myaddr).ULng >= Me.Minimum AndAlso WX(Me.Myaddr).ULng <= Me.Maximum Then V = WX(Me.Myaddr).ULng
 
                     Case DT_Type.Lng
 
                         If WX(Me.Myaddr).Lng > Me.Maximum Then
-                            WX(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WX(Me.Myaddr).Lng < Me.Minimum Then
-                            WX(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WX(Me.Myaddr).Lng
+                        If WX(Me.Myaddr).Lng >= Me.Minimum AndAlso WX(Me.Myaddr).Lng <= Me.Maximum Then V = WX(Me.Myaddr).Lng
                 End Select
             ' WY, WR, WHR, WS, WL, DT and LW repeat the WX pattern exactly, once per DT_Type. A
             ' change to the clamp or to the conversion has to be made in every block to keep them
@@ -180,225 +183,225 @@ Public Class PLCProgressBar
                     Case DT_Type.U
 
                         If WY(Me.Myaddr).U > Me.Maximum Then
-                            WY(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).U < Me.Minimum Then
-                            WY(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).U
+                        If WY(Me.Myaddr).U >= Me.Minimum AndAlso WY(Me.Myaddr).U <= Me.Maximum Then V = WY(Me.Myaddr).U
                     Case DT_Type.S
 
                         If WY(Me.Myaddr).S > Me.Maximum Then
-                            WY(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).S < Me.Minimum Then
-                            WY(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).S
+                        If WY(Me.Myaddr).S >= Me.Minimum AndAlso WY(Me.Myaddr).S <= Me.Maximum Then V = WY(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WY(Me.Myaddr).D > Me.Maximum Then
-                            WY(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).D < Me.Minimum Then
-                            WY(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).D
+                        If WY(Me.Myaddr).D >= Me.Minimum AndAlso WY(Me.Myaddr).D <= Me.Maximum Then V = WY(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WY(Me.Myaddr).L > Me.Maximum Then
-                            WY(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).L < Me.Minimum Then
-                            WY(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).L
+                        If WY(Me.Myaddr).L >= Me.Minimum AndAlso WY(Me.Myaddr).L <= Me.Maximum Then V = WY(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WY(Me.Myaddr).F > Me.Maximum Then
-                            WY(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).F < Me.Minimum Then
-                            WY(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).F
+                        If WY(Me.Myaddr).F >= Me.Minimum AndAlso WY(Me.Myaddr).F <= Me.Maximum Then V = WY(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WY(Me.Myaddr).DF > Me.Maximum Then
-                            WY(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).DF < Me.Minimum Then
-                            WY(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).DF
+                        If WY(Me.Myaddr).DF >= Me.Minimum AndAlso WY(Me.Myaddr).DF <= Me.Maximum Then V = WY(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WY(Me.Myaddr).ULng > Me.Maximum Then
-                            WY(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).ULng < Me.Minimum Then
-                            WY(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).ULng
+                        If WY(Me.Myaddr).ULng >= Me.Minimum AndAlso WY(Me.Myaddr).ULng <= Me.Maximum Then V = WY(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If WY(Me.Myaddr).Lng > Me.Maximum Then
-                            WY(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WY(Me.Myaddr).Lng < Me.Minimum Then
-                            WY(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WY(Me.Myaddr).Lng
+                        If WY(Me.Myaddr).Lng >= Me.Minimum AndAlso WY(Me.Myaddr).Lng <= Me.Maximum Then V = WY(Me.Myaddr).Lng
                 End Select
             Case Data_Type.WR
                 Select Case MyDtType
                     Case DT_Type.U
 
                         If WR(Me.Myaddr).U > Me.Maximum Then
-                            WR(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).U < Me.Minimum Then
-                            WR(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).U
+                        If WR(Me.Myaddr).U >= Me.Minimum AndAlso WR(Me.Myaddr).U <= Me.Maximum Then V = WR(Me.Myaddr).U
                     Case DT_Type.S
 
                         If WR(Me.Myaddr).S > Me.Maximum Then
-                            WR(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).S < Me.Minimum Then
-                            WR(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).S
+                        If WR(Me.Myaddr).S >= Me.Minimum AndAlso WR(Me.Myaddr).S <= Me.Maximum Then V = WR(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WR(Me.Myaddr).D > Me.Maximum Then
-                            WR(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).D < Me.Minimum Then
-                            WR(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).D
+                        If WR(Me.Myaddr).D >= Me.Minimum AndAlso WR(Me.Myaddr).D <= Me.Maximum Then V = WR(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WR(Me.Myaddr).L > Me.Maximum Then
-                            WR(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).L < Me.Minimum Then
-                            WR(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).L
+                        If WR(Me.Myaddr).L >= Me.Minimum AndAlso WR(Me.Myaddr).L <= Me.Maximum Then V = WR(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WR(Me.Myaddr).F > Me.Maximum Then
-                            WR(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).F < Me.Minimum Then
-                            WR(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).F
+                        If WR(Me.Myaddr).F >= Me.Minimum AndAlso WR(Me.Myaddr).F <= Me.Maximum Then V = WR(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WR(Me.Myaddr).DF > Me.Maximum Then
-                            WR(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).DF < Me.Minimum Then
-                            WR(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).DF
+                        If WR(Me.Myaddr).DF >= Me.Minimum AndAlso WR(Me.Myaddr).DF <= Me.Maximum Then V = WR(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WR(Me.Myaddr).ULng > Me.Maximum Then
-                            WR(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).ULng < Me.Minimum Then
-                            WR(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).ULng
+                        If WR(Me.Myaddr).ULng >= Me.Minimum AndAlso WR(Me.Myaddr).ULng <= Me.Maximum Then V = WR(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If WR(Me.Myaddr).Lng > Me.Maximum Then
-                            WR(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WR(Me.Myaddr).Lng < Me.Minimum Then
-                            WR(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WR(Me.Myaddr).Lng
+                        If WR(Me.Myaddr).Lng >= Me.Minimum AndAlso WR(Me.Myaddr).Lng <= Me.Maximum Then V = WR(Me.Myaddr).Lng
                 End Select
             Case Data_Type.WHR
                 Select Case MyDtType
                     Case DT_Type.U
 
                         If WHR(Me.Myaddr).U > Me.Maximum Then
-                            WHR(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).U < Me.Minimum Then
-                            WHR(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).U
+                        If WHR(Me.Myaddr).U >= Me.Minimum AndAlso WHR(Me.Myaddr).U <= Me.Maximum Then V = WHR(Me.Myaddr).U
                     Case DT_Type.S
 
                         If WHR(Me.Myaddr).S > Me.Maximum Then
-                            WHR(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).S < Me.Minimum Then
-                            WHR(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).S
+                        If WHR(Me.Myaddr).S >= Me.Minimum AndAlso WHR(Me.Myaddr).S <= Me.Maximum Then V = WHR(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WHR(Me.Myaddr).D > Me.Maximum Then
-                            WHR(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).D < Me.Minimum Then
-                            WHR(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).D
+                        If WHR(Me.Myaddr).D >= Me.Minimum AndAlso WHR(Me.Myaddr).D <= Me.Maximum Then V = WHR(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WHR(Me.Myaddr).L > Me.Maximum Then
-                            WHR(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).L < Me.Minimum Then
-                            WHR(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).L
+                        If WHR(Me.Myaddr).L >= Me.Minimum AndAlso WHR(Me.Myaddr).L <= Me.Maximum Then V = WHR(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WHR(Me.Myaddr).F > Me.Maximum Then
-                            WHR(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).F < Me.Minimum Then
-                            WHR(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).F
+                        If WHR(Me.Myaddr).F >= Me.Minimum AndAlso WHR(Me.Myaddr).F <= Me.Maximum Then V = WHR(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WHR(Me.Myaddr).DF > Me.Maximum Then
-                            WHR(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).DF < Me.Minimum Then
-                            WHR(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).DF
+                        If WHR(Me.Myaddr).DF >= Me.Minimum AndAlso WHR(Me.Myaddr).DF <= Me.Maximum Then V = WHR(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WHR(Me.Myaddr).ULng > Me.Maximum Then
-                            WHR(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).ULng < Me.Minimum Then
-                            WHR(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).ULng
+                        If WHR(Me.Myaddr).ULng >= Me.Minimum AndAlso WHR(Me.Myaddr).ULng <= Me.Maximum Then V = WHR(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If WHR(Me.Myaddr).Lng > Me.Maximum Then
-                            WHR(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WHR(Me.Myaddr).Lng < Me.Minimum Then
-                            WHR(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WHR(Me.Myaddr).Lng
+                        If WHR(Me.Myaddr).Lng >= Me.Minimum AndAlso WHR(Me.Myaddr).Lng <= Me.Maximum Then V = WHR(Me.Myaddr).Lng
 
                 End Select
             Case Data_Type.WS
@@ -406,343 +409,343 @@ Public Class PLCProgressBar
                     Case DT_Type.U
 
                         If WS(Me.Myaddr).U > Me.Maximum Then
-                            WS(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).U < Me.Minimum Then
-                            WS(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).U
+                        If WS(Me.Myaddr).U >= Me.Minimum AndAlso WS(Me.Myaddr).U <= Me.Maximum Then V = WS(Me.Myaddr).U
                     Case DT_Type.S
 
                         If WS(Me.Myaddr).S > Me.Maximum Then
-                            WS(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).S < Me.Minimum Then
-                            WS(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).S
+                        If WS(Me.Myaddr).S >= Me.Minimum AndAlso WS(Me.Myaddr).S <= Me.Maximum Then V = WS(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WS(Me.Myaddr).D > Me.Maximum Then
-                            WS(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).D < Me.Minimum Then
-                            WS(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).D
+                        If WS(Me.Myaddr).D >= Me.Minimum AndAlso WS(Me.Myaddr).D <= Me.Maximum Then V = WS(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WS(Me.Myaddr).L > Me.Maximum Then
-                            WS(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).L < Me.Minimum Then
-                            WS(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).L
+                        If WS(Me.Myaddr).L >= Me.Minimum AndAlso WS(Me.Myaddr).L <= Me.Maximum Then V = WS(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WS(Me.Myaddr).F > Me.Maximum Then
-                            WS(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).F < Me.Minimum Then
-                            WS(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).F
+                        If WS(Me.Myaddr).F >= Me.Minimum AndAlso WS(Me.Myaddr).F <= Me.Maximum Then V = WS(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WS(Me.Myaddr).DF > Me.Maximum Then
-                            WS(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).DF < Me.Minimum Then
-                            WS(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).DF
+                        If WS(Me.Myaddr).DF >= Me.Minimum AndAlso WS(Me.Myaddr).DF <= Me.Maximum Then V = WS(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WS(Me.Myaddr).ULng > Me.Maximum Then
-                            WS(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).ULng < Me.Minimum Then
-                            WS(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).ULng
+                        If WS(Me.Myaddr).ULng >= Me.Minimum AndAlso WS(Me.Myaddr).ULng <= Me.Maximum Then V = WS(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If WS(Me.Myaddr).Lng > Me.Maximum Then
-                            WS(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WS(Me.Myaddr).Lng < Me.Minimum Then
-                            WS(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WS(Me.Myaddr).Lng
+                        If WS(Me.Myaddr).Lng >= Me.Minimum AndAlso WS(Me.Myaddr).Lng <= Me.Maximum Then V = WS(Me.Myaddr).Lng
                 End Select
             Case Data_Type.WL
                 Select Case MyDtType
                     Case DT_Type.U
 
                         If WL(Me.Myaddr).U > Me.Maximum Then
-                            WL(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).U < Me.Minimum Then
-                            WL(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).U
+                        If WL(Me.Myaddr).U >= Me.Minimum AndAlso WL(Me.Myaddr).U <= Me.Maximum Then V = WL(Me.Myaddr).U
                     Case DT_Type.S
 
                         If WL(Me.Myaddr).S > Me.Maximum Then
-                            WL(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).S < Me.Minimum Then
-                            WL(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).S
+                        If WL(Me.Myaddr).S >= Me.Minimum AndAlso WL(Me.Myaddr).S <= Me.Maximum Then V = WL(Me.Myaddr).S
                     Case DT_Type.D
 
                         If WL(Me.Myaddr).D > Me.Maximum Then
-                            WL(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).D < Me.Minimum Then
-                            WL(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).D
+                        If WL(Me.Myaddr).D >= Me.Minimum AndAlso WL(Me.Myaddr).D <= Me.Maximum Then V = WL(Me.Myaddr).D
                     Case DT_Type.L
 
                         If WL(Me.Myaddr).L > Me.Maximum Then
-                            WL(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).L < Me.Minimum Then
-                            WL(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).L
+                        If WL(Me.Myaddr).L >= Me.Minimum AndAlso WL(Me.Myaddr).L <= Me.Maximum Then V = WL(Me.Myaddr).L
                     Case DT_Type.F
 
                         If WL(Me.Myaddr).F > Me.Maximum Then
-                            WL(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).F < Me.Minimum Then
-                            WL(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).F
+                        If WL(Me.Myaddr).F >= Me.Minimum AndAlso WL(Me.Myaddr).F <= Me.Maximum Then V = WL(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If WL(Me.Myaddr).DF > Me.Maximum Then
-                            WL(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).DF < Me.Minimum Then
-                            WL(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).DF
+                        If WL(Me.Myaddr).DF >= Me.Minimum AndAlso WL(Me.Myaddr).DF <= Me.Maximum Then V = WL(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If WL(Me.Myaddr).ULng > Me.Maximum Then
-                            WL(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).ULng < Me.Minimum Then
-                            WL(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).ULng
+                        If WL(Me.Myaddr).ULng >= Me.Minimum AndAlso WL(Me.Myaddr).ULng <= Me.Maximum Then V = WL(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If WL(Me.Myaddr).Lng > Me.Maximum Then
-                            WL(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If WL(Me.Myaddr).Lng < Me.Minimum Then
-                            WL(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = WL(Me.Myaddr).Lng
+                        If WL(Me.Myaddr).Lng >= Me.Minimum AndAlso WL(Me.Myaddr).Lng <= Me.Maximum Then V = WL(Me.Myaddr).Lng
                 End Select
             Case Data_Type.DT
                 Select Case MyDtType
                     Case DT_Type.U
 
                         If DT(Me.Myaddr).U > Me.Maximum Then
-                            DT(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).U < Me.Minimum Then
-                            DT(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).U
+                        If DT(Me.Myaddr).U >= Me.Minimum AndAlso DT(Me.Myaddr).U <= Me.Maximum Then V = DT(Me.Myaddr).U
                     Case DT_Type.S
 
                         If DT(Me.Myaddr).S > Me.Maximum Then
-                            DT(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).S < Me.Minimum Then
-                            DT(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).S
+                        If DT(Me.Myaddr).S >= Me.Minimum AndAlso DT(Me.Myaddr).S <= Me.Maximum Then V = DT(Me.Myaddr).S
                     Case DT_Type.D
 
                         If DT(Me.Myaddr).D > Me.Maximum Then
-                            DT(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).D < Me.Minimum Then
-                            DT(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).D
+                        If DT(Me.Myaddr).D >= Me.Minimum AndAlso DT(Me.Myaddr).D <= Me.Maximum Then V = DT(Me.Myaddr).D
                     Case DT_Type.L
 
                         If DT(Me.Myaddr).L > Me.Maximum Then
-                            DT(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).L < Me.Minimum Then
-                            DT(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).L
+                        If DT(Me.Myaddr).L >= Me.Minimum AndAlso DT(Me.Myaddr).L <= Me.Maximum Then V = DT(Me.Myaddr).L
                     Case DT_Type.F
 
                         If DT(Me.Myaddr).F > Me.Maximum Then
-                            DT(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).F < Me.Minimum Then
-                            DT(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).F
+                        If DT(Me.Myaddr).F >= Me.Minimum AndAlso DT(Me.Myaddr).F <= Me.Maximum Then V = DT(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If DT(Me.Myaddr).DF > Me.Maximum Then
-                            DT(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).DF < Me.Minimum Then
-                            DT(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).DF
+                        If DT(Me.Myaddr).DF >= Me.Minimum AndAlso DT(Me.Myaddr).DF <= Me.Maximum Then V = DT(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If DT(Me.Myaddr).ULng > Me.Maximum Then
-                            DT(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).ULng < Me.Minimum Then
-                            DT(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).ULng
+                        If DT(Me.Myaddr).ULng >= Me.Minimum AndAlso DT(Me.Myaddr).ULng <= Me.Maximum Then V = DT(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If DT(Me.Myaddr).Lng > Me.Maximum Then
-                            DT(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If DT(Me.Myaddr).Lng < Me.Minimum Then
-                            DT(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = DT(Me.Myaddr).Lng
+                        If DT(Me.Myaddr).Lng >= Me.Minimum AndAlso DT(Me.Myaddr).Lng <= Me.Maximum Then V = DT(Me.Myaddr).Lng
                 End Select
             Case Data_Type.LW
                 Select Case MyDtType
                     Case DT_Type.U
 
                         If LW(Me.Myaddr).U > Me.Maximum Then
-                            LW(Me.Myaddr).U = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).U < Me.Minimum Then
-                            LW(Me.Myaddr).U = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).U
+                        If LW(Me.Myaddr).U >= Me.Minimum AndAlso LW(Me.Myaddr).U <= Me.Maximum Then V = LW(Me.Myaddr).U
                     Case DT_Type.S
 
                         If LW(Me.Myaddr).S > Me.Maximum Then
-                            LW(Me.Myaddr).S = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).S < Me.Minimum Then
-                            LW(Me.Myaddr).S = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).S
+                        If LW(Me.Myaddr).S >= Me.Minimum AndAlso LW(Me.Myaddr).S <= Me.Maximum Then V = LW(Me.Myaddr).S
                     Case DT_Type.D
 
                         If LW(Me.Myaddr).D > Me.Maximum Then
-                            LW(Me.Myaddr).D = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).D < Me.Minimum Then
-                            LW(Me.Myaddr).D = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).D
+                        If LW(Me.Myaddr).D >= Me.Minimum AndAlso LW(Me.Myaddr).D <= Me.Maximum Then V = LW(Me.Myaddr).D
                     Case DT_Type.L
 
                         If LW(Me.Myaddr).L > Me.Maximum Then
-                            LW(Me.Myaddr).L = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).L < Me.Minimum Then
-                            LW(Me.Myaddr).L = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).L
+                        If LW(Me.Myaddr).L >= Me.Minimum AndAlso LW(Me.Myaddr).L <= Me.Maximum Then V = LW(Me.Myaddr).L
                     Case DT_Type.F
 
                         If LW(Me.Myaddr).F > Me.Maximum Then
-                            LW(Me.Myaddr).F = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).F < Me.Minimum Then
-                            LW(Me.Myaddr).F = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).F
+                        If LW(Me.Myaddr).F >= Me.Minimum AndAlso LW(Me.Myaddr).F <= Me.Maximum Then V = LW(Me.Myaddr).F
                     Case DT_Type.DF
 
                         If LW(Me.Myaddr).DF > Me.Maximum Then
-                            LW(Me.Myaddr).DF = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).DF < Me.Minimum Then
-                            LW(Me.Myaddr).DF = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).DF
+                        If LW(Me.Myaddr).DF >= Me.Minimum AndAlso LW(Me.Myaddr).DF <= Me.Maximum Then V = LW(Me.Myaddr).DF
                     Case DT_Type.ULng
 
                         If LW(Me.Myaddr).ULng > Me.Maximum Then
-                            LW(Me.Myaddr).ULng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).ULng < Me.Minimum Then
-                            LW(Me.Myaddr).ULng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).ULng
+                        If LW(Me.Myaddr).ULng >= Me.Minimum AndAlso LW(Me.Myaddr).ULng <= Me.Maximum Then V = LW(Me.Myaddr).ULng
                     Case DT_Type.Lng
 
                         If LW(Me.Myaddr).Lng > Me.Maximum Then
-                            LW(Me.Myaddr).Lng = Me.Maximum
+                            V = Me.Maximum
                         End If
                         If LW(Me.Myaddr).Lng < Me.Minimum Then
-                            LW(Me.Myaddr).Lng = Me.Minimum
+                            V = Me.Minimum
                         End If
-                        V = LW(Me.Myaddr).Lng
+                        If LW(Me.Myaddr).Lng >= Me.Minimum AndAlso LW(Me.Myaddr).Lng <= Me.Maximum Then V = LW(Me.Myaddr).Lng
                 End Select
             ' Timer and counter values have no DT_Type sub-choice, so DTType plays no part for the
             ' T_ and C_ kinds.
             Case Data_Type.T_SV
                 If T(Me.Myaddr).SV > Me.Maximum Then
-                    T(Me.Myaddr).SV = Me.Maximum
+                    V = Me.Maximum
                 End If
                 If T(Me.Myaddr).SV < Me.Minimum Then
-                    T(Me.Myaddr).SV = Me.Minimum
+                    V = Me.Minimum
                 End If
-                V = T(Me.Myaddr).SV
+                If T(Me.Myaddr).SV >= Me.Minimum AndAlso T(Me.Myaddr).SV <= Me.Maximum Then V = T(Me.Myaddr).SV
             Case Data_Type.T_SV1
                 If T(Me.Myaddr).SV1 > Me.Maximum Then
-                    T(Me.Myaddr).SV1 = Me.Maximum
+                    V = Me.Maximum
                 End If
                 If T(Me.Myaddr).SV1 < Me.Minimum Then
-                    T(Me.Myaddr).SV1 = Me.Minimum
+                    V = Me.Minimum
                 End If
-                V = T(Me.Myaddr).SV1
+                If T(Me.Myaddr).SV1 >= Me.Minimum AndAlso T(Me.Myaddr).SV1 <= Me.Maximum Then V = T(Me.Myaddr).SV1
             Case Data_Type.T_EV
                 If T(Me.Myaddr).EV > Me.Maximum Then
-                    T(Me.Myaddr).EV = Me.Maximum
+                    V = Me.Maximum
                 End If
                 If T(Me.Myaddr).EV < Me.Minimum Then
-                    T(Me.Myaddr).EV = Me.Minimum
+                    V = Me.Minimum
                 End If
-                V = T(Me.Myaddr).EV
+                If T(Me.Myaddr).EV >= Me.Minimum AndAlso T(Me.Myaddr).EV <= Me.Maximum Then V = T(Me.Myaddr).EV
             Case Data_Type.C_SV
                 If C(Me.Myaddr).SV > Me.Maximum Then
-                    C(Me.Myaddr).SV = Me.Maximum
+                    V = Me.Maximum
                 End If
                 If C(Me.Myaddr).SV < Me.Minimum Then
-                    C(Me.Myaddr).SV = Me.Minimum
+                    V = Me.Minimum
                 End If
-                V = C(Me.Myaddr).SV
+                If C(Me.Myaddr).SV >= Me.Minimum AndAlso C(Me.Myaddr).SV <= Me.Maximum Then V = C(Me.Myaddr).SV
             Case Data_Type.C_EV
                 If C(Me.Myaddr).EV > Me.Maximum Then
-                    C(Me.Myaddr).EV = Me.Maximum
+                    V = Me.Maximum
                 End If
                 If C(Me.Myaddr).EV < Me.Minimum Then
-                    C(Me.Myaddr).EV = Me.Minimum
+                    V = Me.Minimum
                 End If
-                V = C(Me.Myaddr).EV
+                If C(Me.Myaddr).EV >= Me.Minimum AndAlso C(Me.Myaddr).EV <= Me.Maximum Then V = C(Me.Myaddr).EV
 
         End Select
 

@@ -185,7 +185,12 @@ Public Class ControlsTests
         PLC.DT(62).U = 150
         Bar.Read()
         Assert.Equal(100, Bar.Value)
-        Assert.Equal(100US, PLC.DT(62).U)
+        Assert.Equal(150US, PLC.DT(62).U)
+        ' A WR bar keeps the DTType that the designer sets before its Type.
+        Dim WBar As New PLCProgressBar With {.Addr = 50, .DTType = DT_Type.S, .Type = Data_Type.WR, .Maximum = 100}
+        PLC.WR(50).S = 40
+        WBar.Read()
+        Assert.Equal(40, WBar.Value)
         PLC.IO_db.Update(Bit_Type.X, 5.03, "门锁", "安全门锁")
         Dim Label As New PLCLabelBit With {.Type = Bit_Type.X, .Addr = 5.03, .ShowSelect = PLCLabelBit.Show_Type.注释}
         Label.Read()
