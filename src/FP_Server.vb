@@ -11,6 +11,8 @@ Public Class FP_Server
     Public Sleep As UShort = 2
     Public Shared Property History As New RunnelList(Of String)(50)
     Dim Busy As Boolean
+    ' Events raised on several threads at once take their turn here, so each frame is read.
+    Private ReadOnly BusyLock As New Object
     Dim Ack_Str As String
     Dim MG_B As New List(Of MG_Type)
     Dim MG_D As New List(Of MG_Type)
@@ -56,23 +58,25 @@ Public Class FP_Server
         End Try
     End Sub
     Private Sub MyDataReceived()
-        Try
-            If Busy Then Exit Sub
-            If MyBase.BytesToRead > 0 Then
-                Ack_Str = MyBase.ReadLine
-                If Ack_Str.Length > 0 Then
-                    Busy = True
-                    Execute()
-                    MyBase.DiscardInBuffer()
-                    Ack_Str = ""
-                    Busy = False
+        SyncLock BusyLock
+            Try
+                If Busy Then Exit Sub
+                If MyBase.BytesToRead > 0 Then
+                    Ack_Str = MyBase.ReadLine
+                    If Ack_Str.Length > 0 Then
+                        Busy = True
+                        Execute()
+                        MyBase.DiscardInBuffer()
+                        Ack_Str = ""
+                        Busy = False
+                    End If
                 End If
-            End If
-        Catch ex As Exception
-            Debug.WriteLine(ex.ToString)
-            Ack_Str = ""
-            Busy = False
-        End Try
+            Catch ex As Exception
+                Debug.WriteLine(ex.ToString)
+                Ack_Str = ""
+                Busy = False
+            End Try
+        End SyncLock
     End Sub
     Private Sub Execute()
         Dim TStr As String = ""
