@@ -151,7 +151,7 @@ Public Class DispensingTests
 
     <Fact>
     Public Sub StationWithoutZAxisEndsItsStepsInXY()
-        Dim Z = D.AxisZ.ToList
+        Dim Z = D.AxisZ.ToList, Mode = D.Mode
         D.AxisZ.Clear()
         D.Mode = TableMode.XY
         Try
@@ -164,7 +164,7 @@ Public Class DispensingTests
             Assert.Equal(6, Card.Axis(0).Position(True), 3)
         Finally
             D.AxisZ.AddRange(Z)
-            D.Mode = TableMode.XYZ
+            D.Mode = Mode
         End Try
     End Sub
 
