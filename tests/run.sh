@@ -16,4 +16,4 @@ cd "$OUT"
 rm -rf Soft Back
 find Data -mindepth 1 -maxdepth 1 ! -name Images -exec rm -rf {} + 2>/dev/null || true
 export MONO_IOMAP=all MONO_CONFIG="$ROOT/stubs/serial/mono-serial.config" KERNEL32_SESSION="$(echo "${BUILD_DIR:-}" | tr / _)"
-timeout 1500 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
+timeout -s KILL 1500 xvfb-run -a mono xunit.console.exe Tests.dll -noshadow -parallel none "$@"
